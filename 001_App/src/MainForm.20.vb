@@ -290,8 +290,8 @@ Partial Public Class MainForm
                 Return 0
             End If
         End If
-        If Not IsNothing(FileUtilities.ApplicationHost.Forms.SettingsDialog) Then
-            If FileUtilities.ApplicationHost.Forms.SettingsDialog.Visible Then
+        If Not IsNothing(AppHost.Forms.SettingsDialog) Then
+            If AppHost.Forms.SettingsDialog.Visible Then
                 Return 1
             End If
         End If

@@ -166,7 +166,7 @@ Partial Public Class MainForm
             RestoreMinimizedWindow()
 
 
-            If ShowMessageBox(AppTexts.Strings2.Message107(), AppTexts.Strings2.Message182(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
+            If ShowMessageBox(App.Resources2.Strings2.Message107(), App.Resources2.Strings2.Message182(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
 
                 callDialogAfterStop = ResourceStrings.StringLookup.GetText(22642)
 
@@ -220,7 +220,7 @@ Partial Public Class MainForm
 
             ' On Yes, conversion is stopped and CloseDocument(True) runs; True forces its close
             ' path even though start was set.
-            If ShowMessageBox(AppTexts.Strings2.Message107(), AppTexts.Strings2.Message182(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
+            If ShowMessageBox(App.Resources2.Strings2.Message107(), App.Resources2.Strings2.Message182(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
                 StopConversion(False)
 
                 CloseDocument(True)
@@ -273,7 +273,7 @@ Partial Public Class MainForm
         Else
             RestoreMinimizedWindow()
 
-            If ShowMessageBox(AppTexts.Strings2.Message107(), AppTexts.Strings2.Message182(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
+            If ShowMessageBox(App.Resources2.Strings2.Message107(), App.Resources2.Strings2.Message182(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
 
                 callDialogAfterStop = ResourceStrings.StringLookup.GetText(22660)
 
@@ -641,7 +641,7 @@ Partial Public Class MainForm
 
             'Adds the panel to the DotNetMagic DockingManager
 
-            _dockContent = MyDockingManager.Contents.Add(_listPanel, AppTexts.Strings2.Message147(), Nothing, 0)
+            _dockContent = MyDockingManager.Contents.Add(_listPanel, App.Resources2.Strings2.Message147(), Nothing, 0)
             _dockContent.Docked = True
 
             ' Showing or hiding the docked list panel calls UpdateStatusBarVisibility.

@@ -177,7 +177,7 @@ Partial Public Class MainForm
                             Dim filecount As Integer = _addedFilePaths.Count
                             _currentFileContents = New FileAddContents(filecontent1, fileadd, filelength, numberv & numbervv & file & filecount.ToString())
                             Dim fileInfoDelegate As New FileAddHandler(AddressOf ShowFileContents)
-                            ShowStatusText(AppTexts.Strings2.Message176() & ResourceStrings.StringLookup.GetString(1406) & _addedFilePaths.Item(initFile))
+                            ShowStatusText(App.Resources2.Strings2.Message176() & ResourceStrings.StringLookup.GetString(1406) & _addedFilePaths.Item(initFile))
                             If Me.InvokeRequired Then
                                 Me.Invoke(fileInfoDelegate, _currentFileContents)
                             Else
@@ -454,7 +454,7 @@ Partial Public Class MainForm
                 End If
                 _isFileAddOpen = False
                 If start = False Then
-                    ShowStatusText(AppTexts.Strings2.Message178())
+                    ShowStatusText(App.Resources2.Strings2.Message178())
                     _noWaitMode = False
                     ResetPageLayout()
                 End If
@@ -622,7 +622,7 @@ Partial Public Class MainForm
             LoadDefault()
             GetProgressBar().Enabled = False
             _isFileAddOpen = False
-            ShowStatusText(AppTexts.Strings2.Message178())
+            ShowStatusText(App.Resources2.Strings2.Message178())
             _noWaitMode = False
             ResetPageLayout()
             If _noWaitMode = False Then
@@ -647,7 +647,7 @@ Partial Public Class MainForm
 
         _addDialogWindow.Opacity = 0.01
         RestoreMinimizedWindow()
-        ShowMessageBox(message, AppTexts.Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+        ShowMessageBox(message, App.Resources2.Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
         _addDialogWindow.Opacity = 1
 
     End Sub
@@ -660,9 +660,9 @@ Partial Public Class MainForm
         _addDialogWindow.Opacity = 0.01
         RestoreMinimizedWindow()
         If GetSpeechKit().GetNumberProperty(CType(12, Chant.Shared.ChantNumberProperty)) = 4 Then
-            ShowMessageBox(AppTexts.Strings2.Message133(), AppTexts.Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+            ShowMessageBox(App.Resources2.Strings2.Message133(), App.Resources2.Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
         Else
-            ShowMessageBox(AppTexts.Strings2.Message171(), AppTexts.Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+            ShowMessageBox(App.Resources2.Strings2.Message171(), App.Resources2.Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
         End If
         _addDialogWindow.Opacity = 1
 
@@ -673,7 +673,7 @@ Partial Public Class MainForm
     Private Sub ShowMessage(ByVal message As String)
         _addDialogWindow.Opacity = 0.01
         RestoreMinimizedWindow()
-        ShowMessageBox(AppTexts.Strings2.Message131() & ResourceStrings.StringLookup.GetString(196) & message & AppTexts.Strings2.Message130(), AppTexts.Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+        ShowMessageBox(App.Resources2.Strings2.Message131() & ResourceStrings.StringLookup.GetString(196) & message & App.Resources2.Strings2.Message130(), App.Resources2.Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
         _addDialogWindow.Opacity = 1
     End Sub
 
@@ -685,7 +685,7 @@ Partial Public Class MainForm
     Private Sub ShowErrorMessage(ByVal message As String)
         _addDialogWindow.Opacity = 0.01
         RestoreMinimizedWindow()
-        ShowMessageBox(message, AppTexts.Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+        ShowMessageBox(message, App.Resources2.Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
         _addDialogWindow.Opacity = 1
     End Sub
 

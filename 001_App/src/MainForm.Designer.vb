@@ -200,7 +200,7 @@ Partial Public Class MainForm
         Me.tmrWaitSpell = New System.Windows.Forms.Timer(Me._components)
         Me.PanelBack = New System.Windows.Forms.Panel
         Me.txControlEditor = New DSTXControl
-        Me.lvwOpenedFileList = New System.Windows.Forms.ListView
+        Me.lvwOpenedFileList = New FlickerFreeListview
         Me.colHDCheckUnckeck = New System.Windows.Forms.ColumnHeader
         Me.Bestandsnaam = New System.Windows.Forms.ColumnHeader
         Me.Type = New System.Windows.Forms.ColumnHeader

@@ -70,8 +70,8 @@ Namespace StartupApp
                 ' state as it is.
                 If e.CommandLine.Count <> 2 OrElse Not CommandLineArg.Equals(TaskSchedulerWrapper.TaskScheduler.ReminderCommandLine, StringComparison.InvariantCulture) Then
                     Try
-                        If Not IsNothing(WindowSettings.WindowState) Then
-                            Me.MainForm.WindowState = WindowSettings.WindowState
+                        If Not IsNothing(AppState.SpeechSession.prevFormState) Then
+                            Me.MainForm.WindowState = AppState.SpeechSession.prevFormState
                         Else
                             Me.MainForm.WindowState = FormWindowState.Maximized
                         End If
@@ -88,14 +88,14 @@ Namespace StartupApp
                     If CommandLineArg.Equals(TaskSchedulerWrapper.TaskScheduler.ReminderCommandLine, StringComparison.InvariantCulture) Then
                         ' For a reminder, the second argument is the file. It passes different
                         ' flags than a normal two-argument launch.
-                        Me.MainForm.Invoke(WindowSettings.LoadFileCallback, e.CommandLine(1), False, True)
+                        Me.MainForm.Invoke(AppState.SpeechSession.OpenFileCallback, e.CommandLine(1), False, True)
                     Else
-                        Me.MainForm.Invoke(WindowSettings.LoadFileCallback, CommandLineArg, False, False)
+                        Me.MainForm.Invoke(AppState.SpeechSession.OpenFileCallback, CommandLineArg, False, False)
                     End If
                 ElseIf e.CommandLine.Count = 1 Then
                     ' A single argument is taken as a file path. With no arguments, no file is
                     ' loaded.
-                    Me.MainForm.Invoke(WindowSettings.LoadFileCallback, CommandLineArg, True, False)
+                    Me.MainForm.Invoke(AppState.SpeechSession.OpenFileCallback, CommandLineArg, True, False)
                 End If
 
             Catch ex As Exception

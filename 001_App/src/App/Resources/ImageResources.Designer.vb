@@ -791,5 +791,12 @@ Namespace App.Resources
             Dim obj As Object = ResourceManager.GetObject(StringLookup.EGVhfeBke9(51356), resourceCulture)
             Return CType(obj,System.Drawing.Bitmap)
         End Function
+        '''<summary>
+        '''  Looks up the start button's image (a blank placeholder in the shipped resources).
+        '''</summary>
+        Friend Function LoadStartBitmap() As System.Drawing.Image
+            Dim obj As Object = ResourceManager.GetObject("StartBitmap", resourceCulture)
+            Return CType(obj,System.Drawing.Bitmap)
+        End Function
     End Module
 End Namespace

@@ -4,7 +4,7 @@ Option Explicit On
 Namespace App.Resources2
 <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
  Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "16.0.0.0")> _
-Friend Class Strings2
+Partial Friend Class Strings2
 
 	Private Shared resourceMan As Global.System.Resources.ResourceManager
 

@@ -1,0 +1,30 @@
+''' <summary>
+''' The program's host objects, in the role the My namespace's MyProject plays: the single-instance
+''' application that runs the program and the default instances of its forms.
+''' </summary>
+Friend NotInheritable Class AppHost
+
+    Private Shared _application As StartupApp.SingleInstanceApplication
+
+    ''' <summary>
+    ''' The single-instance application, created on first use.
+    ''' </summary>
+    Friend Shared ReadOnly Property Application() As StartupApp.SingleInstanceApplication
+        Get
+            If _application Is Nothing Then
+                _application = New StartupApp.SingleInstanceApplication()
+            End If
+            Return _application
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The default form instances (MainForm, SettingsDialog, ...).
+    ''' </summary>
+    Friend Shared ReadOnly Property Forms() As My.MyProject.MyForms
+        Get
+            Return My.MyProject.Forms
+        End Get
+    End Property
+
+End Class

@@ -317,7 +317,7 @@ Partial Public Class MainForm
     ''' on success. Other exceptions are tried against fallbacks: a plain-text reload, or loading a
     ''' temporary copy.
     ''' </summary>
-    Private Function LoadDocument(filePath As String, format As String, data() As Byte) As Boolean
+    Private Function LoadDocument(filePath As String, format As String, Optional data() As Byte = Nothing) As Boolean
 
         Try
 

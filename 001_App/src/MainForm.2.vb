@@ -190,7 +190,7 @@ Partial Public Class MainForm
 
         ' Only accepted text marks the form as speaking. A second call while start is True pauses
         ' or resumes instead of restarting.
-        If (Me.PrepareSpeechText(editorText)) Then
+        If (Me.start OrElse Me.SpeakFromPosition(0)) Then
             Me.speak = True
             If (Not Me.start) Then
                 Me.StartSpeaking()

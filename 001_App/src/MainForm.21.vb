@@ -200,7 +200,7 @@ Partial Public Class MainForm
     ''' idle, voice type 4 queues ReadWord; any other type inserts the clicked item's text wrapped
     ''' in two resource strings.
     ''' </summary>
-    Private Sub OnInsertItemClicked(ByVal sender As Object, ByVal clickToolStripChanged As System.Windows.Forms.ToolStripItemClickedEventArgs)
+    Private Sub OnInsertItemClicked(ByVal sender As Object, ByVal clickToolStripChanged As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuVoiceChange.DropDownItemClicked, cmnuVoiceChange.DropDownItemClicked
         If Not Me.start Then
             If Me.CheckTheVoiceType() = 4 Then
                 Dim read As New ApplyVoiceSettingsDelegate(AddressOf Me.ReadWord)
@@ -224,7 +224,7 @@ Partial Public Class MainForm
     ''' The clicked item's text is passed to OpenDocument through BeginInvoke, so it runs later on
     ''' the UI message loop. Errors raised while queuing are swallowed.
     ''' </summary>
-    Private Sub OnInvokeItemClicked(ByVal sender As Object, ByVal primeTaskSchedulerarg As System.Windows.Forms.ToolStripItemClickedEventArgs)
+    Private Sub OnInvokeItemClicked(ByVal sender As Object, ByVal primeTaskSchedulerarg As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuRecentFiles.DropDownItemClicked
         Try
             Dim openDocumentDelegate = New DialogInvokeDelegate(AddressOf OpenDocument)
             Me.BeginInvoke(openDocumentDelegate, primeTaskSchedulerarg.ClickedItem.Text)

@@ -535,7 +535,7 @@ Partial Public Class MainForm
     ''' OnItemChecked keeps that image in sync. Any other column sorts the list and moves the header
     ''' sort icon.
     ''' </summary>
-    Private Sub OnColumnClick(b As Object, c As System.Windows.Forms.ColumnClickEventArgs)
+    Private Sub OnColumnClick(b As Object, c As System.Windows.Forms.ColumnClickEventArgs) Handles lvwOpenedFileList.ColumnClick
         If start = False Then
             GetCurrentToolButton().Enabled = False
 
@@ -624,7 +624,7 @@ Partial Public Class MainForm
     ''' of 0) also shows image 0. The selected-files menu items are enabled whenever at least one
     ''' item is checked.
     ''' </summary>
-    Private Sub OnItemChecked(b As Object, c As System.Windows.Forms.ItemCheckedEventArgs)
+    Private Sub OnItemChecked(b As Object, c As System.Windows.Forms.ItemCheckedEventArgs) Handles lvwOpenedFileList.ItemChecked
         If start = True Then Exit Sub
         If lvwOpenedFileList.CheckedItems.Count = lvwOpenedFileList.Items.Count Then
             lvwOpenedFileList.Columns.Item(0).ImageIndex = 0
@@ -646,7 +646,7 @@ Partial Public Class MainForm
     ''' doNotAskStopProcess is set, in which case actionStopProcess decides. A paused run asks
     ''' again, and any run not marked stopped by the end keeps the old check state.
     ''' </summary>
-    Private Sub OnItemCheck(b As Object, c As System.Windows.Forms.ItemCheckEventArgs)
+    Private Sub OnItemCheck(b As Object, c As System.Windows.Forms.ItemCheckEventArgs) Handles lvwOpenedFileList.ItemCheck
         Try
             If start = True Then
                 If start = True Or pause = 1 Then
@@ -715,7 +715,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' The Delete key closes the current document.
     ''' </summary>
-    Private Sub OnFileListKeyDown(b As Object, c As System.Windows.Forms.KeyEventArgs)
+    Private Sub OnFileListKeyDown(b As Object, c As System.Windows.Forms.KeyEventArgs) Handles lvwOpenedFileList.KeyDown
         If c.KeyCode = System.Windows.Forms.Keys.Delete Then
             CloseDocument()
         End If
@@ -726,7 +726,7 @@ Partial Public Class MainForm
     ''' under the pointer. The file is then opened from an Application.Idle callback rather than
     ''' inside this mouse event.
     ''' </summary>
-    Private Sub OnFileListMouseUp(b As Object, c As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnFileListMouseUp(b As Object, c As System.Windows.Forms.MouseEventArgs) Handles lvwOpenedFileList.MouseUp
         If c.Button = System.Windows.Forms.MouseButtons.Right Then Exit Sub
         If start = True Or pause = 1 Then Exit Sub
         If lvwOpenedFileList.Items.Count > 0 And lvwOpenedFileList.SelectedItems.Count > 0 Then
@@ -756,7 +756,7 @@ Partial Public Class MainForm
     ''' The flag stops duplicate subscriptions, so several mouse-ups before the next idle still open
     ''' the file only once.
     ''' </summary>
-    Private Sub QueueIdleHandler(b As Object, c As System.EventArgs)
+    Private Sub QueueIdleHandler(b As Object, c As System.EventArgs) Handles lvwOpenedFileList.SelectedIndexChanged
         If _idleHandlerRegistered = False Then
             _idleHandlerRegistered = True
             AddHandler Application.Idle, AddressOf OnApplicationIdle

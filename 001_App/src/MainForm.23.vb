@@ -289,7 +289,7 @@ Partial Public Class MainForm
     ''' Any column resize snaps column 0 back to exactly 40 pixels. The condition is simply width
     ''' not equal to 40.
     ''' </summary>
-    Private Sub OnColumnWidthChanged(ByVal b As System.Object, ByVal c As System.Windows.Forms.ColumnWidthChangedEventArgs)
+    Private Sub OnColumnWidthChanged(ByVal b As System.Object, ByVal c As System.Windows.Forms.ColumnWidthChangedEventArgs) Handles lvwOpenedFileList.ColumnWidthChanged
         Try
             If lvwOpenedFileList.Columns(0).Width > 40 Or lvwOpenedFileList.Columns(0).Width < 40 Then
                 lvwOpenedFileList.Columns(0).Width = 40
@@ -302,7 +302,7 @@ Partial Public Class MainForm
     ''' On OS major version 6 or later the list gets the Explorer visual theme and an extra window
     ''' message. Older systems are left as they are, and failures are ignored.
     ''' </summary>
-    Private Sub ApplyListViewTheme(ByVal b As System.Object, ByVal c As System.EventArgs)
+    Private Sub ApplyListViewTheme(ByVal b As System.Object, ByVal c As System.EventArgs) Handles lvwOpenedFileList.HandleCreated
         Try
             If Environment.OSVersion.Version.Major >= 6 Then
                 NativeMethods.Win32.SetWindowTheme(lvwOpenedFileList.Handle, "Explorer", Nothing)
@@ -317,7 +317,7 @@ Partial Public Class MainForm
     ''' runs on the UI thread after the drop event returns. A drop without file data throws inside
     ''' the Try and is ignored.
     ''' </summary>
-    Private Sub OnFileDragDrop(ByVal b As System.Object, ByVal c As System.Windows.Forms.DragEventArgs)
+    Private Sub OnFileDragDrop(ByVal b As System.Object, ByVal c As System.Windows.Forms.DragEventArgs) Handles lvwOpenedFileList.DragDrop
         Try
             Dim AllFiles As String() = CType(c.Data.GetData(DataFormats.FileDrop), String())
             Dim listOfFiles As New List(Of String)()
@@ -329,7 +329,7 @@ Partial Public Class MainForm
 
         End Try
     End Sub
-    Private Sub OnFileDragEnter(ByVal b As System.Object, ByVal c As System.Windows.Forms.DragEventArgs)
+    Private Sub OnFileDragEnter(ByVal b As System.Object, ByVal c As System.Windows.Forms.DragEventArgs) Handles lvwOpenedFileList.DragEnter
         Try
             ' Only file drops get the Move effect. Other data leaves the effect as it was.
             If (c.Data.GetDataPresent(DataFormats.FileDrop)) Then

@@ -698,14 +698,14 @@ Partial Public Class MainForm
         InsertPause(0.5)
     End Sub
 
-    Private Sub InsertThreeQuarterSecondPause(ByVal sender As Object, ByVal e As EventArgs) Handles cmnuInsertPause075Sec.Click
+    Private Sub InsertThreeQuarterSecondPause(ByVal sender As Object, ByVal e As EventArgs) Handles cmnuInsertPause075Sec.Click, mnuInsertPause075Sec.Click
         InsertPause(0.75)
     End Sub
 
     ''' <summary>
     ''' Has no Handles clause here. When invoked, it inserts an 800 ms pause.
     ''' </summary>
-    Private Sub InsertEightTenthsSecondPause(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub InsertEightTenthsSecondPause(ByVal sender As Object, ByVal e As EventArgs) Handles mnuInsertPause080Sec.Click, cmnuInsertPause080Sec.Click
         InsertPause(0.8)
     End Sub
 

@@ -455,7 +455,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 #Region "Listview  & other components  Mouse Events"
-    Private Sub OnListViewMouseDown(ByVal b As Object, ByVal c As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnListViewMouseDown(ByVal b As Object, ByVal c As System.Windows.Forms.MouseEventArgs) Handles lvwOpenedFileList.MouseDown
         Try
             ' The context menu is built only when idle. A right-click on a non-empty list with a
             ' selection enables the menu, makes items 4 to 8 and 13 visible, and attaches it. Any

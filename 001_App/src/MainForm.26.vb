@@ -589,7 +589,7 @@ Partial Public Class MainForm
     ''' Takes the counter text from one character past the first match of the separator lookup. If
     ''' no match is found, IndexOf gives -1, the start becomes 0, and the whole label text is used.
     ''' </summary>
-    Private Sub UpdateTooltipFromCounter(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub UpdateTooltipFromCounter(ByVal sender As Object, ByVal e As EventArgs) Handles lblCounter.MouseHover
         Dim lengthFileCounter As String = lblCounter.Text.Substring(lblCounter.Text.IndexOf(ResourceStrings.StringLookup.GetString(190)) + 1)
         _toolTip.SetToolTip(statsbarMain, App.Resources2.Strings2.Message123() & lengthFileCounter)
     End Sub

@@ -26,13 +26,13 @@ Namespace My.Resources
 
         Friend ReadOnly Property a_dsm() As String
             Get
-                Return "a.dsm"
+                Return ResourceStrings.StringLookup.GetString(25196)
             End Get
         End Property
 
         Friend ReadOnly Property a_dsmd() As String
             Get
-                Return "a.dsmd"
+                Return ResourceStrings.StringLookup.GetString(25206)
             End Get
         End Property
 
@@ -62,7 +62,7 @@ Namespace My.Resources
 
         Friend ReadOnly Property dsm() As String
             Get
-                Return "dsm"
+                Return ".dsm"
             End Get
         End Property
 
@@ -74,7 +74,7 @@ Namespace My.Resources
 
         Friend ReadOnly Property dsmd() As String
             Get
-                Return "dsmd"
+                Return ".dsmd"
             End Get
         End Property
 
@@ -104,7 +104,7 @@ Namespace My.Resources
 
         Friend ReadOnly Property pdf() As String
             Get
-                Return "pdf"
+                Return ".pdf"
             End Get
         End Property
 
@@ -122,7 +122,7 @@ Namespace My.Resources
 
         Friend ReadOnly Property rtf() As String
             Get
-                Return "rtf"
+                Return ".rtf"
             End Get
         End Property
 
@@ -146,13 +146,13 @@ Namespace My.Resources
 
         Friend ReadOnly Property txc() As String
             Get
-                Return "txc"
+                Return ".txc"
             End Get
         End Property
 
         Friend ReadOnly Property txt() As String
             Get
-                Return "txt"
+                Return ".txt"
             End Get
         End Property
 

@@ -270,7 +270,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Stores the window state when the form is resized
     ''' </summary>
-    Private Sub OnResizeSaveState(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnResizeSaveState(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         ' Minimized is never stored, so prevFormState keeps the last normal or maximized state to
         ' return to.
         If Me.WindowState <> FormWindowState.Minimized Then

@@ -346,7 +346,7 @@ Partial Public Class MainForm
 
         End Try
     End Sub
-    Private Sub OnCloseClick(ByVal b As System.Object, ByVal c As System.EventArgs)
+    Private Sub OnCloseClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles tstrpbActivate.Click
         ' Forwards to OnEnterSerialNumberClick with no sender or arguments.
         OnEnterSerialNumberClick(Nothing, Nothing)
     End Sub

@@ -506,7 +506,7 @@ Partial Public Class MainForm
     ''' on the tenth tick, so the action runs exactly once (11000 and later no longer match) unless
     ''' _stopRequested forces it back to 10000.
     ''' </summary>
-    Private Sub OnTimerTick(ByVal sender As Object, ByVal args As System.EventArgs)
+    Private Sub OnTimerTick(ByVal sender As Object, ByVal args As System.EventArgs) Handles tmrWaitSpell.Tick
         Try
             Static _elapsedMs As Integer = 0
             _elapsedMs += 1000

@@ -217,7 +217,7 @@ Partial Public Class MainForm
     ''' Polls the playback state. The timer keeps running while speech is active, and hides the
     ''' status bar and stops itself at the first tick after speech stops.
     ''' </summary>
-    Private Sub OnSpeechTimerTick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnSpeechTimerTick(ByVal sender As Object, ByVal e As EventArgs) Handles PlaybackTimer.Tick
         ' With auto-speak off, the timer stops without touching the status bar.
         If Not _autoSpeakEnabled Then
             PlaybackTimer.Stop()

@@ -8,7 +8,7 @@ dotnet build tests/Tests.vbproj -c Release -v q -clp:NoSummary -nologo
 RUNNER="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 OUT=tests/bin/Release/net48
 set +e
-xvfb-run -a -s "-screen 0 1280x1024x24" mono "$RUNNER" "$OUT/Tests.dll" -parallel none -noshadow 2>&1 | tee /tmp/xunit-out.txt
+xvfb-run -a -s "-screen 0 1280x1024x24" mono "$RUNNER" "$OUT/Tests.dll" -parallel none -noshadow -noappdomain 2>&1 | tee /tmp/xunit-out.txt
 RC=${PIPESTATUS[0]}
 set -e
 LINE=$(grep -E "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+" /tmp/xunit-out.txt | tail -1 || true)

@@ -70,6 +70,7 @@ Partial Public Class MainForm
         FillMissingSettings()
         DockEditorPanel()
         If File.Exists(_defaultXmlPath) Then RegisterConfiguredHotKeys()
+        languageSelected = System.Threading.Thread.CurrentThread.CurrentUICulture.Name
         If Not String.IsNullOrEmpty(settings.uiLanguage) Then ApplyLanguage(settings.uiLanguage)
 
         AddHandler Load, AddressOf OnFormLoad

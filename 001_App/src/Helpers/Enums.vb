@@ -8,8 +8,8 @@ Public Enum ConvertStatus
     Audio
     mP3
     Flatview
-    OutputFile
-    OutputFileList
+    OutputFile = Converted
+    OutputFileList = Split
 End Enum
 
 ''' <summary>

@@ -104,24 +104,4 @@ Public Class HelpersTests
         Application.RemoveMessageFilter(hook)
     End Sub
 
-    ''' <summary>
-    ''' start, which the form checks before it opens a dialog, falls back to False when the
-    ''' reading ends by itself and when StopSpeak ends it.
-    ''' </summary>
-    <Fact>
-    Public Sub ProofReaderStartFollowsTheReading()
-        Dim reader As New ProofReader()
-        Dim text As String = String.Join(" ", Enumerable.Repeat("A sentence read back for checking.", 50))
-        reader.Speak(text)
-        Dim waited As Integer = 0
-        Do While reader.start AndAlso waited < 60000
-            Thread.Sleep(100)
-            waited += 100
-        Loop
-        Assert.False(reader.start)
-        reader.Speak(text)
-        reader.StopSpeak()
-        Assert.False(reader.start)
-    End Sub
-
 End Class

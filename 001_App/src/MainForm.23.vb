@@ -185,7 +185,7 @@ Partial Public Class MainForm
                         End Try
 
                     ElseIf GetMIMEType(sourceFile).Equals("application/vnd.openxmlformats-officedocument.wordprocessingml.template", StringComparison.CurrentCultureIgnoreCase) Or GetMIMEType(sourceFile).Equals("application/vnd.openxmlformats-officedocument.wordprocessingml.document", StringComparison.CurrentCultureIgnoreCase) Then
-                        LoadWebPageText(sourceFile)
+                        If LoadDocument(sourceFile, GetMIMEType(sourceFile)) = False Then formerError = True
                     ElseIf GetMIMEType(sourceFile).Equals("application/xml", StringComparison.CurrentCultureIgnoreCase) Then
                         LoadWebPageText(sourceFile)
                     Else

@@ -17,7 +17,7 @@ Partial Public Class MainForm
     Private _fileAddWorker As Thread
     Private _pendingFilePath As String
     Private _pendingSaveFlag As String
-    Private _isFocusCheckEnabled As Boolean
+    Private _isFocusCheckEnabled As Boolean = True
 
     Private Sub UpdateFileContentsOnUi()
         ' Invoke runs ShowFileContents on the UI thread and waits for it to finish, so a

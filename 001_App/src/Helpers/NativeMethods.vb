@@ -40,8 +40,16 @@ Public Class Win32Items
         Public iOrder As Integer
     End Structure
 
-    <DllImport("user32.dll", CharSet:=CharSet.Auto)>
+    <DllImport("user32.dll", CharSet:=CharSet.Auto, EntryPoint:="SendMessage")>
+    Private Shared Function SendMessageNative(ByVal hWnd As Integer, ByVal msg As Integer, ByVal wParam As Integer, ByRef lParam As LVCOLUMN) As Integer
+    End Function
+
+    ''' <summary>
+    ''' Sends the message on Windows; elsewhere there is no user32 and the header keeps its look (0).
+    ''' </summary>
     Public Shared Function SendMessage(ByVal hWnd As Integer, ByVal msg As Integer, ByVal wParam As Integer, ByRef lParam As LVCOLUMN) As Integer
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then Return 0
+        Return SendMessageNative(hWnd, msg, wParam, lParam)
     End Function
 
 End Class

@@ -453,11 +453,11 @@ Partial Public Class MainForm
         ' throws.
         Me.SuspendLayout()
         Dim locale As String = DirectCast(data, String)
-        ' Stored before the CultureInfo is built, so languageSelected keeps the new locale even if
-        ' the name is rejected.
-        languageSelected = locale
         Try
             Dim culture As New CultureInfo(locale)
+            ' Stored once the name is known to be a culture: the file loader builds its thread's
+            ' culture from languageSelected.
+            languageSelected = locale
             ' The resource manager reads MainForm's own localized resources, which all
             ' ApplyResources calls below use.
             Dim resources As New System.ComponentModel.ComponentResourceManager(Me.[GetType]())

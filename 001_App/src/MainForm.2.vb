@@ -271,7 +271,7 @@ Partial Public Class MainForm
     Private Function VoiceExists(ByVal voiceName As String) As Boolean
         ' The comparison is case-sensitive. An empty voice list returns False.
         For i As Integer = 0 To Me.cboSpeakingVoice.Items.Count - 1
-            If Me.cboSpeakingVoice.Items(i).Text.Equals(voiceName, StringComparison.InvariantCulture) Then Return True
+            If String.Equals(Me.cboSpeakingVoice.Items(i).Text, voiceName, StringComparison.InvariantCulture) Then Return True
         Next
 
         Return False

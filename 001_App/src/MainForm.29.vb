@@ -140,7 +140,8 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Fills voicesAvailable, voiceAvailableFullName and the voice combo box with the engine's
-    ''' voices, then shows the voice in settings.
+    ''' voices, then shows the voice in settings. With its voices listed the form takes commands
+    ''' (_isLoaded).
     ''' </summary>
     Private Sub LoadVoices()
         voicesAvailable = New List(Of String)
@@ -153,6 +154,7 @@ Partial Public Class MainForm
             cboSpeakingVoice.Items.Add(New DSComboBox.DSComboBoxItem(name))
         Next
         If cboSpeakingVoice.Items.Count > 0 Then LoadVoiceSettings()
+        _isLoaded = True
     End Sub
 
     ''' <summary>
@@ -706,12 +708,11 @@ Partial Public Class MainForm
     End Function
 
     ''' <summary>
-    ''' Tools > Pronunciation: the pronunciation editor.
+    ''' Tools > Pronunciation and the toolbar button: the pronunciation editor.
     ''' </summary>
     Private Sub ShowPronunciationDialog()
         If _pronunciationEditor Is Nothing OrElse _pronunciationEditor.IsDisposed Then _pronunciationEditor = New PronunciationEditor()
         OpenPronunciationEditor()
-        GetPronunciationMenuItem().Enabled = True
     End Sub
 
     ''' <summary>
@@ -721,12 +722,16 @@ Partial Public Class MainForm
         ShowPronunciationDialog()
     End Sub
 
+    ''' <summary>
+    ''' The start-up delay timer before Quick Start, stopped when a document is opened or edited
+    ''' and before the editor's dialog opens.
+    ''' </summary>
     Private Function GetPronunciationButton() As Object
-        Return tstrpbPronunciation
+        Return tmrWaitSpell
     End Function
 
     Private Function GetPronunciationMenuItem() As Object
-        Return mnuPronunciation
+        Return tmrWaitSpell
     End Function
 
 #End Region

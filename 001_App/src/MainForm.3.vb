@@ -450,7 +450,7 @@ Partial Public Class MainForm
 
             If File.Exists(Path.Combine(_appDataFolder.TrimEnd("\"c), ResourceStrings.StringLookup.GetText(23120)) & ResourceStrings.StringLookup.GetText(22536)) Then
                 If Not b Then
-                    isSystemUpgrade = True
+                    _noWaitMode = True
                     StartFileLoad(Path.Combine(_appDataFolder.TrimEnd("\"c), ResourceStrings.StringLookup.GetText(23120)) & ResourceStrings.StringLookup.GetText(22536))
                     ' DoEvents keeps the UI pumping messages, but this method does not return
                     ' until _isLoadComplete is True.

@@ -16,10 +16,10 @@ Partial Public Class MainForm
     ''' </summary>
     Private OpenFileDialog1 As New OpenFileDialog With {.CheckFileExists = False}
     ''' <summary>
-    ''' Name of the start document's copy in the app-data folder, the same path PrepareSpeechData
-    ''' writes and MakeStoredFileReadOnly protects.
+    ''' Name of the stored copy that OpenSelectedFile recreates in the app-data folder (changelog.pdf)
+    ''' each time it is opened.
     ''' </summary>
-    Private StoredFileName As String = ResourceStrings.StringLookup.GetText(23120) & ResourceStrings.StringLookup.GetText(22536)
+    Private StoredFileName As String = "changelog" & ".pdf"
     ''' <summary>
     ''' Source of the untitled entry: it has no file, so selecting it empties the editor quietly
     ''' instead of reporting a missing file.
@@ -29,6 +29,15 @@ Partial Public Class MainForm
 #End Region
 
 #Region " Documents: open, load and save "
+
+    ''' <summary>
+    ''' File > Save and the toolbar Save: when idle, the document shown is written in place by
+    ''' SaveCurrentFile (which falls back to Save As); while a run is busy HandleStartStop, joined
+    ''' to the same clicks, asks to stop it instead.
+    ''' </summary>
+    Private Sub OnSaveDocumentClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSave.Click, tstrpbSave.Click
+        If _isLoaded AndAlso Not start Then SaveCurrentFile()
+    End Sub
 
     ''' <summary>
     ''' Opens the given files, or the files picked in ofdFiles when no list is given, through
@@ -132,8 +141,9 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' The MIME type OpenSelectedFile dispatches on, from the extension. The program's own Word
-    ''' formats (.dsm, .dsmd) load as Word documents and .txc as rich text.
+    ''' The MIME type OpenSelectedFile dispatches on, from the extension, else from the file's first
+    ''' bytes. The program's own Word formats (.dsm, .dsmd) load as Word documents and .txc as rich
+    ''' text.
     ''' </summary>
     Private Function GetMIMEType(ByVal fileName As String) As String
         Select Case Path.GetExtension(fileName).ToLowerInvariant()
@@ -146,7 +156,22 @@ Partial Public Class MainForm
             Case ".dotx" : Return "application/vnd.openxmlformats-officedocument.wordprocessingml.template"
             Case ".xml" : Return "application/xml"
         End Select
-        Return "application/octet-stream"
+        ' Any other name is typed by its first bytes, as the system's type sniffing does.
+        Dim head As String = ""
+        Try
+            Using reader As New StreamReader(fileName)
+                Dim buffer(511) As Char
+                head = New String(buffer, 0, reader.Read(buffer, 0, buffer.Length))
+            End Using
+        Catch ex As Exception
+            Return "application/octet-stream"
+        End Try
+        If head.StartsWith("%PDF-") Then Return "application/pdf"
+        If head.StartsWith("{\rtf") Then Return "application/rtf"
+        If head.StartsWith("PK") Then Return "application/vnd.openxmlformats-officedocument.wordprocessingml.document"
+        If head.TrimStart().StartsWith("<", StringComparison.Ordinal) AndAlso head.IndexOf("<html", StringComparison.OrdinalIgnoreCase) >= 0 Then Return "text/html"
+        If head.IndexOf(ChrW(0)) >= 0 Then Return "application/octet-stream"
+        Return "text/plain"
     End Function
 
     ''' <summary>
@@ -228,7 +253,7 @@ Partial Public Class MainForm
     ''' The pronunciation toolbar button: opens the pronunciation editor for the document.
     ''' </summary>
     Private Sub SaveDocument()
-        OpenPronunciationEditor()
+        ShowPronunciationDialog()
     End Sub
 
     ''' <summary>

@@ -91,12 +91,13 @@ Partial Public Class MainForm
     End Function
 
     ''' <summary>
-    ''' A conversion batch needs a usable output folder, and its progress timer is armed for the
-    ''' MP3 step; a spoken batch needs nothing.
+    ''' A conversion batch needs a usable output folder; its progress timer is armed for the MP3
+    ''' step and the end of each file is asked for from the engine. A spoken batch needs nothing.
     ''' </summary>
     Private Function SetConvertedFormatList() As Boolean
         If Not _audioConvertMode Then Return True
         If Not ValidateOutputSettings(Nothing) Then Return False
+        GetSpeechEngine().RegisterCallback(Chant.Shared.ChantCallback.ProcessActive)
         Mp3Timer.Enabled = True
         Return True
     End Function
@@ -141,7 +142,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Vetoes ConvertText while an earlier output is still written (an encode cannot be paused),
     ''' or, for a new conversion, when no voice is installed. Otherwise the progress timer is
-    ''' armed for the MP3 step.
+    ''' armed for the MP3 step and the end of the conversion is asked for from the engine.
     ''' </summary>
     Private Function CanStartConversion(ByVal state As Object) As Boolean
         If Not UpdatathreadOB(Nothing) Then Return False
@@ -149,6 +150,7 @@ Partial Public Class MainForm
             ShowNoVoicesWarning()
             Return False
         End If
+        GetSpeechEngine().RegisterCallback(Chant.Shared.ChantCallback.ProcessActive)
         Mp3Timer.Enabled = True
         Return True
     End Function

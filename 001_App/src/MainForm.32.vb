@@ -243,7 +243,6 @@ Partial Public Class MainForm
             Dim dialog As New SettingsDialog
             If dialog.ShowDialog(Me) = DialogResult.OK Then
                 ApplyLanguageAsync(dialog.LanguageSelected)
-                languageSelected = dialog.LanguageSelected
                 hook.UnregisterHotKey()
                 RegisterConfiguredHotKeys()
                 SaveApplicationState()
@@ -467,7 +466,7 @@ Partial Public Class MainForm
     ''' Shows text on the tray icon, as a balloon when showBalloon is set.
     ''' </summary>
     Private Sub SetToolTipToNotification(ByVal message As String, ByVal showBalloon As Boolean, ByVal isError As Boolean)
-        NotifyIconMain.Text = If(message.Length > 63, message.Substring(0, 63), message)
+        NotifyIconMain.Text = Strings.Left(message, 63)
         If showBalloon Then
             NotifyIconMain.Visible = True
             NotifyIconMain.ShowBalloonTip(5000, Me.Text, message, If(isError, ToolTipIcon.Error, ToolTipIcon.Info))

@@ -308,10 +308,10 @@ Partial Public Class MainForm
             _fileAddWorker.CurrentCulture = New CultureInfo(languageSelected)
             _fileAddWorker.CurrentUICulture = New CultureInfo(languageSelected)
             _fileAddWorker.Start()
-            If Not _hideAddDialog Then
+            If Not _noWaitMode Then
                 Me.Activate()
                 ' ShowDialog blocks here until the dialog is closed, for example through
-                ' CloseFileAddDialog. When _hideAddDialog is set, the method returns while the
+                ' CloseFileAddDialog. In _noWaitMode, the method returns while the
                 ' worker is still running.
                 _addDialogWindow.ShowDialog(Me)
                 Application.DoEvents()

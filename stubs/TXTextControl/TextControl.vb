@@ -206,9 +206,10 @@ Namespace TXTextControl
             End Set
         End Property
 
+        ''' <summary>Counted from the selected text: Mono's SelectionLength adds one for each wrapped line.</summary>
         Public ReadOnly Property Length As Integer
             Get
-                Return _box.SelectionLength
+                Return _box.SelectedText.Length
             End Get
         End Property
 
@@ -435,9 +436,9 @@ Namespace TXTextControl
             _box.SelectAll()
         End Sub
 
-        ''' <summary>Deletes the whole text.</summary>
+        ''' <summary>Deletes the selected text (the Edit menu's Delete).</summary>
         Public Sub Clear()
-            _box.Clear()
+            _box.SelectedText = ""
         End Sub
 
         ''' <summary>Starts a new empty document: text, formatting, links, targets and undo are reset.</summary>

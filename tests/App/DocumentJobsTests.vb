@@ -66,6 +66,7 @@ Public Class DocumentJobsTests
         Dim watcher As New Thread(Sub()
                                       Do Until done
                                           Thread.Sleep(100)
+                                          If done Then Exit Do
                                           For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                               If TypeOf open Is MainForm OrElse TypeOf open Is FileAddDialog OrElse seen.Contains(open) OrElse Not open.IsHandleCreated Then Continue For
                                               seen.Add(open)
@@ -190,6 +191,294 @@ Public Class DocumentJobsTests
         Assert.True(FileList(form).Items.ContainsKey(first))
         CallOn(form, "OnResetDocumentClick", Nothing, EventArgs.Empty)
         Assert.False(FileList(form).Items.ContainsKey(first))
+    End Sub
+
+    ''' <summary>
+    ''' Answers Mono's file dialog with a path: the name box is filled and its Open/Save button
+    ''' clicked, as a user typing the name does.
+    ''' </summary>
+    Private Shared Sub AnswerFileDialog(ByVal dialog As FileDialog, ByVal file As String)
+        Dim fields As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+        CType(GetType(FileDialog).GetField("fileNameComboBox", fields).GetValue(dialog), ComboBox).Text = file
+        CType(GetType(FileDialog).GetField("openSaveButton", fields).GetValue(dialog), Button).PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Runs the job while the watcher answers the first dialog it opens with answer and closes any
+    ''' later window (messages, the add summary).
+    ''' </summary>
+    Private Shared Sub WithDialog(ByVal job As Action, ByVal answer As Action(Of Form))
+        Dim first As Boolean = True
+        WithAnswers(job, Sub(window)
+                             If first AndAlso Not TypeOf window Is CustomMessageBox Then
+                                 first = False
+                                 answer(window)
+                             Else
+                                 window.Close()
+                             End If
+                         End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The control of a dialog by its name.
+    ''' </summary>
+    Private Shared Function Part(ByVal window As Form, ByVal name As String) As Control
+        Return window.Controls.Find(name, True)(0)
+    End Function
+
+    ''' <summary>
+    ''' Pumps messages until the condition holds or a few seconds pass.
+    ''' </summary>
+    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
+        Dim deadline As Date = Date.Now.AddSeconds(10)
+        Do Until condition() OrElse Date.Now > deadline
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' A form showing a text file the test wrote, ready to edit.
+    ''' </summary>
+    Private Function FormWithText(ByVal content As String) As MainForm
+        Dim form As MainForm = NewForm()
+        Dim file As String = Write("doc.txt", content)
+        Open(form, file)
+        SelectEntry(form, file)
+        Return form
+    End Function
+
+    ''' <summary>
+    ''' File > New adds the untitled entry and shows it empty.
+    ''' </summary>
+    <Fact>
+    Public Sub NewShowsAnEmptyUntitledDocument()
+        Dim form As MainForm = FormWithText("Old text")
+        WithAnswers(Sub() Click(form, "mnuNew"), Sub(window) window.Close())
+        Assert.Equal(2, FileList(form).Items.Count)
+        Assert.Equal("", Editor(form).Text)
+    End Sub
+
+    ''' <summary>
+    ''' File > Save As writes each format it offers; the saved file is listed and reopens with
+    ''' its text.
+    ''' </summary>
+    <Fact>
+    Public Sub SaveAsWritesEachOfferedFormat()
+        For Each extension As String In {".txc", ".rtf", ".pdf", ".dsm", ".dsmd"}
+            Dim form As MainForm = FormWithText("Saved text")
+            Dim target As String = Path.Combine(_folder, "saved" & extension)
+            WithDialog(Sub() Click(form, "mnuSaveAs"), Sub(window) AnswerFileDialog(CType(Member(form, "OpenFileDialog1"), FileDialog), target))
+            Assert.True(File.Exists(target), extension)
+            SelectEntry(form, Path.Combine(_folder, "doc.txt"))
+            SelectEntry(form, target)
+            Assert.Contains("Saved text", Editor(form).Text)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' An opened file is listed under Recent Files; a click on it opens it again.
+    ''' </summary>
+    <Fact>
+    Public Sub RecentFilesReopensAClickedFile()
+        Dim form As MainForm = NewForm()
+        Dim file As String = Write("recent.txt", "Recent")
+        Open(form, file)
+        CallOn(form, "OnResetDocumentClick", Nothing, EventArgs.Empty)
+        Dim recent As ToolStripMenuItem = CType(Member(form, "mnuRecentFiles"), ToolStripMenuItem)
+        Assert.Equal(file, recent.DropDownItems(0).Text)
+        WithAnswers(Sub()
+                        recent.DropDownItems(0).PerformClick()
+                        WaitFor(Function() FileList(form).Items.ContainsKey(file))
+                    End Sub, Sub(window) window.Close())
+        Assert.True(FileList(form).Items.ContainsKey(file))
+    End Sub
+
+    ''' <summary>
+    ''' File > Exit closes the window.
+    ''' </summary>
+    <Fact>
+    Public Sub ExitClosesTheWindow()
+        Dim form As MainForm = NewForm()
+        WithAnswers(Sub() Click(form, "mnuExit"), Sub(window) window.Close())
+        Assert.True(CBool(Member(form, "_exitRequested")))
+        Assert.True(form.IsDisposed OrElse Not form.Visible)
+    End Sub
+
+    ''' <summary>
+    ''' Edit > Undo takes back a change and Redo makes it again.
+    ''' </summary>
+    <Fact>
+    Public Sub UndoAndRedoFollowTheEditor()
+        Dim form As MainForm = FormWithText("One")
+        Editor(form).Selection.Start = 3
+        Editor(form).Selection.Text = " two"
+        Click(form, "mnuUndo")
+        Assert.Equal("One", Editor(form).Text)
+        Click(form, "mnuRedo")
+        Assert.Equal("One two", Editor(form).Text)
+    End Sub
+
+    ''' <summary>
+    ''' Select All, then Copy and Cut, empty the editor.
+    ''' </summary>
+    <Fact>
+    Public Sub ClipboardItemsActOnTheSelection()
+        Dim form As MainForm = FormWithText("Words more")
+        Click(form, "mnuSelectAll")
+        CallOn(form, "OnEditMenuOpening", Nothing, EventArgs.Empty)
+        Click(form, "mnuCopy")
+        Click(form, "mnuCut")
+        Assert.Equal("", Editor(form).Text)
+    End Sub
+
+    ''' <summary>
+    ''' A bookmark added at the caret writes its marker, which the bookmark scan finds again.
+    ''' </summary>
+    <Fact>
+    Public Sub BookmarkIsFoundAgain()
+        Dim form As MainForm = FormWithText("Start end")
+        Editor(form).Selection.Start = 6
+        WithDialog(Sub() Click(form, "mnuAddBookmark"), Sub(window)
+                                                            Part(window, "tbxInput").Text = "mark"
+                                                            CType(window.AcceptButton, Button).PerformClick()
+                                                        End Sub)
+        Assert.Contains("mark", Editor(form).Text)
+        Assert.NotEqual(-1, CInt(CallOn(form, "CheckIfBookmarkDeleted", "mark")))
+    End Sub
+
+    ''' <summary>
+    ''' Insert Pause writes the pause length in milliseconds from both menus, 0.75 s and 0.8 s
+    ''' included, and the length the user types.
+    ''' </summary>
+    <Fact>
+    Public Sub InsertPauseWritesEachLength()
+        Dim form As MainForm = FormWithText("")
+        Click(form, "mnuInsertPause075Sec")
+        Click(form, "cmnuInsertPause080Sec")
+        WithDialog(Sub() Click(form, "mnuInsertPauseUserDSec"), Sub(window)
+                                                                    window.Controls.OfType(Of TextBox)().First().Text = "2.5"
+                                                                    CType(window.AcceptButton, Button).PerformClick()
+                                                                End Sub)
+        Dim text As String = Editor(form).Text
+        Assert.True(text.IndexOf("750") >= 0 AndAlso text.IndexOf("800") > text.IndexOf("750") AndAlso text.IndexOf("2500") > text.IndexOf("800"), text)
+    End Sub
+
+    ''' <summary>
+    ''' Insert Pitch puts the pitch the dialog gives in place of the default pitch tag selected.
+    ''' </summary>
+    <Fact>
+    Public Sub InsertPitchReplacesTheSelectedTag()
+        Dim form As MainForm = FormWithText("High words")
+        Editor(form).Select(0, 4)
+        WithDialog(Sub() Click(form, "mnuInsertPitch"), Sub(window)
+                                                            CType(Part(window, "nudPitch"), NumericUpDown).Value = CType(Part(window, "nudPitch"), NumericUpDown).Maximum
+                                                            CType(window.AcceptButton, Button).PerformClick()
+                                                        End Sub)
+        Assert.Matches("^<pitch number=""\d+"">High<pitch number=""-?\d+"">", Editor(form).Text)
+    End Sub
+
+    ''' <summary>
+    ''' Opening the Edit menu lists the voices under Voice Change; a click inserts the voice tag.
+    ''' </summary>
+    <Fact>
+    Public Sub VoiceChangeInsertsTheClickedVoice()
+        Dim form As MainForm = FormWithText("")
+        Dim voices As ComboBox = CType(Member(form, "cboSpeakingVoice"), ComboBox)
+        Dim menu As ToolStripMenuItem = CType(Member(form, "mnuVoiceChange"), ToolStripMenuItem)
+        CallOn(form, "LoadVoices")
+        CallOn(form, "OnEditMenuOpening", Nothing, EventArgs.Empty)
+        Assert.Equal(voices.Items.Count, menu.DropDownItems.Count)
+        Assert.NotEqual(0, menu.DropDownItems.Count)
+        menu.DropDownItems(0).PerformClick()
+        Assert.Contains(menu.DropDownItems(0).Text, Editor(form).Text)
+    End Sub
+
+    ''' <summary>
+    ''' While reading, the editor's context menu does not open and the Edit items stay off.
+    ''' </summary>
+    <Fact>
+    Public Sub EditMenusRefuseWhileReading()
+        Dim form As MainForm = FormWithText("Text")
+        Editor(form).Select(0, 2)
+        CallOn(form, "OnEditMenuOpening", Nothing, EventArgs.Empty)
+        Assert.True(CType(Member(form, "mnuCut"), ToolStripItem).Enabled)
+        SetField(form, "start", True)
+        Dim opening As New System.ComponentModel.CancelEventArgs()
+        CallOn(form, "OnEditorMenuOpening", Nothing, opening)
+        CallOn(form, "OnEditMenuOpening", Nothing, EventArgs.Empty)
+        SetField(form, "start", False)
+        Assert.True(opening.Cancel)
+        Assert.False(CType(Member(form, "mnuPaste"), ToolStripItem).Enabled)
+        Assert.False(CType(Member(form, "mnuUndo"), ToolStripItem).Enabled)
+    End Sub
+
+    ''' <summary>
+    ''' Ctrl+B, Ctrl+I and Ctrl+U in the editor set bold, italic and underline on the selection.
+    ''' </summary>
+    <Fact>
+    Public Sub ShortcutsFormatTheSelection()
+        Dim form As MainForm = FormWithText("Format")
+        Editor(form).Select(0, 6)
+        For Each key As Keys In {Keys.B, Keys.I, Keys.U}
+            CallOn(form, "HandleEditorKeyDown", Editor(form), New KeyEventArgs(Keys.Control Or key))
+        Next
+        Assert.True(Editor(form).Selection.Bold)
+        Assert.True(Editor(form).Selection.Italic)
+        Assert.NotEqual(0, CInt(Editor(form).Selection.Underline))
+    End Sub
+
+    ''' <summary>
+    ''' The list: a click on the first header checks every file and a second unchecks them; an
+    ''' entry is checked alone from its box.
+    ''' </summary>
+    <Fact>
+    Public Sub ChecksFollowTheBoxesAndTheHeader()
+        Dim form As MainForm = NewForm()
+        Open(form, Write("a.txt", "a"), Write("b.txt", "b"))
+        Dim items As IEnumerable(Of ListViewItem) = FileList(form).Items.Cast(Of ListViewItem)()
+        Dim header As MethodInfo = GetType(ListView).GetMethod("OnColumnClick", Flags)
+        header.Invoke(FileList(form), {New ColumnClickEventArgs(0)})
+        Assert.True(items.All(Function(item) item.Checked))
+        header.Invoke(FileList(form), {New ColumnClickEventArgs(0)})
+        Assert.True(items.All(Function(item) Not item.Checked))
+        items.First().Checked = True
+        Assert.Equal(1, FileList(form).CheckedItems.Count)
+    End Sub
+
+    ''' <summary>
+    ''' The Delete key in the list closes the document shown.
+    ''' </summary>
+    <Fact>
+    Public Sub DeleteKeyClosesTheDocumentShown()
+        Dim form As MainForm = NewForm()
+        Dim first As String = Write("a.txt", "a")
+        Dim second As String = Write("b.txt", "b")
+        Open(form, first, second)
+        SelectEntry(form, second)
+        WithAnswers(Sub() CallOn(form, "OnFileListKeyDown", FileList(form), New KeyEventArgs(Keys.Delete)), Sub(window) window.Close())
+        Assert.False(FileList(form).Items.ContainsKey(second))
+        Assert.True(FileList(form).Items.ContainsKey(first))
+    End Sub
+
+    ''' <summary>
+    ''' The list's context menu moves the document shown to the top, down, to the bottom and up.
+    ''' </summary>
+    <Fact>
+    Public Sub ContextMenuReordersTheList()
+        Dim form As MainForm = NewForm()
+        Dim files() As String = {Write("a.txt", "a"), Write("b.txt", "b"), Write("c.txt", "c")}
+        Open(form, files)
+        Dim order As Func(Of String) = Function() String.Join(",", FileList(form).Items.Cast(Of ListViewItem)().Select(Function(item) item.SubItems(1).Text))
+        SelectEntry(form, files(1))
+        Click(form, "cmnuMoveTop")
+        Assert.Equal("b.txt,a.txt,c.txt", order())
+        Click(form, "cmnuMoveDown")
+        Assert.Equal("a.txt,b.txt,c.txt", order())
+        Click(form, "cmnuMoveBottom")
+        Assert.Equal("a.txt,c.txt,b.txt", order())
+        Click(form, "cmnuMoveUp")
+        Assert.Equal("a.txt,b.txt,c.txt", order())
     End Sub
 
 End Class

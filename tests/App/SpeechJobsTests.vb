@@ -1,0 +1,301 @@
+Imports System.Reflection
+Imports System.Threading
+Imports Chant.Shared
+
+''' <summary>
+''' The speech jobs (Speak menu, toolbar and context menus, pause, stop, the voice controls and the
+''' pronunciation editor) run through the handlers MainForm joins to its controls, speaking through
+''' the engine stand-in. The form is not shown; its voices are listed as its start-up lists them.
+''' What reached the engine is read from the text the form hands it (_speakText) and from the
+''' engine's properties. The copy is unregistered, so each command first shows the purchase
+''' reminder, which a watcher answers.
+''' </summary>
+Public Class SpeechJobsTests
+    Implements IDisposable
+
+    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+    Private Const Words As String = "One two three four five six."
+
+    ''' <summary>
+    ''' A shown form (its dialogs find it among the open forms) without its start-up handlers,
+    ''' which would read the test runner's command line, with its voices listed.
+    ''' </summary>
+    Private _form As MainForm
+
+    Private Function NewForm(ByVal text As String) As MainForm
+        Dim form As New MainForm()
+        _form = form
+        For Each handler As String() In {New String() {"Load", "OnFormLoad"}, New String() {"Shown", "OnMainFormLoad"}, New String() {"Shown", "OnReminderLaunchShown"}}
+            GetType(Form).GetEvent(handler(0)).RemoveEventHandler(form, [Delegate].CreateDelegate(GetType(EventHandler), form, handler(1)))
+        Next
+        form.Show()
+        CallOn(form, "MenuVoicesSub")
+        Editor(form).Text = text
+        Return form
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If _form IsNot Nothing Then _form.Dispose()
+    End Sub
+
+    Private Shared Function Member(ByVal form As MainForm, ByVal name As String) As Object
+        Dim field As FieldInfo = GetType(MainForm).GetField(name, Flags)
+        If field IsNot Nothing Then Return field.GetValue(form)
+        Return GetType(MainForm).GetProperty(name, Flags).GetValue(form)
+    End Function
+
+    Private Shared Function CallOn(ByVal form As MainForm, ByVal name As String, ParamArray args() As Object) As Object
+        Return GetType(MainForm).GetMethods(Flags).First(Function(m) m.Name = name AndAlso m.GetParameters().Length = args.Length).Invoke(form, args)
+    End Function
+
+    Private Shared Function Editor(ByVal form As MainForm) As TXTextControl.TextControl
+        Return CType(Member(form, "txControlEditor"), TXTextControl.TextControl)
+    End Function
+
+    Private Shared Function Engine(ByVal form As MainForm) As Chant.SpeechKit.NChantTTS
+        Return CType(CallOn(form, "GetSpeechEngine"), Chant.SpeechKit.NChantTTS)
+    End Function
+
+    Private Shared Function Spoken(ByVal form As MainForm) As String
+        Return CStr(Member(form, "_speakText"))
+    End Function
+
+    Private Shared Sub Click(ByVal form As MainForm, ByVal item As String)
+        Dim control As Object = Member(form, item)
+        If TypeOf control Is ToolStripSplitButton Then CType(control, ToolStripSplitButton).PerformButtonClick() Else CType(control, ToolStripItem).PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Runs the job while a watcher answers each window it opens: the purchase reminder with
+    ''' reminder (Retry is Remind Me Later), any other window with answer.
+    ''' </summary>
+    Private Shared Sub WithAnswers(ByVal job As Action, ByVal reminder As DialogResult, Optional ByVal answer As Action(Of Form) = Nothing)
+        Dim done As Boolean = False
+        Dim seen As New HashSet(Of Form)
+        Dim watcher As New Thread(Sub()
+                                      Do Until done
+                                          Thread.Sleep(50)
+                                          For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                              If TypeOf open Is MainForm OrElse seen.Contains(open) OrElse Not open.IsHandleCreated OrElse Not open.Visible Then Continue For
+                                              seen.Add(open)
+                                              Dim target As Form = open
+                                              open.BeginInvoke(New MethodInvoker(Sub()
+                                                                                     If target.Text = "Purchase Reminder" Then
+                                                                                         target.DialogResult = reminder
+                                                                                     ElseIf answer IsNot Nothing Then
+                                                                                         answer(target)
+                                                                                     Else
+                                                                                         target.DialogResult = DialogResult.Yes
+                                                                                     End If
+                                                                                 End Sub))
+                                          Next
+                                      Loop
+                                  End Sub)
+        watcher.IsBackground = True
+        watcher.Start()
+        Try
+            job()
+        Finally
+            done = True
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Lets the engine's events reach the form until the condition holds (or 20 s pass).
+    ''' </summary>
+    Private Shared Function PumpUntil(ByVal condition As Func(Of Boolean)) As Boolean
+        Dim deadline As Date = Date.Now.AddSeconds(20)
+        Do Until condition() OrElse Date.Now > deadline
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop
+        Return condition()
+    End Function
+
+    Private Shared Function IsSpeaking(ByVal form As MainForm) As Boolean
+        Return CBool(Member(form, "start"))
+    End Function
+
+    ''' <summary>
+    ''' Speak > Speak Current File hands the whole document to the engine; the word highlight moves
+    ''' through it and, at the end, the toolbar is back to idle (Speak shown, Stop disabled).
+    ''' </summary>
+    <Fact>
+    Public Sub SpeakCurrentFileSpeaksTheDocumentAndReturnsToIdle()
+        Dim form As MainForm = NewForm(Words)
+        WithAnswers(Sub() Click(form, "mnuSpeakCurrentFile"), DialogResult.Retry)
+        Assert.Equal(Words, Spoken(form))
+        Assert.True(PumpUntil(Function() Editor(form).Selection.Start > 0 AndAlso Editor(form).Selection.Length > 0))
+        Assert.True(PumpUntil(Function() Not IsSpeaking(form)))
+        Assert.True(CType(Member(form, "tstrpbSpeakOption"), ToolStripItem).Available)
+        Assert.False(CType(Member(form, "tstrpbStop"), ToolStripItem).Enabled)
+    End Sub
+
+    ''' <summary>
+    ''' The toolbar's Speak split button speaks the document too (its own route, BeginSpeaking).
+    ''' </summary>
+    <Fact>
+    Public Sub ToolbarSpeakButtonSpeaksTheDocument()
+        Dim form As MainForm = NewForm(Words)
+        WithAnswers(Sub() Click(form, "tstrpbSpeakOption"), DialogResult.Retry)
+        Assert.True(PumpUntil(Function() IsSpeaking(form)))
+        Assert.Equal(Words, Spoken(form))
+        CallOn(form, "StopConversion", False)
+    End Sub
+
+    ''' <summary>
+    ''' Speak From Cursor speaks from the cursor to the end of the document.
+    ''' </summary>
+    <Fact>
+    Public Sub SpeakFromCursorSpeaksTheRestOfTheDocument()
+        Dim form As MainForm = NewForm(Words)
+        Editor(form).Select(8, 0)
+        WithAnswers(Sub() Click(form, "mnuSpeakFromCursor"), DialogResult.Retry)
+        Assert.Equal("three four five six.", Spoken(form))
+        CallOn(form, "StopConversion", False)
+    End Sub
+
+    ''' <summary>
+    ''' Speak Selected Text speaks the selection alone.
+    ''' </summary>
+    <Fact>
+    Public Sub SpeakSelectedTextSpeaksTheSelection()
+        Dim form As MainForm = NewForm(Words)
+        Editor(form).Select(4, 9)
+        WithAnswers(Sub() CallOn(form, "RefreshToolbarState", Nothing, EventArgs.Empty), DialogResult.Retry)
+        Assert.Equal("two three", Spoken(form))
+        CallOn(form, "StopConversion", False)
+    End Sub
+
+    ''' <summary>
+    ''' The purchase reminder comes before a speak command: closing it speaks nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub ClosedPurchaseReminderSpeaksNothing()
+        Dim form As MainForm = NewForm(Words)
+        WithAnswers(Sub() Click(form, "mnuSpeakCurrentFile"), DialogResult.Cancel)
+        Assert.False(IsSpeaking(form))
+        Assert.Null(Spoken(form))
+    End Sub
+
+    ''' <summary>
+    ''' An unregistered copy speaks the first 200 words of a longer document.
+    ''' </summary>
+    <Fact>
+    Public Sub UnregisteredCopySpeaksTheFirst200Words()
+        Dim form As MainForm = NewForm(String.Join(" ", Enumerable.Repeat("word", 300)))
+        WithAnswers(Sub() Click(form, "mnuSpeakCurrentFile"), DialogResult.Retry)
+        Assert.Equal(200, Spoken(form).Split(New Char() {" "c, ControlChars.Cr}, StringSplitOptions.RemoveEmptyEntries).Length)
+        CallOn(form, "StopConversion", False)
+    End Sub
+
+    ''' <summary>
+    ''' Pause holds the reading (the highlight stays put); Pause again resumes it.
+    ''' </summary>
+    <Fact>
+    Public Sub PauseHoldsTheReadingAndResumes()
+        Dim form As MainForm = NewForm(Words)
+        WithAnswers(Sub() Click(form, "mnuSpeakCurrentFile"), DialogResult.Retry)
+        Assert.True(PumpUntil(Function() Member(form, "_lastSpeakEvent") IsNot Nothing))
+        CallOn(form, "UpdateSpeechControls", Nothing, EventArgs.Empty)
+        Assert.Equal(1, CInt(Member(form, "pause")))
+        Thread.Sleep(100)
+        Application.DoEvents()
+        Dim held As Integer = Editor(form).Selection.Start
+        Thread.Sleep(800)
+        Application.DoEvents()
+        Assert.Equal(held, Editor(form).Selection.Start)
+        CallOn(form, "UpdateSpeechControls", Nothing, EventArgs.Empty)
+        Assert.Equal(0, CInt(Member(form, "pause")))
+        Assert.True(PumpUntil(Function() Editor(form).Selection.Start > held))
+        CallOn(form, "StopConversion", False)
+    End Sub
+
+    ''' <summary>
+    ''' Stop ends the reading and puts the controls back to idle.
+    ''' </summary>
+    <Fact>
+    Public Sub StopEndsTheReading()
+        Dim form As MainForm = NewForm(Words)
+        WithAnswers(Sub() Click(form, "mnuSpeakCurrentFile"), DialogResult.Retry)
+        Click(form, "mnuStop")
+        Assert.True(PumpUntil(Function() Not IsSpeaking(form)))
+        Assert.True(CBool(Member(form, "_isLoaded")))
+        Assert.False(CType(Member(form, "tstrpbStop"), ToolStripItem).Enabled)
+    End Sub
+
+    ''' <summary>
+    ''' Voice on the toolbar while reading: confirming the stop stops the reading, and the Voice
+    ''' dialog opens once it has stopped; the voice chosen there becomes the engine's voice.
+    ''' </summary>
+    <Fact>
+    Public Sub VoiceDialogOpensAfterAConfirmedStop()
+        Dim form As MainForm = NewForm(Words)
+        WithAnswers(Sub() Click(form, "mnuSpeakCurrentFile"), DialogResult.Retry)
+        Assert.True(PumpUntil(Function() IsSpeaking(form)))
+        Dim chosen As String = Nothing
+        WithAnswers(Sub()
+                        Click(form, "tstrpbVoice")
+                        PumpUntil(Function() chosen IsNot Nothing AndAlso Not Application.OpenForms.OfType(Of VoiceDialog)().Any())
+                    End Sub, DialogResult.Retry,
+                    Sub(window)
+                        If TypeOf window Is VoiceDialog Then
+                            Dim voices As ComboBox = CType(window.Controls.Find("cbxVoice", True)(0), ComboBox)
+                            voices.SelectedIndex = 1
+                            chosen = voices.Text
+                            CType(window.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                        Else
+                            window.DialogResult = DialogResult.Yes
+                        End If
+                    End Sub)
+        Assert.False(IsSpeaking(form))
+        Assert.Equal(chosen, Engine(form).GetStringProperty(ChantStringProperty.Voice))
+    End Sub
+
+    ''' <summary>
+    ''' Choosing a voice in the voice box makes it the engine's voice and the saved one.
+    ''' </summary>
+    <Fact>
+    Public Sub VoiceBoxSetsTheEngineVoice()
+        Dim form As MainForm = NewForm(Words)
+        Dim voices As ComboBox = CType(Member(form, "cboSpeakingVoice"), ComboBox)
+        voices.SelectedIndex = 2
+        Assert.Equal(voices.Text, Engine(form).GetStringProperty(ChantStringProperty.Voice))
+        Assert.Equal(voices.Text, CStr(CType(Member(form, "settings"), Object).voice))
+    End Sub
+
+    ''' <summary>
+    ''' Moving the volume slider keeps its value in the settings; releasing it sets the engine's
+    ''' volume.
+    ''' </summary>
+    <Fact>
+    Public Sub VolumeSliderReachesTheEngine()
+        Dim form As MainForm = NewForm(Words)
+        Dim slider As TrackBar = CType(Member(form, "TrackBarVolume"), TrackBar)
+        slider.Value = 30
+        CallOn(form, "OnTrackBarVolumeScroll", slider, EventArgs.Empty)
+        CallOn(form, "OnTrackBarMouseUp", slider, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        Assert.Equal(30, Engine(form).GetNumberProperty(ChantNumberProperty.Volume))
+    End Sub
+
+    ''' <summary>
+    ''' A word added in the pronunciation editor (Tools > Pronunciation) is kept in the settings
+    ''' and spoken as its pronunciation.
+    ''' </summary>
+    <Fact>
+    Public Sub PronunciationEntryIsSavedAndSpoken()
+        Dim form As MainForm = NewForm("Say tomato twice: tomato.")
+        WithAnswers(Sub() Click(form, "mnuPronunciation"), DialogResult.Retry,
+                    Sub(window)
+                        window.Controls.Find("tbxWord", True)(0).Text = "tomato"
+                        window.Controls.Find("tbxPronunciation", True)(0).Text = "tomahto"
+                        CType(window.Controls.Find("btnAdd", True)(0), Button).PerformClick()
+                        CType(window.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                    End Sub)
+        Assert.Contains(CType(CType(Member(form, "settings"), Object).pronunciationTableList, List(Of Settings.PronunciationSettings)), Function(entry) entry.word = "tomato" AndAlso entry.pronunciation = "tomahto")
+        WithAnswers(Sub() Click(form, "mnuSpeakCurrentFile"), DialogResult.Retry)
+        Assert.Equal("Say tomahto twice: tomahto.", Spoken(form))
+        CallOn(form, "StopConversion", False)
+    End Sub
+
+End Class

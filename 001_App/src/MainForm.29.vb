@@ -739,9 +739,14 @@ Partial Public Class MainForm
 #Region "Editor"
 
     ''' <summary>
-    ''' Marks the selection as a highlighted area.
+    ''' Marks the selection as a highlighted area: the start and end markers go around it, and the
+    ''' marked passage is coloured.
     ''' </summary>
     Private Sub HighlightSelection()
+        Dim selStart As Integer = txControlEditor.Selection.Start
+        Dim marked As String = ResourceStrings.StringLookup.GetString(910) & txControlEditor.Selection.Text & ResourceStrings.StringLookup.GetString(934)
+        txControlEditor.Selection.Text = marked
+        txControlEditor.Select(selStart, marked.Length)
         HighlightMarkedSelection()
     End Sub
 

@@ -552,8 +552,6 @@ Partial Public Class MainForm
                 ' subscription.
                 AddHandler audioFormatsList.ItemClicked, AddressOf OnSecondaryItemClicked
 
-                mnuPlayAudio.DropDown = Nothing
-
                 If audioFormatsList.Items.Count > 0 Then
 
                     mnuPlayAudio.Enabled = True

@@ -53,6 +53,13 @@ Public Class ConversionJobsTests
         Directory.Delete(_folder, True)
     End Sub
 
+    ''' <summary>
+    ''' A part of the window the designer declares (menu item, status-bar part).
+    ''' </summary>
+    Private Function Designed(ByVal name As String) As Object
+        Return _form.Invoke(Function() GetType(MainForm).GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(_form))
+    End Function
+
     Private Function Field(ByVal name As String) As Object
         Return _form.Invoke(Function() GetType(MainForm).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(_form))
     End Function
@@ -203,6 +210,149 @@ Public Class ConversionJobsTests
         Assert.Equal(Path.GetFileName(Output(25360)), CStr(_form.Invoke(Function() list.Items(0).SubItems(4).Text)))
         Run("OnPlayConvertedFileClick", Nothing, EventArgs.Empty)
         Assert.Contains("Media_Player", _seen)
+    End Sub
+
+    ''' <summary>
+    ''' Opens text files by dropping them on the list (File > Open's way once they are chosen) and
+    ''' returns their paths. Each is named, like the code's own outputs, with the extension string
+    ''' in its title; its type column is given the text-file type the add writes for a .txt
+    ''' (with the token table no real extension matches it).
+    ''' </summary>
+    Private Function OpenTexts(ByVal ParamArray texts() As String) As String()
+        Dim files As String() = texts.Select(Function(t, i) Path.Combine(_folder, "f" & i & ResourceStrings.StringLookup.GetString(358) & ".txt")).ToArray()
+        For i As Integer = 0 To files.Length - 1
+            File.WriteAllText(files(i), texts(i))
+        Next
+        Dim list As ListView = CType(_form.Controls.Find("lvwOpenedFileList", True)(0), ListView)
+        Run("OnFileDragDrop", list, New DragEventArgs(New DataObject(DataFormats.FileDrop, files), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        Dim deadline As Date = Date.Now.AddSeconds(20)
+        Do
+            Thread.Sleep(100)
+        Loop Until (CBool(_form.Invoke(Function() files.All(Function(f) list.Items.ContainsKey(f)))) AndAlso Not CType(Field("_fileAddWorker"), Thread).IsAlive) OrElse Date.Now > deadline
+        _form.Invoke(New MethodInvoker(Sub()
+                                           For Each item As ListViewItem In list.Items
+                                               If files.Contains(item.Name) Then item.SubItems.Insert(2, New ListViewItem.ListViewSubItem(item, ResourceStrings.StringLookup.GetString(24426)))
+                                           Next
+                                       End Sub))
+        Return files
+    End Function
+
+    ''' <summary>
+    ''' The output a batch gives the file: destination, the title up to its extension string, and
+    ''' the format.
+    ''' </summary>
+    Private Function BatchOutput(ByVal file As String, ByVal format As String) As String
+        Return Path.Combine(_folder, "out") & ResourceStrings.StringLookup.GetString(10218) & Path.GetFileName(file).Replace(".txt", "") & format
+    End Function
+
+    ''' <summary>
+    ''' File > Convert All to Audio > WAV converts every open file, one WAV each, after one audio
+    ''' dialog; the longer text gives the longer file.
+    ''' </summary>
+    <Fact>
+    Public Sub ConvertAllOpenFilesToWavWritesEachFile()
+        Dim files As String() = OpenTexts(Short_, String.Join(" ", Enumerable.Repeat(Short_, 4)))
+        Run("OnStartSpeakingAltClick", Nothing, EventArgs.Empty)
+        WaitFor(BatchOutput(files(1), "wav"))
+        Dim first As Long() = WaveSizes(BatchOutput(files(0), "wav"))
+        Dim second As Long() = WaveSizes(BatchOutput(files(1), "wav"))
+        Assert.Equal(first(2), first(1))
+        Assert.Equal(second(2), second(1))
+        Assert.True(second(2) > first(2) * 2)
+        Assert.Equal(1, _seen.Where(Function(name) name = "AudioDialog").Count())
+    End Sub
+
+    ''' <summary>
+    ''' Speak > Convert Selected Files converts only the checked files, in the format of the settings
+    ''' (MP3 here).
+    ''' </summary>
+    <Fact>
+    Public Sub ConvertCheckedFilesToMp3SkipsTheUnchecked()
+        Dim files As String() = OpenTexts(Short_, Short_)
+        Dim list As ListView = CType(_form.Controls.Find("lvwOpenedFileList", True)(0), ListView)
+        _form.Invoke(New MethodInvoker(Sub()
+                                           _form.settings.outputFormat = ResourceStrings.StringLookup.GetString(9958)
+                                           For Each item As ListViewItem In list.Items
+                                               item.Checked = item.Name = files(1)
+                                           Next
+                                       End Sub))
+        Run("SpeakAndRenameFile", Nothing, EventArgs.Empty)
+        WaitFor(BatchOutput(files(1), ResourceStrings.StringLookup.GetString(9958)))
+        Assert.False(File.Exists(BatchOutput(files(0), ResourceStrings.StringLookup.GetString(9958))))
+    End Sub
+
+    ''' <summary>
+    ''' Speak > Stop during a conversion asks through StopConversionProcess; Yes stops it, leaves
+    ''' no output and the window idle.
+    ''' </summary>
+    <Fact>
+    Public Sub StopDuringAConversionLeavesNoOutput()
+        Type(String.Join(" ", Enumerable.Repeat(Short_, 200)))
+        Dim asked As Boolean
+        _form.Invoke(New MethodInvoker(Sub()
+                                           GetType(MainForm).GetMethod("OnPlaySecondaryClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_form, {Nothing, EventArgs.Empty})
+                                           ' The prompt is answered Yes from the window's own loop, before the
+                                           ' short conversion can end by itself.
+                                           Dim answer As New System.Windows.Forms.Timer With {.Interval = 1, .Enabled = True}
+                                           AddHandler answer.Tick, Sub()
+                                                                       Dim prompt As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "StopConversionProcess" AndAlso f.Visible)
+                                                                       If prompt Is Nothing Then Return
+                                                                       answer.Dispose()
+                                                                       asked = True
+                                                                       prompt.DialogResult = DialogResult.Yes
+                                                                   End Sub
+                                           GetType(MainForm).GetMethod("StopClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_form, {Nothing, EventArgs.Empty})
+                                       End Sub))
+        Dim deadline As Date = Date.Now.AddSeconds(10)
+        Do
+            Thread.Sleep(100)
+        Loop Until Not CBool(Field("start")) AndAlso Not CBool(Field("_isJoining")) OrElse Date.Now > deadline
+        Assert.True(asked)
+        Assert.False(CBool(Field("start")))
+        Assert.False(File.Exists(Output(25360)))
+    End Sub
+
+    ''' <summary>
+    ''' File > Play Audio lists the converted files when the File menu opens; a click opens the
+    ''' media player on it.
+    ''' </summary>
+    <Fact>
+    Public Sub PlayAudioMenuOpensTheConvertedFile()
+        Run("OnPlaySecondaryClick", Nothing, EventArgs.Empty)
+        WaitFor(Output(25360))
+        Run("OnOpenedFilesChanged", Nothing, EventArgs.Empty)
+        Dim menu As ToolStripMenuItem = CType(Designed("mnuPlayAudio"), ToolStripMenuItem)
+        Dim entry As ToolStripItem = CType(_form.Invoke(Function() menu.DropDown.Items.Cast(Of ToolStripItem)().FirstOrDefault(Function(i) i.Text = Output(25360))), ToolStripItem)
+        Assert.NotNull(entry)
+        Run("OnSecondaryItemClicked", menu.DropDown, New ToolStripItemClickedEventArgs(entry))
+        Dim deadline As Date = Date.Now.AddSeconds(10)
+        Do
+            Thread.Sleep(100)
+        Loop Until _seen.Contains("Media_Player") OrElse Date.Now > deadline
+        Assert.Contains("Media_Player", _seen)
+    End Sub
+
+    ''' <summary>
+    ''' During an MP3 conversion the status bar's progress bar and counter move on together, and
+    ''' end full.
+    ''' </summary>
+    <Fact>
+    Public Sub ProgressBarAndCounterFollowTheConversion()
+        Type(String.Join(" ", Enumerable.Repeat(Short_, 200)))
+        Dim bar As ToolStripProgressBar = CType(Designed("pbarProgress"), ToolStripProgressBar)
+        Dim counter As ToolStripItem = CType(Designed("lblCounter"), ToolStripItem)
+        Dim seen As New List(Of String)
+        _form.BeginInvoke(New MethodInvoker(Sub() GetType(MainForm).GetMethod("OnPlayPrimaryClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_form, {Nothing, EventArgs.Empty})))
+        Dim deadline As Date = Date.Now.AddSeconds(30)
+        Do
+            Thread.Sleep(20)
+            seen.Add(CStr(_form.Invoke(Function() bar.Value & "/" & counter.Text)))
+        Loop Until File.Exists(Output(25330)) AndAlso Field("_mp3Converter") Is Nothing AndAlso Not CBool(Field("start")) OrElse Date.Now > deadline
+        Dim shown As List(Of Integer) = seen.Where(Function(v) v.EndsWith("%")).Select(Function(v) CInt(v.Split("/"c)(0))).ToList()
+        Assert.All(seen.Where(Function(v) v.EndsWith("%")), Sub(v) Assert.Equal(v.Split("/"c)(0) & "%", v.Split("/"c)(1)))
+        Assert.Contains(shown, Function(v) v > 75 AndAlso v < 100)
+        Assert.Equal(shown.OrderBy(Function(v) v), shown)
+        Assert.Equal("100/100%", seen.Last())
     End Sub
 
 End Class

@@ -481,4 +481,161 @@ Public Class DocumentJobsTests
         Assert.Equal("a.txt,b.txt,c.txt", order())
     End Sub
 
+    ''' <summary>
+    ''' A shown form (the find and bookmark dialogs look for it among the open forms) without its
+    ''' start-up handlers, which would read the test runner's command line, showing a text file.
+    ''' </summary>
+    Private Function ShownFormWithText(ByVal content As String) As MainForm
+        Dim form As New MainForm()
+        For Each handler As String() In {New String() {"Load", "OnFormLoad"}, New String() {"Shown", "OnMainFormLoad"}, New String() {"Shown", "OnReminderLaunchShown"}}
+            GetType(Form).GetEvent(handler(0)).RemoveEventHandler(form, [Delegate].CreateDelegate(GetType(EventHandler), form, handler(1)))
+        Next
+        form.Show()
+        SetField(form, "_isLoaded", True)
+        Dim file As String = Write("doc.txt", content)
+        Open(form, file)
+        SelectEntry(form, file)
+        Return form
+    End Function
+
+    ''' <summary>
+    ''' Closes every window a test left open (the shown form and its find window), so the next
+    ''' test's dialog checks see none of them.
+    ''' </summary>
+    Private Shared Sub CloseWindows()
+        For Each window As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            window.Dispose()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The find window Edit > Find or Edit > Replace leaves open.
+    ''' </summary>
+    Private Shared Function FindWindow() As FindReplace
+        Return Application.OpenForms.OfType(Of FindReplace)().Single()
+    End Function
+
+    ''' <summary>
+    ''' Edit > Find opens the find window; Find Next selects the word typed.
+    ''' </summary>
+    <Fact>
+    Public Sub FindSelectsTheTypedWord()
+        Dim form As MainForm = ShownFormWithText("One two three")
+        Try
+            Click(form, "mnuSearch")
+            Part(FindWindow(), "tbxFind").Text = "two"
+            CType(Part(FindWindow(), "btnFindNext"), Button).PerformClick()
+            Assert.Equal("two", Editor(form).Selection.Text)
+        Finally
+            CloseWindows()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Edit > Replace opens the replace window; Replace All puts the replacement over every match.
+    ''' </summary>
+    <Fact>
+    Public Sub ReplaceAllReplacesEveryMatch()
+        Dim form As MainForm = ShownFormWithText("one two one")
+        Try
+            Click(form, "mnuReplace")
+            Part(FindWindow(), "tbxFind").Text = "one"
+            Part(FindWindow(), "tbxReplace").Text = "1"
+            CType(Part(FindWindow(), "btnReplaceAll"), Button).PerformClick()
+            Assert.Equal("1 two 1", Editor(form).Text)
+        Finally
+            CloseWindows()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Go To Bookmark lists the document's bookmarks and selects the marker of the one chosen.
+    ''' The marker is written as AddBookmark writes it and, after it, as GoToBookmark looks for it:
+    ''' the two use suffixes of different string-table keys, which the token table keeps apart.
+    ''' </summary>
+    <Fact>
+    Public Sub GoToBookmarkSelectsTheChosenMarker()
+        Dim lookup As Func(Of Integer, String) = AddressOf ResourceStrings.StringLookup.GetString
+        Dim form As MainForm = ShownFormWithText("Start " & lookup(31024) & "mark" & lookup(25954) & " end " & lookup(31024) & "mark" & lookup(10760))
+        Try
+            WithDialog(Sub() Click(form, "mnuGoToBookmark"), Sub(window) CType(window.AcceptButton, Button).PerformClick())
+            Assert.Equal(lookup(31024) & "mark" & lookup(10760), Editor(form).Selection.Text)
+        Finally
+            CloseWindows()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Edit > Paste puts the clipboard's text at the caret.
+    ''' </summary>
+    <Fact>
+    Public Sub PasteInsertsTheClipboardText()
+        Dim form As MainForm = FormWithText("")
+        Clipboard.SetText("Pasted")
+        Click(form, "mnuPaste")
+        Assert.Equal("Pasted", Editor(form).Text)
+    End Sub
+
+    ''' <summary>
+    ''' Makes the player the list's context menu starts (DocSpeaker.exe, found on the path) a script
+    ''' that writes the arguments it gets to a file; returns that file.
+    ''' </summary>
+    Private Function FakePlayer() As String
+        Dim log As String = Path.Combine(_folder, "args.log")
+        Dim player As String = Write("DocSpeaker.exe", "#!/bin/sh" & vbLf & "echo ""$@"" > '" & log & "'" & vbLf)
+        Process.Start("chmod", "+x '" & player & "'").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", _folder & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Return log
+    End Function
+
+    ''' <summary>
+    ''' Open Source hands the source file of the document shown to the player.
+    ''' </summary>
+    <Fact>
+    Public Sub OpenSourceStartsThePlayerOnTheSource()
+        Dim log As String = FakePlayer()
+        Dim form As MainForm = FormWithText("Source")
+        Click(form, "cmnuOpenSrct")
+        WaitFor(Function() File.Exists(log))
+        Assert.Contains("doc.txt", File.ReadAllText(log))
+    End Sub
+
+    ''' <summary>
+    ''' Open Destination hands the converted files of the document shown to the player.
+    ''' </summary>
+    <Fact>
+    Public Sub OpenDestinationStartsThePlayerOnTheAudio()
+        Dim log As String = FakePlayer()
+        Dim form As MainForm = FormWithText("Source")
+        Dim item As ListViewItem = FileList(form).SelectedItems(0)
+        Dim data As MainForm.DataStore = CType(item.Tag, MainForm.DataStore)
+        data.ConvertedFile = Write("doc.mp3", "")
+        data.FileList = New List(Of String) From {data.ConvertedFile}
+        item.Tag = data
+        Click(form, "cmnuOpenDest")
+        WaitFor(Function() File.Exists(log))
+        Assert.Contains("doc.mp3", File.ReadAllText(log))
+    End Sub
+
+    ''' <summary>
+    ''' A protected PDF asks for its password (UserPassword) and opens with it.
+    ''' </summary>
+    <Fact>
+    Public Sub ProtectedPdfOpensWithThePasswordTyped()
+        Dim form As MainForm = NewForm()
+        Dim maker As New TXTextControl.TextControl()
+        maker.Text = "Secret text"
+        Dim plain As String = Path.Combine(_folder, "plain.pdf")
+        maker.Save(plain, TXTextControl.StreamType.AdobePDF)
+        Dim locked As String = Path.Combine(_folder, "locked.pdf")
+        Process.Start("qpdf", "--encrypt pw owner 128 --use-aes=y -- '" & plain & "' '" & locked & "'").WaitForExit()
+        Open(form, locked)
+        WithAnswers(Sub() SelectEntry(form, locked), Sub(window)
+                                                         If Not TypeOf window Is UserPassword Then Return
+                                                         Part(window, "tbxPassword").Text = "pw"
+                                                         CType(window.AcceptButton, Button).PerformClick()
+                                                     End Sub)
+        Assert.Contains("Secret text", Editor(form).Text)
+    End Sub
+
 End Class

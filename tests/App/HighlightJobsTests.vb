@@ -1,0 +1,164 @@
+Imports System.Reflection
+Imports System.Threading
+
+''' <summary>
+''' The highlighted-area jobs (Edit > Highlight Area and Remove Highlight, Speak and Convert the
+''' highlighted text) run through the handlers MainForm joins to its menu items, on a shown form
+''' without its start-up handlers, with its voices listed. A highlighted area is the passage
+''' between the start and end markers (strings 910 and 934).
+''' </summary>
+Public Class HighlightJobsTests
+    Implements IDisposable
+
+    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+    Private Const Words As String = "One two three four five six."
+    Private ReadOnly _marked As String = "One " & ResourceStrings.StringLookup.GetString(910) & "two three" & ResourceStrings.StringLookup.GetString(934) & " four five six."
+    Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "hl" & Guid.NewGuid().ToString("N"))
+    Private _form As MainForm
+
+    Private Function NewForm(ByVal text As String) As MainForm
+        Dim form As New MainForm()
+        _form = form
+        For Each handler As String() In {New String() {"Load", "OnFormLoad"}, New String() {"Shown", "OnMainFormLoad"}, New String() {"Shown", "OnReminderLaunchShown"}}
+            GetType(Form).GetEvent(handler(0)).RemoveEventHandler(form, [Delegate].CreateDelegate(GetType(EventHandler), form, handler(1)))
+        Next
+        form.Show()
+        CallOn(form, "MenuVoicesSub")
+        Editor(form).Text = text
+        Return form
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If _form IsNot Nothing Then _form.Dispose()
+        If Directory.Exists(_folder) Then Directory.Delete(_folder, True)
+    End Sub
+
+    Private Shared Function Member(ByVal form As MainForm, ByVal name As String) As Object
+        Dim field As FieldInfo = GetType(MainForm).GetField(name, Flags)
+        If field IsNot Nothing Then Return field.GetValue(form)
+        Return GetType(MainForm).GetProperty(name, Flags).GetValue(form)
+    End Function
+
+    Private Shared Function CallOn(ByVal form As MainForm, ByVal name As String, ParamArray args() As Object) As Object
+        Return GetType(MainForm).GetMethods(Flags).First(Function(m) m.Name = name AndAlso m.GetParameters().Length = args.Length).Invoke(form, args)
+    End Function
+
+    Private Shared Function Editor(ByVal form As MainForm) As TXTextControl.TextControl
+        Return CType(Member(form, "txControlEditor"), TXTextControl.TextControl)
+    End Function
+
+    ''' <summary>
+    ''' Opens the menu as a user does (its opening handler refreshes the items) and clicks the item,
+    ''' which does nothing while disabled.
+    ''' </summary>
+    Private Shared Sub Click(ByVal form As MainForm, ByVal menu As String, ByVal item As String)
+        Dim parent As ToolStripMenuItem = CType(Member(form, menu), ToolStripMenuItem)
+        parent.ShowDropDown()
+        CType(Member(form, item), ToolStripItem).PerformClick()
+        parent.HideDropDown()
+    End Sub
+
+    ''' <summary>
+    ''' Runs the job while a watcher answers each window it opens: the purchase reminder with Remind
+    ''' Me Later, the audio dialog with OK.
+    ''' </summary>
+    Private Shared Sub WithAnswers(ByVal job As Action)
+        Dim done As Boolean = False
+        Dim seen As New HashSet(Of Form)
+        Dim watcher As New Thread(Sub()
+                                      Do Until done
+                                          Thread.Sleep(50)
+                                          For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                              If TypeOf open Is MainForm OrElse seen.Contains(open) OrElse Not open.IsHandleCreated OrElse Not open.Visible Then Continue For
+                                              seen.Add(open)
+                                              Dim target As Form = open
+                                              open.BeginInvoke(New MethodInvoker(Sub()
+                                                                                     If target.Text = "Purchase Reminder" Then
+                                                                                         target.DialogResult = DialogResult.Retry
+                                                                                     ElseIf target.GetType().Name = "AudioDialog" Then
+                                                                                         CType(target.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                                                                     Else
+                                                                                         target.DialogResult = DialogResult.Yes
+                                                                                     End If
+                                                                                 End Sub))
+                                          Next
+                                      Loop
+                                  End Sub)
+        watcher.IsBackground = True
+        watcher.Start()
+        Try
+            job()
+        Finally
+            done = True
+        End Try
+    End Sub
+
+    Private Shared Function PumpUntil(ByVal condition As Func(Of Boolean)) As Boolean
+        Dim deadline As Date = Date.Now.AddSeconds(20)
+        Do Until condition() OrElse Date.Now > deadline
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop
+        Return condition()
+    End Function
+
+    ''' <summary>
+    ''' Edit > Highlight Area marks the selected words as a highlighted area.
+    ''' </summary>
+    <Fact>
+    Public Sub HighlightAreaMarksTheSelection()
+        Dim form As MainForm = NewForm(Words)
+        Editor(form).Select(4, 9)
+        Click(form, "mnuEdit", "mnuHighlightArea")
+        Assert.Equal(_marked, Editor(form).Text)
+    End Sub
+
+    ''' <summary>
+    ''' Edit > Remove Highlight, with the caret in a highlighted area, removes its markers.
+    ''' </summary>
+    <Fact>
+    Public Sub RemoveHighlightUnmarksTheArea()
+        Dim form As MainForm = NewForm(_marked)
+        Editor(form).Select(_marked.IndexOf("three"), 3)
+        Click(form, "mnuEdit", "mnuRemoveHighlightArea")
+        Assert.Equal(Words, Editor(form).Text)
+    End Sub
+
+    ''' <summary>
+    ''' Speak > Speak Highlighted Text hands the highlighted words alone to the engine.
+    ''' </summary>
+    <Fact>
+    Public Sub SpeakHighlightedTextSpeaksTheArea()
+        Dim form As MainForm = NewForm(_marked)
+        WithAnswers(Sub() Click(form, "mnuSpeak", "mnuSpeakHighlightedText"))
+        Assert.True(PumpUntil(Function() CStr(Member(form, "_speakText")) IsNot Nothing))
+        Assert.Equal("two three", CStr(Member(form, "_speakText")).Trim())
+        CallOn(form, "StopConversion", False)
+    End Sub
+
+    ''' <summary>
+    ''' Speak > Convert Highlighted Text writes a WAV of the highlighted words into the output
+    ''' folder of the settings.
+    ''' </summary>
+    <Fact>
+    Public Sub ConvertHighlightedTextWritesAWave()
+        Dim form As MainForm = NewForm("")
+        ' The document is an entry of the opened-files list, as in the running app.
+        CallOn(form, "OnNewClick", Nothing, EventArgs.Empty)
+        Dim list As ListView = CType(form.Controls.Find("lvwOpenedFileList", True)(0), ListView)
+        Assert.True(PumpUntil(Function() list.Items.Count > 0))
+        Editor(form).Text = _marked
+        form.settings.destDir = Path.Combine(_folder, "out")
+        form.settings.outputFormat = "wav"
+        WithAnswers(Sub()
+                        Click(form, "mnuSpeak", "mnuConvertHighlightedText")
+                        Assert.True(PumpUntil(Function() Directory.Exists(_folder) AndAlso Directory.GetFiles(_folder, "*", SearchOption.AllDirectories).Length > 0 AndAlso Not CBool(Member(form, "start")) AndAlso Not CBool(Member(form, "_isJoining"))))
+                    End Sub)
+        Dim wave As Byte() = File.ReadAllBytes(Directory.GetFiles(_folder, "*", SearchOption.AllDirectories)(0))
+        Assert.Equal(wave.Length, BitConverter.ToInt32(wave, 4) + 8)
+        Dim converted As String = CStr(Member(form, "TextUpToSelection"))
+        Assert.Contains("two three", converted)
+        Assert.DoesNotContain("four", converted)
+    End Sub
+
+End Class

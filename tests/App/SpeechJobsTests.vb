@@ -298,4 +298,61 @@ Public Class SpeechJobsTests
         CallOn(form, "StopConversion", False)
     End Sub
 
+    ''' <summary>
+    ''' Opens text files by dropping them on the list and returns them; as ConversionJobsTests does,
+    ''' each gets the text-file type in its type column (no real extension matches the token table).
+    ''' </summary>
+    Private Shared Function OpenTexts(ByVal form As MainForm, ByVal ParamArray texts() As String) As String()
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        IO.Directory.CreateDirectory(folder)
+        Dim files As String() = texts.Select(Function(t, i) IO.Path.Combine(folder, "f" & i & ".txt")).ToArray()
+        For i As Integer = 0 To files.Length - 1
+            IO.File.WriteAllText(files(i), texts(i))
+        Next
+        Dim list As ListView = CType(Member(form, "lvwOpenedFileList"), ListView)
+        CallOn(form, "OnFileDragDrop", list, New DragEventArgs(New DataObject(DataFormats.FileDrop, files), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        Assert.True(PumpUntil(Function() files.All(Function(f) list.Items.ContainsKey(f)) AndAlso Not CType(Member(form, "_fileAddWorker"), Thread).IsAlive))
+        For Each item As ListViewItem In list.Items
+            item.SubItems.Insert(2, New ListViewItem.ListViewSubItem(item, ResourceStrings.StringLookup.GetString(24426)))
+        Next
+        Return files
+    End Function
+
+    ''' <summary>
+    ''' Speak > Speak Selected Files speaks the checked files one after another, the unchecked
+    ''' skipped, each loaded into the editor in turn.
+    ''' </summary>
+    <Fact>
+    Public Sub SpeakSelectedFilesSpeaksTheCheckedOnesInTurn()
+        Dim form As MainForm = NewForm("")
+        Dim files As String() = OpenTexts(form, "One two.", "Three four.", "Five six.")
+        For Each item As ListViewItem In CType(Member(form, "lvwOpenedFileList"), ListView).Items
+            item.Checked = item.Name <> files(1)
+        Next
+        WithAnswers(Sub()
+                        Click(form, "mnuSpeakSelectedFiles")
+                        Assert.Equal("One two.", Spoken(form))
+                        Assert.True(PumpUntil(Function() Spoken(form) = "Five six."))
+                        Assert.True(PumpUntil(Function() Not IsSpeaking(form)))
+                    End Sub, DialogResult.Retry)
+    End Sub
+
+    ''' <summary>
+    ''' Speak on the list's context menu speaks the document shown in the editor (the dropped file,
+    ''' loaded once the window is idle).
+    ''' </summary>
+    <Fact>
+    Public Sub ListContextMenuSpeaksTheCurrentDocument()
+        Dim form As MainForm = NewForm("")
+        OpenTexts(form, Words)
+        ' The selected file loads when the window is idle.
+        Assert.True(PumpUntil(Function()
+                                  Application.RaiseIdle(EventArgs.Empty)
+                                  Return Editor(form).Text = Words
+                              End Function))
+        WithAnswers(Sub() Click(form, "cmnuSpeak"), DialogResult.Retry)
+        Assert.True(PumpUntil(Function() IsSpeaking(form)))
+        Assert.Equal(Words, Spoken(form))
+        CallOn(form, "StopConversion", False)
+    End Sub
 End Class

@@ -33,27 +33,12 @@ Public Class DocumentJobsTests
         GetType(MainForm).GetField(name, Flags).SetValue(form, value)
     End Sub
 
-    Private Shared Function Member(ByVal form As MainForm, ByVal name As String) As Object
-        Dim field As FieldInfo = GetType(MainForm).GetField(name, Flags)
-        If field IsNot Nothing Then Return field.GetValue(form)
-        Return GetType(MainForm).GetProperty(name, Flags).GetValue(form)
-    End Function
-
-    Private Shared Function CallOn(ByVal form As MainForm, ByVal name As String, ParamArray args() As Object) As Object
-        Dim method As MethodInfo = GetType(MainForm).GetMethods(Flags).First(Function(m) m.Name = name AndAlso m.GetParameters().Length = args.Length)
-        Return method.Invoke(form, args)
-    End Function
-
     Private Shared Sub Click(ByVal form As MainForm, ByVal item As String)
         CType(Member(form, item), ToolStripItem).PerformClick()
     End Sub
 
     Private Shared Function FileList(ByVal form As MainForm) As ListView
         Return CType(Member(form, "lvwOpenedFileList"), ListView)
-    End Function
-
-    Private Shared Function Editor(ByVal form As MainForm) As TXTextControl.TextControl
-        Return CType(Member(form, "txControlEditor"), TXTextControl.TextControl)
     End Function
 
     ''' <summary>
@@ -230,11 +215,7 @@ Public Class DocumentJobsTests
     ''' Pumps messages until the condition holds or a few seconds pass.
     ''' </summary>
     Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
-        Dim deadline As Date = Date.Now.AddSeconds(10)
-        Do Until condition() OrElse Date.Now > deadline
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop
+        PumpUntil(condition, 10)
     End Sub
 
     ''' <summary>

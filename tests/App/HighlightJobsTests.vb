@@ -10,7 +10,6 @@ Imports System.Threading
 Public Class HighlightJobsTests
     Implements IDisposable
 
-    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
     Private Const Words As String = "One two three four five six."
     Private ReadOnly _marked As String = "One " & ResourceStrings.StringLookup.GetString(910) & "two three" & ResourceStrings.StringLookup.GetString(934) & " four five six."
     Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "hl" & Guid.NewGuid().ToString("N"))
@@ -32,20 +31,6 @@ Public Class HighlightJobsTests
         If _form IsNot Nothing Then _form.Dispose()
         If Directory.Exists(_folder) Then Directory.Delete(_folder, True)
     End Sub
-
-    Private Shared Function Member(ByVal form As MainForm, ByVal name As String) As Object
-        Dim field As FieldInfo = GetType(MainForm).GetField(name, Flags)
-        If field IsNot Nothing Then Return field.GetValue(form)
-        Return GetType(MainForm).GetProperty(name, Flags).GetValue(form)
-    End Function
-
-    Private Shared Function CallOn(ByVal form As MainForm, ByVal name As String, ParamArray args() As Object) As Object
-        Return GetType(MainForm).GetMethods(Flags).First(Function(m) m.Name = name AndAlso m.GetParameters().Length = args.Length).Invoke(form, args)
-    End Function
-
-    Private Shared Function Editor(ByVal form As MainForm) As TXTextControl.TextControl
-        Return CType(Member(form, "txControlEditor"), TXTextControl.TextControl)
-    End Function
 
     ''' <summary>
     ''' Opens the menu as a user does (its opening handler refreshes the items) and clicks the item,
@@ -92,15 +77,6 @@ Public Class HighlightJobsTests
             done = True
         End Try
     End Sub
-
-    Private Shared Function PumpUntil(ByVal condition As Func(Of Boolean)) As Boolean
-        Dim deadline As Date = Date.Now.AddSeconds(20)
-        Do Until condition() OrElse Date.Now > deadline
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop
-        Return condition()
-    End Function
 
     ''' <summary>
     ''' Edit > Highlight Area marks the selected words as a highlighted area.

@@ -13,7 +13,6 @@ Imports Chant.Shared
 Public Class SpeechJobsTests
     Implements IDisposable
 
-    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
     Private Const Words As String = "One two three four five six."
 
     ''' <summary>
@@ -37,20 +36,6 @@ Public Class SpeechJobsTests
     Public Sub Dispose() Implements IDisposable.Dispose
         If _form IsNot Nothing Then _form.Dispose()
     End Sub
-
-    Private Shared Function Member(ByVal form As MainForm, ByVal name As String) As Object
-        Dim field As FieldInfo = GetType(MainForm).GetField(name, Flags)
-        If field IsNot Nothing Then Return field.GetValue(form)
-        Return GetType(MainForm).GetProperty(name, Flags).GetValue(form)
-    End Function
-
-    Private Shared Function CallOn(ByVal form As MainForm, ByVal name As String, ParamArray args() As Object) As Object
-        Return GetType(MainForm).GetMethods(Flags).First(Function(m) m.Name = name AndAlso m.GetParameters().Length = args.Length).Invoke(form, args)
-    End Function
-
-    Private Shared Function Editor(ByVal form As MainForm) As TXTextControl.TextControl
-        Return CType(Member(form, "txControlEditor"), TXTextControl.TextControl)
-    End Function
 
     Private Shared Function Engine(ByVal form As MainForm) As Chant.SpeechKit.NChantTTS
         Return CType(CallOn(form, "GetSpeechEngine"), Chant.SpeechKit.NChantTTS)
@@ -99,18 +84,6 @@ Public Class SpeechJobsTests
             done = True
         End Try
     End Sub
-
-    ''' <summary>
-    ''' Lets the engine's events reach the form until the condition holds (or 20 s pass).
-    ''' </summary>
-    Private Shared Function PumpUntil(ByVal condition As Func(Of Boolean)) As Boolean
-        Dim deadline As Date = Date.Now.AddSeconds(20)
-        Do Until condition() OrElse Date.Now > deadline
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop
-        Return condition()
-    End Function
 
     Private Shared Function IsSpeaking(ByVal form As MainForm) As Boolean
         Return CBool(Member(form, "start"))

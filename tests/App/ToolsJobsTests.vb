@@ -51,15 +51,6 @@ Public Class ToolsJobsTests
         End Using
     End Sub
 
-    Private Shared Function Pump(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 10) As Boolean
-        Dim deadline As Date = Date.Now.AddSeconds(seconds)
-        Do Until done() OrElse Date.Now > deadline
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop
-        Return done()
-    End Function
-
     ''' <summary>
     ''' Tools > Settings answered with the given choices and OK; returns once the chosen language
     ''' has been applied on the form's thread (its registration refresh sets the title again).
@@ -70,7 +61,7 @@ Public Class ToolsJobsTests
                       choose(CType(dialog, SettingsDialog))
                       Click(dialog, "btnOK")
                   End Sub, Sub() [Call](form, "OnRefreshAndShrinkClick"))
-        Assert.True(Pump(Function() form.Text <> "before"))
+        Assert.True(PumpUntil(Function() form.Text <> "before", 10))
     End Sub
 
     Private Shared Function Find(Of T As Control)(ByVal parent As Control) As IEnumerable(Of T)
@@ -134,7 +125,7 @@ Public Class ToolsJobsTests
         Using form As MainForm = NewForm(True)
             [Call](form, "LoadReminder", document)
             Dim editor As Control = CType(Member(form, "txControlEditor"), Control)
-            Assert.True(Pump(Function() editor.Text.Contains("Time to read this.")))
+            Assert.True(PumpUntil(Function() editor.Text.Contains("Time to read this."), 10))
         End Using
     End Sub
 
@@ -153,7 +144,7 @@ Public Class ToolsJobsTests
             Assert.True(CType(Member(form, "mnuFullScreen"), ToolStripMenuItem).Checked)
             [Call](form, "OnStatusBarMouseUp", Nothing, New MouseEventArgs(MouseButtons.None, 0, 10, 900, 0))
             Assert.True(bar.Visible)
-            Assert.True(Pump(Function() Not bar.Visible))
+            Assert.True(PumpUntil(Function() Not bar.Visible, 10))
             [Call](form, "OnStopClick2")
             Assert.True(bar.Visible)
             Assert.False(CType(Member(form, "tstrpbFullScreen"), ToolStripButton).Checked)
@@ -192,7 +183,7 @@ Public Class ToolsJobsTests
                           dialog.Close()
                       End Sub, Sub()
                                    [Call](form, "startPause", True)
-                                   Pump(Function() Not form.settings.quickStart)
+                                   PumpUntil(Function() Not form.settings.quickStart, 10)
                                End Sub)
             Assert.False(form.settings.quickStart)
         End Using

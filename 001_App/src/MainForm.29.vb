@@ -668,24 +668,32 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Marker that stands for entry index of pronunciationEditorList in the text being prepared.
+    ''' Marker that stands for an entry of pronunciationEditorList in the text being prepared; pair
+    ''' is the entry index, then the position pair ParsePositionPair reads.
     ''' </summary>
-    Private Shared Function PronunciationMarker(ByVal index As Integer) As String
-        Return "<tsPronunciationTag £$(" & index & ")></tsPronunciationTag>"
+    Private Shared Function PronunciationMarker(ByVal pair As String) As String
+        Return "<tsPronunciationTag £$(" & pair & ")></tsPronunciationTag>"
     End Function
 
     ''' <summary>
     ''' Each whole-word occurrence of a (non-phoneme) entry's word is replaced by the entry's
-    ''' marker.
+    ''' marker; then each marker gets its entry index and its distance from the end of the marker
+    ''' before, the gap CollectSkipHighlights walks the spoken text by.
     ''' </summary>
     Private Function AddPronunciationToReadContentString(ByVal content As String) As String
         For index As Integer = 0 To pronunciationEditorList.Count - 1
             Dim entry As PronunciationColumn = CType(pronunciationEditorList(index), PronunciationColumn)
             If Not entry.phoneme AndAlso Not String.IsNullOrEmpty(entry.word) Then
-                content = ReplaceWholeWord(content, entry.word, PronunciationMarker(index), entry.caseMatch)
+                content = ReplaceWholeWord(content, entry.word, PronunciationMarker(index.ToString()), entry.caseMatch)
             End If
         Next
-        Return content
+        Dim previousEnd As Integer = 0
+        Dim marker As String = Regex.Escape(PronunciationMarker("0")).Replace("0", "(\d+)")
+        Return Regex.Replace(content, marker, Function(m As Match)
+                                                  Dim gap As Integer = m.Index - previousEnd
+                                                  previousEnd = m.Index + m.Length
+                                                  Return PronunciationMarker(m.Groups(1).Value & "," & gap)
+                                              End Function)
     End Function
 
     ''' <summary>

@@ -17,27 +17,31 @@ Public Class ConversionJobsTests
     Private _overwrite As DialogResult = DialogResult.Yes
     Private _renameTo As String = ""
     Private _stopped As Boolean
+    Private _ui As Thread
+    Private _answerer As Thread
 
     Public Sub New()
         Directory.CreateDirectory(_folder)
         Dim ready As New ManualResetEvent(False)
-        Dim ui As New Thread(Sub()
-                                 _form = New MainForm()
-                                 ' The window is shown without its start-up (which reads the
-                                 ' test runner's command line), so that the dialogs find it.
-                                 RemoveHandler _form.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), _form, "OnFormLoad"), EventHandler)
-                                 RemoveHandler _form.Shown, CType([Delegate].CreateDelegate(GetType(EventHandler), _form, "OnMainFormLoad"), EventHandler)
-                                 RemoveHandler _form.Shown, CType([Delegate].CreateDelegate(GetType(EventHandler), _form, "OnReminderLaunchShown"), EventHandler)
-                                 _form.Show()
-                                 ready.Set()
-                                 Application.Run()
-                             End Sub)
-        ui.SetApartmentState(ApartmentState.STA)
-        ui.IsBackground = True
-        ui.Start()
+        _ui = New Thread(Sub()
+                             _form = New MainForm()
+                             ' The window is shown without its start-up (which reads the
+                             ' test runner's command line), so that the dialogs find it.
+                             RemoveHandler _form.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), _form, "OnFormLoad"), EventHandler)
+                             RemoveHandler _form.Shown, CType([Delegate].CreateDelegate(GetType(EventHandler), _form, "OnMainFormLoad"), EventHandler)
+                             RemoveHandler _form.Shown, CType([Delegate].CreateDelegate(GetType(EventHandler), _form, "OnReminderLaunchShown"), EventHandler)
+                             _form.Show()
+                             ready.Set()
+                             ' A loop of its own, which ends with the window: under Mono the quit
+                             ' of Application.ExitThread reaches only the first window thread.
+                             PumpUntil(Function() _form.IsDisposed, 3600)
+                         End Sub)
+        _ui.SetApartmentState(ApartmentState.STA)
+        _ui.IsBackground = True
+        _ui.Start()
         ready.WaitOne()
-        Dim answerer As New Thread(AddressOf Answer) With {.IsBackground = True}
-        answerer.Start()
+        _answerer = New Thread(AddressOf Answer) With {.IsBackground = True}
+        _answerer.Start()
         Run("LoadVoices")
         Run("OnNewClick", Nothing, EventArgs.Empty)
         _form.Invoke(New MethodInvoker(Sub() CType(_form.Controls.Find("lvwOpenedFileList", True)(0), ListView).Items(0).Selected = True))
@@ -48,8 +52,12 @@ Public Class ConversionJobsTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        ' The answerer, then the window and its thread end before the next test makes its own:
+        ' two threads running windows at once race inside Mono's X11 driver.
         _stopped = True
-        _form.Invoke(New MethodInvoker(Sub() Application.ExitThread()))
+        _answerer.Join(10000)
+        _form.Invoke(New MethodInvoker(AddressOf _form.Dispose))
+        _ui.Join(10000)
         Directory.Delete(_folder, True)
     End Sub
 
@@ -102,31 +110,33 @@ Public Class ConversionJobsTests
         Dim answered As New HashSet(Of Form)
         Do Until _stopped
             Thread.Sleep(100)
-            For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                If open Is _form OrElse Not open.IsHandleCreated Then Continue For
-                Try
+            ' The list of open forms is read on the window's thread, which changes it; a dialog
+            ' that closes (or the window itself) meanwhile is passed over.
+            Try
+                For Each open As Form In CType(_form.Invoke(Function() Application.OpenForms.Cast(Of Form)().ToList()), List(Of Form))
+                    If open Is _form OrElse Not open.IsHandleCreated Then Continue For
                     open.Invoke(New MethodInvoker(Sub()
-                                                      If Not open.Visible Then Return
-                                                      If answered.Add(open) Then _seen.Add(open.GetType().Name)
-                                                      Select Case open.GetType().Name
-                                                          Case "AudioDialog"
-                                                              CType(open.Controls.Find("btnOK", True)(0), Button).PerformClick()
-                                                          Case "RenameFile"
-                                                              open.Controls.Find("tbxName", True)(0).Text = _renameTo
-                                                              CType(open.Controls.Find("btnOK", True)(0), Button).PerformClick()
-                                                          Case "CustomMessageBox"
-                                                              If Buttons(open).Any(Function(b) b.DialogResult = _overwrite) Then Buttons(open).First(Function(b) b.DialogResult = _overwrite).PerformClick() Else Buttons(open).First().PerformClick()
-                                                          Case "FileAddDialog"
-                                                          Case "StopConversionProcess"
-                                                              Buttons(open).First(Function(b) b.DialogResult = DialogResult.Yes).PerformClick()
-                                                          Case Else
-                                                              Dim later As Button = Buttons(open).FirstOrDefault(Function(b) b.DialogResult = DialogResult.Retry)
-                                                              If later IsNot Nothing Then later.PerformClick() Else open.Close()
-                                                      End Select
-                                                  End Sub))
-                Catch ex As ObjectDisposedException
-                End Try
-            Next
+                                                          If Not open.Visible Then Return
+                                                          If answered.Add(open) Then _seen.Add(open.GetType().Name)
+                                                          Select Case open.GetType().Name
+                                                              Case "AudioDialog"
+                                                                  CType(open.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                                              Case "RenameFile"
+                                                                  open.Controls.Find("tbxName", True)(0).Text = _renameTo
+                                                                  CType(open.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                                              Case "CustomMessageBox"
+                                                                  If Buttons(open).Any(Function(b) b.DialogResult = _overwrite) Then Buttons(open).First(Function(b) b.DialogResult = _overwrite).PerformClick() Else Buttons(open).First().PerformClick()
+                                                              Case "FileAddDialog"
+                                                              Case "StopConversionProcess"
+                                                                  Buttons(open).First(Function(b) b.DialogResult = DialogResult.Yes).PerformClick()
+                                                              Case Else
+                                                                  Dim later As Button = Buttons(open).FirstOrDefault(Function(b) b.DialogResult = DialogResult.Retry)
+                                                                  If later IsNot Nothing Then later.PerformClick() Else open.Close()
+                                                          End Select
+                                                      End Sub))
+                Next
+            Catch ex As InvalidOperationException
+            End Try
         Loop
     End Sub
 
@@ -165,15 +175,81 @@ Public Class ConversionJobsTests
     <Fact>
     Public Sub ConvertToMp3WritesAnMp3ThatLameDecodes()
         Run("OnPlayPrimaryClick", Nothing, EventArgs.Empty)
-        Dim mp3 As String = Output(25330)
-        WaitFor(mp3)
-        Dim decode As New ProcessStartInfo("lame", String.Format("--decode ""{0}"" ""{0}.wav""", mp3)) With {.UseShellExecute = False, .RedirectStandardError = True}
-        Using lame As Process = Process.Start(decode)
-            lame.StandardError.ReadToEnd()
-            lame.WaitForExit()
-            Assert.Equal(0, lame.ExitCode)
+        WaitFor(Output(25330))
+        Assert.True(WaveSizes(Decoded(Output(25330)))(2) > 20000)
+    End Sub
+
+    ''' <summary>
+    ''' Runs a tool (lame, sox) and checks that it succeeded.
+    ''' </summary>
+    Private Shared Sub Tool(ByVal fileName As String, ByVal arguments As String)
+        Using started As Process = Process.Start(New ProcessStartInfo(fileName, arguments) With {.UseShellExecute = False, .RedirectStandardError = True})
+            started.StandardError.ReadToEnd()
+            started.WaitForExit()
+            Assert.Equal(0, started.ExitCode)
         End Using
-        Assert.True(WaveSizes(mp3 & ".wav")(2) > 20000)
+    End Sub
+
+    ''' <summary>
+    ''' The MP3 decoded by lame into a WAV beside it.
+    ''' </summary>
+    Private Shared Function Decoded(ByVal mp3 As String) As String
+        Tool("lame", String.Format("--decode ""{0}"" ""{0}.wav""", mp3))
+        Return mp3 & ".wav"
+    End Function
+
+    ''' <summary>
+    ''' The root mean square of the 16-bit samples of a WAV.
+    ''' </summary>
+    Private Shared Function Loudness(ByVal file As String) As Double
+        Dim bytes As Byte() = IO.File.ReadAllBytes(file)
+        Dim sum As Double
+        For index As Integer = 44 To bytes.Length - 2 Step 2
+            sum += CDbl(BitConverter.ToInt16(bytes, index)) ^ 2
+        Next
+        Return Math.Sqrt(sum / ((bytes.Length - 44) \ 2))
+    End Function
+
+    ''' <summary>
+    ''' With background music chosen (the settings the audio dialog opens with and keeps on OK), the
+    ''' MP3 carries the music under the speech: it is as long as without it and louder.
+    ''' </summary>
+    <Fact>
+    Public Sub ConvertToMp3MixesTheBackgroundMusicUnderTheSpeech()
+        Run("OnPlayPrimaryClick", Nothing, EventArgs.Empty)
+        WaitFor(Output(25330))
+        Dim plain As String = Decoded(Output(25330))
+        Dim plainLength As Long = WaveSizes(plain)(2)
+        Dim plainLoudness As Double = Loudness(plain)
+        Dim music As String = Path.Combine(_folder, "music.wav")
+        Tool("sox", "-n -r 22050 -c 1 """ & music & """ synth 60 sine 440")
+        _form.Invoke(New MethodInvoker(Sub()
+                                           _form.settings.shouldBackMusic = True
+                                           _form.settings.backMusicPath = music
+                                       End Sub))
+        Run("OnPlayPrimaryClick", Nothing, EventArgs.Empty)
+        Thread.Sleep(500)
+        WaitFor(Output(25330))
+        Dim mixed As String = Decoded(Output(25330))
+        Assert.InRange(WaveSizes(mixed)(2), plainLength - 8192, plainLength + 8192)
+        Assert.True(Loudness(mixed) > plainLoudness * 1.5, Loudness(mixed) & " / " & plainLoudness)
+    End Sub
+
+    ''' <summary>
+    ''' The unregistered limit holds for a conversion: past the first 200 words nothing more is
+    ''' spoken, so twice the text gives the same WAV.
+    ''' </summary>
+    <Fact>
+    Public Sub UnregisteredConversionStopsAfter200Words()
+        Type(String.Join(" ", Enumerable.Repeat("word", 300)))
+        Run("OnPlaySecondaryClick", Nothing, EventArgs.Empty)
+        WaitFor(Output(25360))
+        Dim first As Long = WaveSizes(Output(25360))(2)
+        Type(String.Join(" ", Enumerable.Repeat("word", 600)))
+        Run("OnPlaySecondaryClick", Nothing, EventArgs.Empty)
+        Thread.Sleep(500)
+        WaitFor(Output(25360))
+        Assert.Equal(first, WaveSizes(Output(25360))(2))
     End Sub
 
     ''' <summary>
@@ -282,33 +358,68 @@ Public Class ConversionJobsTests
     End Sub
 
     ''' <summary>
+    ''' A batch whose target is there already writes the file under the next numbered name
+    ''' (RenameFileName) and leaves the old one alone. The name is joined with the separator
+    ''' string, so under the token table it lands beside the destination folder.
+    ''' </summary>
+    <Fact>
+    Public Sub ConvertCheckedFileOverAnExistingOneTakesTheNextNumber()
+        Dim files As String() = OpenTexts(Short_)
+        Dim target As String = BatchOutput(files(0), "wav")
+        Dim renamed As String = Path.GetDirectoryName(target) & ResourceStrings.StringLookup.GetString(10218) & Path.GetFileName(target) & "(1)"
+        File.WriteAllText(target, "")
+        Dim list As ListView = CType(_form.Controls.Find("lvwOpenedFileList", True)(0), ListView)
+        _form.Invoke(New MethodInvoker(Sub()
+                                           _form.settings.outputFormat = "wav"
+                                           For Each item As ListViewItem In list.Items
+                                               item.Checked = item.Name = files(0)
+                                           Next
+                                       End Sub))
+        Try
+            Run("SpeakAndRenameFile", Nothing, EventArgs.Empty)
+            WaitFor(renamed)
+            Assert.True(WaveSizes(renamed)(1) > 20000)
+            Assert.Equal(0L, New FileInfo(target).Length)
+        Finally
+            File.Delete(renamed)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Speak > Stop during a conversion asks through StopConversionProcess; Yes stops it, leaves
     ''' no output and the window idle.
     ''' </summary>
     <Fact>
     Public Sub StopDuringAConversionLeavesNoOutput()
         Type(String.Join(" ", Enumerable.Repeat(Short_, 200)))
-        Dim asked As Boolean
-        _form.Invoke(New MethodInvoker(Sub()
-                                           GetType(MainForm).GetMethod("OnPlaySecondaryClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_form, {Nothing, EventArgs.Empty})
-                                           ' The prompt is answered Yes from the window's own loop, before the
-                                           ' short conversion can end by itself.
-                                           Dim answer As New System.Windows.Forms.Timer With {.Interval = 1, .Enabled = True}
-                                           AddHandler answer.Tick, Sub()
-                                                                       Dim prompt As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "StopConversionProcess" AndAlso f.Visible)
-                                                                       If prompt Is Nothing Then Return
-                                                                       answer.Dispose()
-                                                                       asked = True
-                                                                       prompt.DialogResult = DialogResult.Yes
-                                                                   End Sub
-                                           GetType(MainForm).GetMethod("StopClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_form, {Nothing, EventArgs.Empty})
-                                       End Sub))
-        Dim deadline As Date = Date.Now.AddSeconds(10)
-        Do
-            Thread.Sleep(100)
-        Loop Until Not CBool(Field("start")) AndAlso Not CBool(Field("_isJoining")) OrElse Date.Now > deadline
-        Assert.True(asked)
-        Assert.False(CBool(Field("start")))
+        ' The stand-in converts in well under a second; a try whose conversion ended before the
+        ' prompt was answered proves nothing and is repeated.
+        Dim stoppedWhileConverting As Boolean
+        For attempt As Integer = 1 To 3
+            If File.Exists(Output(25360)) Then File.Delete(Output(25360))
+            Dim asked As Boolean
+            _form.Invoke(New MethodInvoker(Sub()
+                                               GetType(MainForm).GetMethod("OnPlaySecondaryClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_form, {Nothing, EventArgs.Empty})
+                                               Dim answer As New System.Windows.Forms.Timer With {.Interval = 1, .Enabled = True}
+                                               AddHandler answer.Tick, Sub()
+                                                                           Dim prompt As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "StopConversionProcess" AndAlso f.Visible)
+                                                                           If prompt Is Nothing Then Return
+                                                                           answer.Dispose()
+                                                                           asked = True
+                                                                           stoppedWhileConverting = CBool(Field("start"))
+                                                                           prompt.DialogResult = DialogResult.Yes
+                                                                       End Sub
+                                               GetType(MainForm).GetMethod("StopClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_form, {Nothing, EventArgs.Empty})
+                                           End Sub))
+            Dim deadline As Date = Date.Now.AddSeconds(10)
+            Do
+                Thread.Sleep(100)
+            Loop Until Not CBool(Field("start")) AndAlso Not CBool(Field("_isJoining")) OrElse Date.Now > deadline
+            Assert.True(asked)
+            Assert.False(CBool(Field("start")))
+            If stoppedWhileConverting Then Exit For
+        Next
+        Assert.True(stoppedWhileConverting)
         Assert.False(File.Exists(Output(25360)))
     End Sub
 
@@ -348,6 +459,7 @@ Public Class ConversionJobsTests
             Thread.Sleep(20)
             seen.Add(CStr(_form.Invoke(Function() bar.Value & "/" & counter.Text)))
         Loop Until File.Exists(Output(25330)) AndAlso Field("_mp3Converter") Is Nothing AndAlso Not CBool(Field("start")) OrElse Date.Now > deadline
+        seen.Add(CStr(_form.Invoke(Function() bar.Value & "/" & counter.Text)))
         Dim shown As List(Of Integer) = seen.Where(Function(v) v.EndsWith("%")).Select(Function(v) CInt(v.Split("/"c)(0))).ToList()
         Assert.All(seen.Where(Function(v) v.EndsWith("%")), Sub(v) Assert.Equal(v.Split("/"c)(0) & "%", v.Split("/"c)(1)))
         Assert.Contains(shown, Function(v) v > 75 AndAlso v < 100)

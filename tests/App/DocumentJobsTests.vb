@@ -74,8 +74,16 @@ Public Class DocumentJobsTests
     ''' chosen; any summary or reminder window is closed.
     ''' </summary>
     Private Shared Sub Open(ByVal form As MainForm, ByVal ParamArray files() As String)
+        Drop(form, FileList(form), files)
+    End Sub
+
+    ''' <summary>
+    ''' Drops the files on the control (the list or the editor) as a user does, and waits until the
+    ''' add worker has listed them; any summary or reminder window is closed.
+    ''' </summary>
+    Private Shared Sub Drop(ByVal form As MainForm, ByVal target As Control, ByVal files() As String)
         WithAnswers(Sub()
-                        CallOn(form, "OnFileDragDrop", FileList(form), New DragEventArgs(New DataObject(DataFormats.FileDrop, files), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+                        GetType(Control).GetMethod("OnDragDrop", Flags).Invoke(target, {New DragEventArgs(New DataObject(DataFormats.FileDrop, files), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
                         Dim deadline As Date = Date.Now.AddSeconds(20)
                         Do While (Member(form, "_fileAddWorker") Is Nothing OrElse CType(Member(form, "_fileAddWorker"), Thread).IsAlive) AndAlso Date.Now < deadline
                             Application.DoEvents()
@@ -617,6 +625,151 @@ Public Class DocumentJobsTests
                                                          CType(window.AcceptButton, Button).PerformClick()
                                                      End Sub)
         Assert.Contains("Secret text", Editor(form).Text)
+    End Sub
+
+    ''' <summary>
+    ''' Edit > Spell marks the selected letters to be spelled out (a spell tag for the engine's
+    ''' version).
+    ''' </summary>
+    <Fact>
+    Public Sub SpellMarksTheSelection()
+        Dim form As MainForm = FormWithText("ABC")
+        Editor(form).Select(0, 3)
+        Click(form, "mnuSpell")
+        Assert.Matches("^<(\w+) [^>]+>ABC</\1>$", Editor(form).Text)
+    End Sub
+
+    ''' <summary>
+    ''' A click on a link to a place in the document moves the caret there.
+    ''' </summary>
+    <Fact>
+    Public Sub LinkInTheDocumentLeadsToItsTarget()
+        Dim form As MainForm = NewForm()
+        Dim file As String = Write("links.html", "<html><body><p><a href=""#end"">Go</a> on</p><p><a name=""end""></a>End</p></body></html>")
+        Open(form, file)
+        SelectEntry(form, file)
+        Editor(form).Select(1, 0)
+        GetType(Control).GetMethod("OnMouseClick", Flags).Invoke(Editor(form).Controls(0), {New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)})
+        Assert.Equal(Editor(form).Text.IndexOf("End"), Editor(form).Selection.Start)
+    End Sub
+
+    ''' <summary>
+    ''' Editing is tracked: with no file listed, blank text disables Close and typed text enables it,
+    ''' and the status bar shows the page count as it grows (its handler joined as when a run ends).
+    ''' </summary>
+    <Fact>
+    Public Sub EditsUpdateClosingAndThePageLabel()
+        Dim form As MainForm = NewForm()
+        Dim close As ToolStripItem = CType(Member(form, "mnuClose"), ToolStripItem)
+        CallOn(form, "SetEditingEnabled", True)
+        Editor(form).Text = " "
+        Assert.False(close.Enabled)
+        Editor(form).Text = String.Join(vbLf, Enumerable.Repeat("Line", 300))
+        Dim pages As Integer = Editor(form).GetPages().Count
+        Assert.True(pages > 1)
+        Assert.EndsWith(pages.ToString(), CType(Member(form, "lblPageNo"), ToolStripItem).Text)
+        Assert.True(close.Enabled)
+    End Sub
+
+    ''' <summary>
+    ''' Files dragged over the editor are taken, and dropped there they are opened.
+    ''' </summary>
+    <Fact>
+    Public Sub DropOnTheEditorOpensTheFiles()
+        Dim form As MainForm = NewForm()
+        Dim file As String = Write("dropped.txt", "Dropped")
+        Dim entering As New DragEventArgs(New DataObject(DataFormats.FileDrop, {file}), 0, 0, 0, DragDropEffects.All, DragDropEffects.None)
+        GetType(Control).GetMethod("OnDragEnter", Flags).Invoke(Editor(form), {entering})
+        Assert.Equal(DragDropEffects.Move, entering.Effect)
+        Drop(form, Editor(form), {file})
+        Assert.True(FileList(form).Items.ContainsKey(file))
+    End Sub
+
+    ''' <summary>
+    ''' The check-box column of the list keeps its width of 40 when resized.
+    ''' </summary>
+    <Fact>
+    Public Sub CheckColumnKeepsItsWidth()
+        Dim form As MainForm = NewForm()
+        FileList(form).Columns(0).Width = 120
+        Assert.Equal(40, FileList(form).Columns(0).Width)
+    End Sub
+
+    ''' <summary>
+    ''' Closing the docked list shows the sub status bar; a click on its label shows the list
+    ''' again.
+    ''' </summary>
+    <Fact>
+    Public Sub StatusLabelShowsTheClosedListAgain()
+        Dim form As MainForm = ShownFormWithText("")
+        Try
+            Dim window As Control = CType(Member(form, "_statusWindow"), Control)
+            window.Controls.Cast(Of Control)().SelectMany(Function(part) part.Controls.OfType(Of Button)()).First().PerformClick()
+            Assert.True(CType(Member(form, "StatusbarSub"), Control).Visible)
+            CType(Member(form, "ToolStripStatusLabelOpen"), ToolStripItem).PerformClick()
+            Assert.True(FileList(form).Visible)
+            Assert.False(CType(Member(form, "StatusbarSub"), Control).Visible)
+        Finally
+            CloseWindows()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' File > Save on an opened file keeps it listed with its text. The writer is chosen by
+    ''' comparing the extension with hidden strings, which under tokens match none.
+    ''' </summary>
+    <Fact>
+    Public Sub SaveInPlaceKeepsTheFile()
+        Dim form As MainForm = FormWithText("Kept")
+        Dim file As String = Path.Combine(_folder, "doc.txt")
+        WithAnswers(Sub() Click(form, "mnuSave"), Sub(window) window.Close())
+        Assert.True(FileList(form).Items.ContainsKey(file))
+        Assert.Contains("Kept", IO.File.ReadAllText(file))
+    End Sub
+
+    ''' <summary>
+    ''' A second launch with a file hands it to the running window (StartupNextInstance, through the
+    ''' callback start-up registers), which lists it.
+    ''' </summary>
+    <Fact>
+    Public Sub NextLaunchOpensItsFileInTheRunningWindow()
+        Dim form As MainForm = NewForm()
+        Dim file As String = Write("next.txt", "Next")
+        AppState.SpeechSession.OpenFileCallback = CType([Delegate].CreateDelegate(GetType(AppState.SpeechSession.OpenFileCallbackHandler), form, "ActivateAndOpen"), AppState.SpeechSession.OpenFileCallbackHandler)
+        Dim appType As Type = GetType(MainForm).Assembly.GetType("StartupApp.SingleInstanceApplication")
+        Dim app As Object = Activator.CreateInstance(appType, True)
+        appType.GetProperty("MainForm", Flags).SetValue(app, form)
+        Try
+            WithAnswers(Sub() appType.GetMethod("MyApplication_StartupNextInstance", Flags).Invoke(app, {app, New ApplicationServices.StartupNextInstanceEventArgs(New ObjectModel.ReadOnlyCollection(Of String)({file}), True)}), Sub(window) window.Close())
+            Assert.True(FileList(form).Items.ContainsKey(file))
+        Finally
+            CloseWindows()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A file given on the command line at start opens in the main window (Main runs in a process
+    ''' of its own, so the test runner's arguments stay out of the app's command line; it is ended
+    ''' once it has answered). Messages keep flowing meanwhile: the new window asks this process,
+    ''' which owns the clipboard, what it holds.
+    ''' </summary>
+    <Fact>
+    Public Sub FileGivenAtStartOpens()
+        Dim file As String = Write("given.txt", "Given at start")
+        Dim answer As String = Nothing
+        Using process As New Process()
+            process.StartInfo = New ProcessStartInfo("mono", Path.Combine(Path.GetDirectoryName(GetType(DocumentJobsTests).Assembly.Location), "AppProbe.exe") & " """ & file & """") With {
+                .UseShellExecute = False, .RedirectStandardOutput = True}
+            AddHandler process.OutputDataReceived, Sub(sender, line) If line.Data IsNot Nothing AndAlso line.Data.Contains("opened") Then answer = line.Data
+            process.Start()
+            process.BeginOutputReadLine()
+            PumpUntil(Function() answer IsNot Nothing, 60)
+            Try
+                process.Kill()
+            Catch ended As InvalidOperationException
+            End Try
+        End Using
+        Assert.Equal("opened=Given at start", answer)
     End Sub
 
 End Class

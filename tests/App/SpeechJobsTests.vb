@@ -238,22 +238,81 @@ Public Class SpeechJobsTests
     End Sub
 
     ''' <summary>
-    ''' Moving the volume slider keeps its value in the settings; releasing it sets the engine's
-    ''' volume.
+    ''' Moving a slider (volume, speed, pitch) keeps its value in the settings; releasing it sets
+    ''' the engine's property (the stand-in takes pitch as a property, not as markup).
     ''' </summary>
     <Fact>
-    Public Sub VolumeSliderReachesTheEngine()
+    Public Sub SlidersReachTheEngine()
         Dim form As MainForm = NewForm(Words)
-        Dim slider As TrackBar = CType(Member(form, "TrackBarVolume"), TrackBar)
-        slider.Value = 30
-        CallOn(form, "OnTrackBarVolumeScroll", slider, EventArgs.Empty)
-        CallOn(form, "OnTrackBarMouseUp", slider, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
-        Assert.Equal(30, Engine(form).GetNumberProperty(ChantNumberProperty.Volume))
+        For Each slider As Object() In {New Object() {"Volume", 30, ChantNumberProperty.Volume}, New Object() {"Speed", 4, ChantNumberProperty.Speed}, New Object() {"Pitch", 100, ChantNumberProperty.Pitch}}
+            Dim bar As TrackBar = CType(Member(form, "TrackBar" & CStr(slider(0))), TrackBar)
+            bar.Value = CInt(slider(1))
+            CallOn(form, "OnTrackBar" & CStr(slider(0)) & "Scroll", bar, EventArgs.Empty)
+            CallOn(form, "OnTrackBarMouseUp", bar, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+            Assert.Equal(CInt(slider(1)), Engine(form).GetNumberProperty(CType(slider(2), ChantNumberProperty)))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A voice whose playback fails is reported by the corrupt-voice dialog; its OK opens the Voice
+    ''' dialog to choose another.
+    ''' </summary>
+    <Fact>
+    Public Sub FailingVoiceIsReportedAndAnotherOffered()
+        Dim form As MainForm = NewForm(Words)
+        CType(Member(form, "settings"), Object).voice = "no such voice"
+        Engine(form).SetStringProperty(ChantStringProperty.Voice, "no such voice")
+        Dim opened As New List(Of Form)
+        WithAnswers(Sub()
+                        Click(form, "mnuSpeakCurrentFile")
+                        PumpUntil(Function() opened.OfType(Of VoiceDialog)().Any())
+                    End Sub, DialogResult.Retry,
+                    Sub(window)
+                        opened.Add(window)
+                        window.DialogResult = If(TypeOf window Is VoiceCorruptDlg, DialogResult.OK, DialogResult.Cancel)
+                    End Sub)
+        Assert.IsType(Of VoiceCorruptDlg)(opened(0))
+        Assert.IsType(Of VoiceDialog)(opened(1))
+    End Sub
+
+    ''' <summary>
+    ''' The voice check at start finds the downloadable voices not installed, and the download
+    ''' dialog offers them.
+    ''' </summary>
+    <Fact>
+    Public Sub MissingVoicesAreOfferedAtStart()
+        Dim form As MainForm = NewForm("")
+        GetType(MainForm).GetField("_hasMissingVoices", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(form, CallOn(form, "AddNotPresentVoiceOfIvonaToList"))
+        Dim offered As Integer = 0
+        WithAnswers(Sub() CallOn(form, "OnMainFormLoad", form, EventArgs.Empty), DialogResult.Retry,
+                    Sub(window)
+                        offered = CType(window.Controls.Find("clbVoices", True)(0), CheckedListBox).Items.Count
+                        window.DialogResult = DialogResult.Cancel
+                    End Sub)
+        Assert.NotEqual(0, offered)
+        Assert.Equal(CType(Member(form, "_missingVoiceNames"), List(Of String)).Count, offered)
+    End Sub
+
+    ''' <summary>
+    ''' With no settings file yet (a first run, also one with a file on the command line), the new
+    ''' window lists the engine's voices.
+    ''' </summary>
+    <Fact>
+    Public Sub FirstRunListsTheVoices()
+        Dim config As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName()))
+        Try
+            _form = New MainForm()
+        Finally
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config)
+        End Try
+        Assert.NotEqual(0, CType(Member(_form, "cboSpeakingVoice"), ComboBox).Items.Count)
     End Sub
 
     ''' <summary>
     ''' A word added in the pronunciation editor (Tools > Pronunciation) is kept in the settings
-    ''' and spoken as its pronunciation.
+    ''' and spoken as its pronunciation; the highlight, moved by the spoken (longer) text, stays on
+    ''' the editor's words.
     ''' </summary>
     <Fact>
     Public Sub PronunciationEntryIsSavedAndSpoken()
@@ -268,7 +327,13 @@ Public Class SpeechJobsTests
         Assert.Contains(CType(CType(Member(form, "settings"), Object).pronunciationTableList, List(Of Settings.PronunciationSettings)), Function(entry) entry.word = "tomato" AndAlso entry.pronunciation = "tomahto")
         WithAnswers(Sub() Click(form, "mnuSpeakCurrentFile"), DialogResult.Retry)
         Assert.Equal("Say tomahto twice: tomahto.", Spoken(form))
-        CallOn(form, "StopConversion", False)
+        Dim highlighted As New List(Of String)
+        Assert.True(PumpUntil(Function() IsSpeaking(form)))
+        Assert.True(PumpUntil(Function()
+                                  highlighted.Add(Editor(form).Selection.Text)
+                                  Return Not IsSpeaking(form)
+                              End Function))
+        Assert.Contains("twice", highlighted)
     End Sub
 
     ''' <summary>

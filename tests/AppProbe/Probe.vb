@@ -2,14 +2,15 @@ Imports System.Reflection
 Imports System.Threading
 
 ''' <summary>
-''' Runs StartupApp.SingleInstanceApplication.Main with no arguments, closes any other window that
-''' start-up opens, and prints one line per part of the main window once it is visible.
+''' Runs StartupApp.SingleInstanceApplication.Main with the probe's arguments, closes any other
+''' window that start-up opens, and prints one line per part of the main window once it is visible;
+''' given a file, prints the editor's text once the main window lists the file instead.
 ''' </summary>
 Module Probe
 
-    Sub Main()
+    Sub Main(ByVal args() As String)
         Dim appMain As MethodInfo = GetType(MainForm).Assembly.GetType("StartupApp.SingleInstanceApplication").GetMethod("Main", BindingFlags.Static Or BindingFlags.NonPublic)
-        Dim appThread As New Thread(Sub() appMain.Invoke(Nothing, New Object() {New String() {}}))
+        Dim appThread As New Thread(Sub() appMain.Invoke(Nothing, New Object() {args}))
         appThread.SetApartmentState(ApartmentState.STA)
         appThread.IsBackground = True
         appThread.Start()
@@ -20,17 +21,23 @@ Module Probe
             For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
                 If TypeOf open Is MainForm Then
                     form = CType(open, MainForm)
-                ElseIf open.IsHandleCreated Then
+                ElseIf Not TypeOf open Is FileAddDialog AndAlso open.IsHandleCreated Then
                     open.BeginInvoke(New MethodInvoker(AddressOf open.Close))
                 End If
             Next
-            If form IsNot Nothing AndAlso form.IsHandleCreated AndAlso CBool(form.Invoke(Function() form.Visible)) Then
+            If args.Length = 1 AndAlso form IsNot Nothing AndAlso form.IsHandleCreated Then
+                Dim text As String = CStr(form.Invoke(Function() If(form.Visible AndAlso form.Controls.Find("lvwOpenedFileList", True).OfType(Of ListView)().Single().Items.ContainsKey(args(0)), form.Controls.Find("txControlEditor", True)(0).Text, "")))
+                If text.Contains(IO.File.ReadAllText(args(0))) Then
+                    Console.WriteLine("opened=" & text)
+                    Environment.Exit(0)
+                End If
+            ElseIf form IsNot Nothing AndAlso form.IsHandleCreated AndAlso CBool(form.Invoke(Function() form.Visible)) Then
                 Thread.Sleep(2000)
                 Console.WriteLine(CStr(form.Invoke(Function() Describe(form))))
                 Environment.Exit(0)
             End If
         Loop
-        Console.WriteLine("no main window")
+        Console.WriteLine(If(args.Length = 1, "not opened", "no main window"))
         Environment.Exit(1)
     End Sub
 

@@ -42,34 +42,6 @@ Public Class DocumentJobsTests
     End Function
 
     ''' <summary>
-    ''' Runs the job while a watcher answers every other window it opens with answer (on the UI
-    ''' thread); the windows that close themselves (the add dialog) are left alone.
-    ''' </summary>
-    Private Shared Sub WithAnswers(ByVal job As Action, ByVal answer As Action(Of Form))
-        Dim done As Boolean = False
-        Dim seen As New HashSet(Of Form)
-        Dim watcher As New Thread(Sub()
-                                      Do Until done
-                                          Thread.Sleep(100)
-                                          If done Then Exit Do
-                                          For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                              If TypeOf open Is MainForm OrElse TypeOf open Is FileAddDialog OrElse seen.Contains(open) OrElse Not open.IsHandleCreated Then Continue For
-                                              seen.Add(open)
-                                              Dim target As Form = open
-                                              open.BeginInvoke(New MethodInvoker(Sub() answer(target)))
-                                          Next
-                                      Loop
-                                  End Sub)
-        watcher.IsBackground = True
-        watcher.Start()
-        Try
-            job()
-        Finally
-            done = True
-        End Try
-    End Sub
-
-    ''' <summary>
     ''' Opens the files by dropping them on the list, which takes File > Open's way once files are
     ''' chosen; any summary or reminder window is closed.
     ''' </summary>

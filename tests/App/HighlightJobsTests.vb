@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports System.Threading
-
 ''' <summary>
 ''' The highlighted-area jobs (Edit > Highlight Area and Remove Highlight, Speak and Convert the
 ''' highlighted text) run through the handlers MainForm joins to its menu items, on a shown form
@@ -16,15 +13,8 @@ Public Class HighlightJobsTests
     Private _form As MainForm
 
     Private Function NewForm(ByVal text As String) As MainForm
-        Dim form As New MainForm()
-        _form = form
-        For Each handler As String() In {New String() {"Load", "OnFormLoad"}, New String() {"Shown", "OnMainFormLoad"}, New String() {"Shown", "OnReminderLaunchShown"}}
-            GetType(Form).GetEvent(handler(0)).RemoveEventHandler(form, [Delegate].CreateDelegate(GetType(EventHandler), form, handler(1)))
-        Next
-        form.Show()
-        CallOn(form, "MenuVoicesSub")
-        Editor(form).Text = text
-        Return form
+        _form = ShownForm(text)
+        Return _form
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -48,34 +38,15 @@ Public Class HighlightJobsTests
     ''' Me Later, the audio dialog with OK.
     ''' </summary>
     Private Shared Sub WithAnswers(ByVal job As Action)
-        Dim done As Boolean = False
-        Dim seen As New HashSet(Of Form)
-        Dim watcher As New Thread(Sub()
-                                      Do Until done
-                                          Thread.Sleep(50)
-                                          For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                              If TypeOf open Is MainForm OrElse seen.Contains(open) OrElse Not open.IsHandleCreated OrElse Not open.Visible Then Continue For
-                                              seen.Add(open)
-                                              Dim target As Form = open
-                                              open.BeginInvoke(New MethodInvoker(Sub()
-                                                                                     If target.Text = "Purchase Reminder" Then
-                                                                                         target.DialogResult = DialogResult.Retry
-                                                                                     ElseIf target.GetType().Name = "AudioDialog" Then
-                                                                                         CType(target.Controls.Find("btnOK", True)(0), Button).PerformClick()
-                                                                                     Else
-                                                                                         target.DialogResult = DialogResult.Yes
-                                                                                     End If
-                                                                                 End Sub))
-                                          Next
-                                      Loop
-                                  End Sub)
-        watcher.IsBackground = True
-        watcher.Start()
-        Try
-            job()
-        Finally
-            done = True
-        End Try
+        FormAccess.WithAnswers(job, Sub(window)
+                                        If window.Text = "Purchase Reminder" Then
+                                            window.DialogResult = DialogResult.Retry
+                                        ElseIf window.GetType().Name = "AudioDialog" Then
+                                            CType(window.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                        Else
+                                            window.DialogResult = DialogResult.Yes
+                                        End If
+                                    End Sub)
     End Sub
 
     ''' <summary>

@@ -22,15 +22,8 @@ Public Class SpeechJobsTests
     Private _form As MainForm
 
     Private Function NewForm(ByVal text As String) As MainForm
-        Dim form As New MainForm()
-        _form = form
-        For Each handler As String() In {New String() {"Load", "OnFormLoad"}, New String() {"Shown", "OnMainFormLoad"}, New String() {"Shown", "OnReminderLaunchShown"}}
-            GetType(Form).GetEvent(handler(0)).RemoveEventHandler(form, [Delegate].CreateDelegate(GetType(EventHandler), form, handler(1)))
-        Next
-        form.Show()
-        CallOn(form, "MenuVoicesSub")
-        Editor(form).Text = text
-        Return form
+        _form = ShownForm(text)
+        Return _form
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -55,34 +48,15 @@ Public Class SpeechJobsTests
     ''' reminder (Retry is Remind Me Later), any other window with answer.
     ''' </summary>
     Private Shared Sub WithAnswers(ByVal job As Action, ByVal reminder As DialogResult, Optional ByVal answer As Action(Of Form) = Nothing)
-        Dim done As Boolean = False
-        Dim seen As New HashSet(Of Form)
-        Dim watcher As New Thread(Sub()
-                                      Do Until done
-                                          Thread.Sleep(50)
-                                          For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                              If TypeOf open Is MainForm OrElse seen.Contains(open) OrElse Not open.IsHandleCreated OrElse Not open.Visible Then Continue For
-                                              seen.Add(open)
-                                              Dim target As Form = open
-                                              open.BeginInvoke(New MethodInvoker(Sub()
-                                                                                     If target.Text = "Purchase Reminder" Then
-                                                                                         target.DialogResult = reminder
-                                                                                     ElseIf answer IsNot Nothing Then
-                                                                                         answer(target)
-                                                                                     Else
-                                                                                         target.DialogResult = DialogResult.Yes
-                                                                                     End If
-                                                                                 End Sub))
-                                          Next
-                                      Loop
-                                  End Sub)
-        watcher.IsBackground = True
-        watcher.Start()
-        Try
-            job()
-        Finally
-            done = True
-        End Try
+        FormAccess.WithAnswers(job, Sub(window)
+                                        If window.Text = "Purchase Reminder" Then
+                                            window.DialogResult = reminder
+                                        ElseIf answer IsNot Nothing Then
+                                            answer(window)
+                                        Else
+                                            window.DialogResult = DialogResult.Yes
+                                        End If
+                                    End Sub)
     End Sub
 
     Private Shared Function IsSpeaking(ByVal form As MainForm) As Boolean

@@ -328,9 +328,9 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OpenDocument(ByVal path As String)
-        ' When start is False and GetLaunchMode() returns 2, nothing is opened.
+        ' When start is False and GetReaderPlayingOrPausedOrStopped() returns 2, nothing is opened.
         If Not start Then
-            If GetLaunchMode() = 2 Then Return
+            If GetReaderPlayingOrPausedOrStopped() = 2 Then Return
 
         End If
         If System.IO.File.Exists(path) Then
@@ -351,13 +351,13 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Engine 4 takes the StreamText route; every other engine goes through TXTextControlSpeak.
+    ''' Engine 4 takes the StreamText route; every other engine goes through TestSyntax.
     ''' </summary>
     Private Sub DispatchSpeech(ByVal speechText As String)
         If GetSpeechEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) = 4 Then
             StreamText(speechText)
         Else
-            TXTextControlSpeak(speechText)
+            TestSyntax(speechText)
         End If
     End Sub
 
@@ -403,9 +403,9 @@ Partial Public Class MainForm
         selStart = txControlEditor.Selection.Start
         SelectionStart = selStart
         textToSpeak = ""
-        ' An empty selection is checked by ValidateSelection, and a failed check ends the request.
+        ' An empty selection is checked by IsTextValid, and a failed check ends the request.
         If selLength = 0 Then
-            If Not ValidateSelection(selText, ResourceStrings.StringLookup.GetString(22364)) Then
+            If Not IsTextValid(selText, ResourceStrings.StringLookup.GetString(22364)) Then
                 Return
             End If
         Else
@@ -523,7 +523,7 @@ Partial Public Class MainForm
         End If
         textToSpeak = ""
         If chunkLength = 0 Then
-            If Not ValidateSelection(chunkText, ResourceStrings.StringLookup.GetString(22364)) Then
+            If Not IsTextValid(chunkText, ResourceStrings.StringLookup.GetString(22364)) Then
                 Return
             End If
         Else

@@ -147,12 +147,12 @@ Partial Public Class MainForm
             ElseIf Me.lvwOpenedFileList.Items(bookIndex).SubItems(2).Text.Equals(ResourceStrings.StringLookup.GetString(22600), StringComparison.CurrentCultureIgnoreCase) Then
               ' A failed packaged load skips the item without advancing SegmentCount. The second
               ' packaged type also unchecks the item.
-              If (Me.LoadPackagedFile(dataStorageObject.SourceFile, ResourceStrings.StringLookup.GetString(25196), Nothing)) = False Then
+              If (Me.LoadDocument(dataStorageObject.SourceFile, ResourceStrings.StringLookup.GetString(25196), Nothing)) = False Then
                 Continue For
               End If
 
             ElseIf Me.lvwOpenedFileList.Items(bookIndex).SubItems(2).Text.Equals(ResourceStrings.StringLookup.GetString(24522), StringComparison.CurrentCultureIgnoreCase) Then
-              If (Me.LoadPackagedFile(dataStorageObject.SourceFile, ResourceStrings.StringLookup.GetString(25206), Nothing)) = False Then
+              If (Me.LoadDocument(dataStorageObject.SourceFile, ResourceStrings.StringLookup.GetString(25206), Nothing)) = False Then
                 Me.lvwOpenedFileList.Items(bookIndex).Checked = False
                 Continue For
               End If

@@ -59,7 +59,7 @@ Partial Public Class MainForm
                 ' left speaking.
                 Me.SetTheVoiceSettings()
             Case ResourceStrings.StringLookup.GetString(26062)
-                Me.ChooseFileToOpen()
+                Me.OpenFile()
             Case ResourceStrings.StringLookup.GetString(22642)
                 Me.OpenDocumentTab(True, Nothing)
             Case ResourceStrings.StringLookup.GetString(22660)
@@ -96,7 +96,7 @@ Partial Public Class MainForm
             Case ResourceStrings.StringLookup.GetString(26556)
                 Me.OnStartSpeakingAltClick(Nothing, Nothing)
             Case ResourceStrings.StringLookup.GetString(26598)
-                Me.OnSpeakOptionClick(Nothing, Nothing)
+                Me.OnPauseClick(Nothing, Nothing)
             Case ResourceStrings.StringLookup.GetString(26676)
                 Me.HandleStartStop()
             Case ResourceStrings.StringLookup.GetString(26694)

@@ -363,13 +363,13 @@ Partial Public Class MainForm
         Catch exception As Exception
             ' Logs the input, both positions and every word/pronunciation pair, then rethrows the
             ' original exception with Throw, which keeps its stack trace.
-            logError("Inside Tag = " & tagText)
-            logError("Start Position = " & startindex)
-            logError("End postion = " & endposition)
+            WriteLog("Inside Tag = " & tagText)
+            WriteLog("Start Position = " & startindex)
+            WriteLog("End postion = " & endposition)
             Dim iListcount As Integer
             For iListcount = 0 To pronunciationEditorList.Count - 1
                 Dim ped As PronunciationColumn = CType(pronunciationEditorList(iListcount), PronunciationColumn)
-                logError("word = " & ped.word & ",pronunciation = " & ped.pronunciation)
+                WriteLog("word = " & ped.word & ",pronunciation = " & ped.pronunciation)
             Next
             Throw
         End Try
@@ -500,7 +500,7 @@ Partial Public Class MainForm
             ' On the main tool strip, only the item named tstrpbMainToolBar is updated.
             For Each item As ToolStripItem In tstrpMain.Items
                 If (item.Name.Equals("tstrpbMainToolBar")) Then
-                    UpdateLocaleToolStrip(item, resources, culture)
+                    ApplySplitButtonResources(item, resources, culture)
                 End If
             Next
 

@@ -28,7 +28,7 @@ Partial Public Class MainForm
                     GoTo OPENCMD
                 End If
                 _speakRequested = False
-                restrictUnregisteredUsers()
+                ShowLimitReachedWindow()
                 Return False
             End If
 OPENCMD:
@@ -259,12 +259,12 @@ SAVE:
                             item.SubItems.Add(My.Resources.Text_Format)
                         ElseIf CheckExtension(OpenFileDialog1.FileName).Equals(My.Resources.dsm) Then
                             If start = False Then
-                                LoadTextFile(OpenFileDialog1.FileName, My.Resources.a_dsm, Nothing)
+                                LoadDocument(OpenFileDialog1.FileName, My.Resources.a_dsm, Nothing)
                             End If
                             item.SubItems.Add(My.Resources.DSM_Format)
                         ElseIf CheckExtension(OpenFileDialog1.FileName).Equals(My.Resources.dsmd) Then
                             If start = False Then
-                                LoadTextFile(OpenFileDialog1.FileName, My.Resources.a_dsmd, Nothing)
+                                LoadDocument(OpenFileDialog1.FileName, My.Resources.a_dsmd, Nothing)
                             End If
                             item.SubItems.Add(My.Resources.DSMD_Format)
                         End If
@@ -278,9 +278,9 @@ SAVE:
                         SetFileDialogOpacity(1)
                     End Try
                     ' The size column comes from the length on disk after the write, formatted by
-                    ' FormatBytes.
+                    ' FormatFileSize.
                     Dim Str_1 As New System.IO.FileInfo(OpenFileDialog1.FileName)
-                    item.SubItems.Add(FormatBytes(Str_1.Length))
+                    item.SubItems.Add(FormatFileSize(Str_1.Length))
                     item.SubItems.Add("")
                     item.ImageIndex = GetExtensionIconIndex(OpenFileDialog1.FileName)
                     refreshDisplay()
@@ -376,7 +376,7 @@ skip:
         Dim objFileStream As FileStream = Nothing
         Try
             If File.Exists(fFileName) Then
-                UpdateStatusStrip("Proccessing File: ")
+                ShowStatusText("Proccessing File: ")
                 objFileStream = File.Open(fFileName, FileMode.Append)
                 objFileStream.Close()
             End If

@@ -302,7 +302,7 @@ Partial Public Class MainForm
                 ' The engine's number property 12 is compared with 7 to pick the same slider
                 ' ranges used by RestoreSpeechSliders. Out-of-range settings again fall back to
                 ' the midpoint.
-                If (_GetVoiceProperty().GetNumberProperty(CType(12, ChantNumberProperty)) = 7) Then
+                If (synth.GetNumberProperty(CType(12, ChantNumberProperty)) = 7) Then
                     ' FESTIVAL only handles values between -10 and 10
                     Me.TrackBarVolume.Maximum = 100
                     Me.TrackBarVolume.Minimum = 0

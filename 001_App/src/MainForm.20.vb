@@ -65,7 +65,7 @@ Partial Public Class MainForm
                             Case "audioList"
                                 xtr.Read()
                                 If xtr.NodeType = XmlNodeType.Text Then
-                                    LoadAudioList(xtr.Value)
+                                    LoadConvertingAudio(xtr.Value)
                                 End If
 
                             Case "recentDocumentList"

@@ -197,13 +197,13 @@ Partial Public Class MainForm
 #Region "Main Form Handlers"
     ''' <summary>
     ''' While reading is in progress (start is True), a click only queues ConfirmAndReset. When
-    ''' idle, voice type 4 queues ReadWord; any other type inserts the clicked item's text wrapped
+    ''' idle, voice type 4 queues SpeakSelection; any other type inserts the clicked item's text wrapped
     ''' in two resource strings.
     ''' </summary>
     Private Sub OnInsertItemClicked(ByVal sender As Object, ByVal clickToolStripChanged As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuVoiceChange.DropDownItemClicked, cmnuVoiceChange.DropDownItemClicked
         If Not Me.start Then
             If Me.CheckTheVoiceType() = 4 Then
-                Dim read As New ApplyVoiceSettingsDelegate(AddressOf Me.ReadWord)
+                Dim read As New ApplyVoiceSettingsDelegate(AddressOf Me.SpeakSelection)
                 Me.BeginInvoke(read)
             Else
                 ' With no selection the wrapped text goes in at the caret. With a selection, the
@@ -242,7 +242,7 @@ Partial Public Class MainForm
         ' Shows StatusbarSub only while the first content of the status container is hidden, and
         ' then sizes the file label to 35 pixels less than the bar.
         Try
-            If Me.GetStatusContainer().Contents(0).Visible = False Then
+            If Me.dockManager.Contents(0).Visible = False Then
                 Me.StatusbarSub.Visible = True
                 Me.ToolStripStatusFileOpen.Width = Me.StatusbarSub.Width - 35
             Else
@@ -277,7 +277,7 @@ Partial Public Class MainForm
             AppState.SpeechSession.prevFormState = Me.WindowState
         End If
         If Not Me._autoSpeakEnabled Then
-            Me.CloseSplashExec()
+            Me.CloseSplashScreen()
         End If
     End Sub
 #End Region
@@ -533,7 +533,7 @@ Partial Public Class MainForm
                         ' Engine.ErrorDetail is shared, so a message left by any merge in this
                         ' pass gets logged here.
                         If Not String.IsNullOrEmpty(Engine.ErrorDetail) Then
-                            Me.LogMetricTestimonial(Engine.ErrorDetail)
+                            Me.WriteLog(Engine.ErrorDetail)
 
                         End If
                     Loop While (Not IsNothing(Me.TempFiles) AndAlso Not Me.TempFiles.Count = 0)
@@ -594,7 +594,7 @@ Partial Public Class MainForm
             ' and the Flatview entry gets the full part list.
             If (Me._outputFiles.Count > 1) Then
                 Me.lvwOpenedFileList.Items(Me._currentFileIndex).SubItems(4).Text = Path.GetFileName(Me._outputFiles(0))
-                Me.ExtensionAssign(Me._currentFileIndex)
+                Me.UpdateListItem(Me._currentFileIndex)
                 Me.UpdateListItemData(ConvertStatus.mP3, "", Me._outputFiles(0), False, False, Nothing, Nothing)
                 Me.UpdateListItemData(ConvertStatus.Flatview, "", "", False, False, Nothing, Me._outputFiles)
             End If

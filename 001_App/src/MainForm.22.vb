@@ -371,7 +371,7 @@ Partial Public Class MainForm
             If StopSpeakHotKey(ResourceStrings.StringLookup.GetString(26306)) = True Then
                 Exit Sub
             End If
-            If CheckTextLimit(txControlEditor.Text, ResourceStrings.StringLookup.GetString(22364)) = False Then
+            If IsTextValid(txControlEditor.Text, ResourceStrings.StringLookup.GetString(22364)) = False Then
                 Exit Sub
             End If
             If ValidateOutputSettings(Nothing) = False Then

@@ -104,10 +104,10 @@ Partial Public Class MainForm
             ' The switch is refused while processing is still running and not marked stopped.
             If start AndAlso stopped = False Then Exit Sub
 
-            ' And evaluates both sides. A result of 2 from FinishedApplicationBusinessAction
+            ' And evaluates both sides. A result of 2 from GetReaderPlayingOrPausedOrStopped
             ' cancels the switch in the same way as declining the stop dialog.
             If lvwOpenedFileList.Items.Count <> 0 And _convertPending = False Then
-                If FinishedApplicationBusinessAction() = 2 Then
+                If GetReaderPlayingOrPausedOrStopped() = 2 Then
                     FocusEditorAtStart()
                     Dim tmp As Integer
                     tmp = GetNewFileIndex()
@@ -192,7 +192,7 @@ Partial Public Class MainForm
                         If GetMIMEType(sourceFile).Equals("application/rtf", StringComparison.CurrentCultureIgnoreCase) Then
                             ' If LoadFile fails for RTF (or HTML below), Exit Try leaves the Try
                             ' that starts after the pre-load checks. The title update,
-                            ' ResetUnregisteredDocument and EnableMenus are then skipped, and
+                            ' ResetUnregisteredDocument and EnableDisableItems are then skipped, and
                             ' control jumps to ResetPageLayout.
                             If LoadFile(sourceFile, "RichTextFormat", Nothing) Then
 
@@ -234,9 +234,9 @@ Partial Public Class MainForm
                     txControlEditor.ClearUndo()
                     ' Title, registration state and menus are updated only after a load path that
                     ' did not leave through Exit Try.
-                    lblTitle.Text = LoadTitle(sourceFile)
+                    lblTitle.Text = GetFormattedTitle(sourceFile)
                     ResetUnregisteredDocument()
-                    EnableMenus()
+                    EnableDisableItems()
 
 
                 Else
@@ -530,11 +530,11 @@ Partial Public Class MainForm
         BeginSpeaking()
     End Sub
     Private Sub OnRefreshClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles mnuSpeakFromCursor.Click
-        ' The menu and context-menu "speak from cursor" entries both call SpeakText, and neither
+        ' The menu and context-menu "speak from cursor" entries both call SpeakCurrentPosition, and neither
         ' checks _isLoaded.
-        SpeakText()
+        SpeakCurrentPosition()
     End Sub
     Private Sub OnRefreshTick3(ByVal b As System.Object, ByVal c As System.EventArgs) Handles cmnuSpeakCursor.Click
-        SpeakText()
+        SpeakCurrentPosition()
     End Sub
 End Class

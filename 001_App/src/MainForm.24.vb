@@ -31,7 +31,7 @@ Partial Public Class MainForm
         ' runs.
         If StopSpeakHotKey(ResourceStrings.StringLookup.GetString(26272)) = True Then Return 'Bug 7923
 
-        If CheckTextSelection(txControlEditor.Text, ResourceStrings.StringLookup.GetString(22364)) = False Then Return
+        If IsTextValid(txControlEditor.Text, ResourceStrings.StringLookup.GetString(22364)) = False Then Return
 
         If CanUseFeature() = False Then Return
 
@@ -56,7 +56,7 @@ Partial Public Class MainForm
 
         If StopSpeakHotKey(ResourceStrings.StringLookup.GetString(26306)) = True Then Return
 
-        If CheckTextSelection(txControlEditor.Text, ResourceStrings.StringLookup.GetString(22364)) = False Then Return
+        If IsTextValid(txControlEditor.Text, ResourceStrings.StringLookup.GetString(22364)) = False Then Return
 
         ' A False result from UpdatathreadOB cancels the conversion before any state is changed.
         If UpdatathreadOB(Nothing) = False Then Return
@@ -261,7 +261,7 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Speaks the selected files one after another. Running state is reset before BeginConvert(-1)
+    ''' Speaks the selected files one after another. Running state is reset before StartProcessing(-1)
     ''' is called with speak and _autoSpeak on and audio mode off.
     ''' </summary>
     Private Sub ToggleSpeaking(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSpeakSelectedFiles.Click
@@ -289,7 +289,7 @@ Partial Public Class MainForm
             _audioConvertMode = False
             ' -1 is passed as the starting argument for a new batch. The same value is used by
             ' SpeakAndRenameFile.
-            BeginConvert(-1)
+            StartProcessing(-1)
         Else
             RestoreMinimizedWindow()
             If ShowMessageBox(Strings2.Message107(), Strings2.Message182(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = DialogResult.No Then Return
@@ -332,7 +332,7 @@ Partial Public Class MainForm
                 _audioDialogShown = False
                 dresult = ResultDialog.Rename
                 IsSentenceStart = True
-                BeginConvert(-1)
+                StartProcessing(-1)
                 ' Returning here keeps the stop-and-restart code below for the running case only.
                 Return
             End If
@@ -348,13 +348,13 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub SaveDocumentClick(ByVal sender As Object, ByVal e As EventArgs) Handles tstrpbPronunciation.Click
-        ' A click on the pronunciation toolbar button runs SaveDocument.
-        SaveDocument()
+        ' A click on the pronunciation toolbar button runs ShowPronunciationDialog.
+        ShowPronunciationDialog()
     End Sub
 
     Private Sub OpenSettingsClick(ByVal sender As Object, ByVal e As EventArgs) Handles tstrpbHelp.Click
-        ' A click on the help toolbar button runs OpenSettings.
-        OpenSettings()
+        ' A click on the help toolbar button runs OpenHelpLink.
+        OpenHelpLink()
     End Sub
 
     Private Sub ApplyVoiceSettings(ByVal sender As Object, ByVal e As EventArgs) Handles tstrpbVoice.Click

@@ -114,7 +114,7 @@ Partial Public Class MainForm
         End If
 
         ' Argument 0 selects MP3 and 1 selects WAV in ConvertDocument. The same codes are passed
-        ' to ConvertAllToAudio.
+        ' to StartProcessing.
         If start = False Or _bypassConfirm = True Then
             ConvertDocument(0) 'Mp3
         Else
@@ -201,14 +201,14 @@ Partial Public Class MainForm
                 _audioConvertMode = True
                 _autoSpeak = False
 
-                ' CheckAllOpenedFiles runs before ConvertAllToAudio(0), so the MP3 batch starts
+                ' CheckAllOpenedFiles runs before StartProcessing(0), so the MP3 batch starts
                 ' from the file list as it was just checked.
                 CheckAllOpenedFiles()
                 _audioDialogShown = False
                 dresult = ResultDialog.Rename
 
                 IsSentenceStart = True
-                ConvertAllToAudio(0)
+                StartProcessing(0)
             End If
         End If
     End Sub
@@ -225,7 +225,7 @@ Partial Public Class MainForm
             '@ stop the cancel event triggering with the same hotkey assigned to this both the event.
             If StopSpeakHotKey("cancel") = True Then Exit Sub
 
-            ' Same flow as the MP3 convert-all handler, ending in ConvertAllToAudio(1) for WAV.
+            ' Same flow as the MP3 convert-all handler, ending in StartProcessing(1) for WAV.
             ' This path does not reset _audioDialogShown before starting.
             If start = True And _bypassConfirm = False Then
                 '@ If speech is under process display the below message 
@@ -257,7 +257,7 @@ Partial Public Class MainForm
                 CheckAllOpenedFiles()
                 dresult = ResultDialog.Rename
                 IsSentenceStart = True
-                ConvertAllToAudio(1)
+                StartProcessing(1)
             End If
         End If
     End Sub
@@ -417,10 +417,10 @@ Partial Public Class MainForm
 #Region "Help Tool Strip Menu Item"
 
     ''' <summary>
-    ''' The Help menu item only calls ShowHelp.
+    ''' The Help menu item only calls OpenHelpLink.
     ''' </summary>
     Private Sub OnStatusRefreshTick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuHelpTS.Click
-        ShowHelp()
+        OpenHelpLink()
     End Sub
 #End Region
 

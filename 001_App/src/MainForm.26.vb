@@ -328,12 +328,12 @@ Partial Public Class MainForm
         End If
     End Sub
     ''' <summary>
-    ''' When idle, this starts reading through ReadFromWelcome(True); during a conversion it offers
+    ''' When idle, this starts reading through ShowQuickStartWhenVisible(True); during a conversion it offers
     ''' to stop instead.
     ''' </summary>
     Private Sub OnStopClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuQuickStart.Click
         If start = False Then
-            ReadFromWelcome(True)
+            ShowQuickStartWhenVisible(True)
         Else
             Call RestoreMinimizedWindow()
             If Me.ShowMessageBox(App.Resources2.Strings2.Message107(), App.Resources2.Strings2.Message182(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = System.Windows.Forms.DialogResult.No Then
@@ -519,7 +519,7 @@ Partial Public Class MainForm
                 GetSpeakMenuItem().Enabled = False
                 If Me.Visible Then
                     Call RestoreMinimizedWindow()
-                    Call ReadFromWelcome(False)
+                    Call ShowQuickStartWhenVisible(False)
 
                 End If
             End If
@@ -596,12 +596,12 @@ Partial Public Class MainForm
 #End Region
 #Region "File Drop Down Open"
     ''' <summary>
-    ''' Runs each time the File menu opens. The one-file check comes after multiplePostEnable, so
+    ''' Runs each time the File menu opens. The one-file check comes after UpdateMenuState, so
     ''' with a single open file Close All ends up disabled whatever that call set.
     ''' </summary>
     Private Sub OnOpenedFilesChanged(ByVal b As Object, ByVal e As EventArgs) Handles mnuFile.DropDownOpened
         RebuildRecentFilesMenu()
-        multiplePostEnable()
+        UpdateMenuState()
         If (Me.lvwOpenedFileList.Items.Count = 1) And (Me.mnuCloseAll.Enabled = True) Then
             Me.mnuCloseAll.Enabled = False
         End If

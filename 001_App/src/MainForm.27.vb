@@ -526,12 +526,12 @@ Partial Public Class MainForm
         launchItem.DropDownItems.RemoveAt(1)
         mnuFile.DropDownItems.Insert(11, launchItem)
         ' When voices are flagged missing, the download dialog opens unless the user has opted
-        ' out. HandleMissingVoices runs in either case.
+        ' out. LoadVoices runs in either case.
         If _hasMissingVoices AndAlso Not IsNothing(_missingVoiceNames) AndAlso _missingVoiceNames.Count > 0 Then
             If Not settings.doNotAskForIvonaVoice Then
                 OpenVoiceDownloaderDialog()
             End If
-            HandleMissingVoices()
+            LoadVoices()
         ElseIf _ivonaPromptPending AndAlso Not IsNothing(_missingVoiceNames) AndAlso _missingVoiceNames.Count > 0 AndAlso Not settings.doNotAskForIvonaVoice Then
             OpenVoiceDownloaderDialog()
         End If

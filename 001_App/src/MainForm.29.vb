@@ -47,23 +47,11 @@ Partial Public Class MainForm
         Return synth
     End Function
 
-    Private Function GetSynthesizer() As NChantTTS
-        Return synth
-    End Function
-
-    Private Function GetSpeechKit() As NChantTTS
-        Return synth
-    End Function
-
     Private Function GetFileFormatSettings() As NChantTTS
         Return synth
     End Function
 
     Private Function SpeechController() As NChantTTS
-        Return synth
-    End Function
-
-    Private Function _GetVoiceProperty() As NChantTTS
         Return synth
     End Function
 
@@ -171,14 +159,6 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' After the voice-download prompt at start-up: reloads the voices, so a voice installed
-    ''' meanwhile is listed and a missing saved voice is replaced by the first one.
-    ''' </summary>
-    Private Sub HandleMissingVoices()
-        LoadVoices()
-    End Sub
-
-    ''' <summary>
     ''' Rebuilds _missingVoiceNames with the downloadable voices that are not installed. True when
     ''' any is missing.
     ''' </summary>
@@ -210,13 +190,6 @@ Partial Public Class MainForm
     Private Sub ChangeSettingVoice()
         GetSpeechEngine().SetStringProperty(ChantStringProperty.Voice, settings.voice)
         pronunciationEditorList = GetCurrentVoicePronunciationList()
-    End Sub
-
-    ''' <summary>
-    ''' Step of InitializeVoices: runs the next voice test.
-    ''' </summary>
-    Private Sub RunNextVoiceTest()
-        RunVoiceTests()
     End Sub
 
     ''' <summary>
@@ -274,22 +247,6 @@ Partial Public Class MainForm
             Return False
         End If
         Return True
-    End Function
-
-    Private Function CheckTextSelection(ByVal text As String, ByVal message As String) As Boolean
-        Return IsTextValid(text, message)
-    End Function
-
-    Private Function HasTextToRead(ByVal text As String, ByVal message As String) As Boolean
-        Return IsTextValid(text, message)
-    End Function
-
-    Private Function CheckTextLimit(ByVal text As String, ByVal message As String) As Boolean
-        Return IsTextValid(text, message)
-    End Function
-
-    Private Function ValidateSelection(ByVal text As String, ByVal message As String) As Boolean
-        Return IsTextValid(text, message)
     End Function
 
     Private Function IsTextEmptyOrSpace(ByVal text As String) As Boolean
@@ -356,13 +313,6 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Speak From Cursor (menu and context menu).
-    ''' </summary>
-    Private Sub SpeakText()
-        SpeakCurrentPosition()
-    End Sub
-
-    ''' <summary>
     ''' Speaks from the cursor to the end of the document, after the purchase reminder. While a job
     ''' runs, the user may stop it, and the command runs again once it has stopped.
     ''' </summary>
@@ -397,35 +347,6 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' The speak split button's action.
-    ''' </summary>
-    Private Sub OnSpeakOptionClick(ByVal sender As Object, ByVal e As EventArgs)
-        OnPauseClick(sender, e)
-    End Sub
-
-    ''' <summary>
-    ''' Reads the selection (the word) with the current voice, for engines that take no voice tags.
-    ''' </summary>
-    Private Sub ReadWord()
-        SpeakSelection()
-    End Sub
-
-    ''' <summary>
-    ''' Re-runs the checked-files job from the given item (-1: where it stopped).
-    ''' </summary>
-    Private Sub StartReading(ByVal index As Integer)
-        StartProcessing(index)
-    End Sub
-
-    ''' <summary>
-    ''' Quick Start from the menu (True) or after the start-up delay (False, shown only when the
-    ''' quickStart setting is on).
-    ''' </summary>
-    Private Sub ReadFromWelcome(ByVal isCallFromMenu As Boolean)
-        ShowQuickStartWhenVisible(isCallFromMenu)
-    End Sub
-
-    ''' <summary>
     ''' Starts the start-up delay before Quick Start; True shows it at the next tick.
     ''' </summary>
     Private Sub startPause(ByVal immediately As Boolean)
@@ -454,14 +375,7 @@ Partial Public Class MainForm
     End Function
 
     ''' <summary>
-    ''' Syntax check of the editor markup before a text is spoken; a fault sets IsLicenseBlocked.
-    ''' </summary>
-    Private Sub TXTextControlSpeak(ByVal text As String)
-        TestSyntax(text)
-    End Sub
-
-    ''' <summary>
-    ''' As TXTextControlSpeak, for engine 4, which is handed the text as it is.
+    ''' As TestSyntax, for engine 4, which is handed the text as it is.
     ''' </summary>
     Private Sub StreamText(ByVal text As String)
         FliteText = text
@@ -721,13 +635,6 @@ Partial Public Class MainForm
     Private Sub ShowPronunciationDialog()
         If _pronunciationEditor Is Nothing OrElse _pronunciationEditor.IsDisposed Then _pronunciationEditor = New PronunciationEditor()
         OpenPronunciationEditor()
-    End Sub
-
-    ''' <summary>
-    ''' The Quick Start screen's pronunciation button.
-    ''' </summary>
-    Private Sub ShowPhoneticSpellingForm()
-        ShowPronunciationDialog()
     End Sub
 
     ''' <summary>

@@ -66,9 +66,9 @@ Partial Public Class MainForm
             End If
 
             ' Unregistered copies are limited by item count: with 4 entries the new one is added,
-            ' with 5 or more IfTrialLimitJumpOutOfRegister runs instead. And evaluates both sides.
+            ' with 5 or more ShowLimitReachedWindow runs instead. And evaluates both sides.
             If Not textSpeakerLicensor.IsRegistered And lvwOpenedFileList.Items.Count >= 5 Then
-                IfTrialLimitJumpOutOfRegister()
+                ShowLimitReachedWindow()
 
                 Exit Sub
 
@@ -358,7 +358,7 @@ Partial Public Class MainForm
                 OpenFile()
             ElseIf displayMode = QuickStart.Pronunciation Then
 
-                ShowPhoneticSpellingForm()
+                ShowPronunciationDialog()
             ElseIf displayMode = QuickStart.Setting Then
 
                 Dim dialog As New SettingsDialog
@@ -376,7 +376,7 @@ Partial Public Class MainForm
                 SetTheVoiceSettings()
             ElseIf displayMode = QuickStart.Guid Then
 
-                ShowUserGuide()
+                OpenHelpLink()
 
             End If
 

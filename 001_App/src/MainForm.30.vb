@@ -69,13 +69,6 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Replays File > Open after a run was stopped (OpenDialogAfterStop).
-    ''' </summary>
-    Private Sub ChooseFileToOpen()
-        OpenFile()
-    End Sub
-
-    ''' <summary>
     ''' True when the path names an existing file that StartFileLoad can hand to the add worker.
     ''' </summary>
     Private Function IsValidFile(ByVal filePath As String) As Boolean
@@ -222,38 +215,10 @@ Partial Public Class MainForm
     End Function
 
     ''' <summary>
-    ''' Reloads a saved Word document (SaveCurrentFile); see LoadDocument.
-    ''' </summary>
-    Private Function TryLoadDocument(ByVal filePath As String, ByVal format As String, ByVal data() As Byte) As Boolean
-        Return LoadDocument(filePath, format, data)
-    End Function
-
-    ''' <summary>
-    ''' Loads a checked Word document for a batch run; see LoadDocument.
-    ''' </summary>
-    Private Function LoadPackagedFile(ByVal filePath As String, ByVal format As String, ByVal data() As Byte) As Boolean
-        Return LoadDocument(filePath, format, data)
-    End Function
-
-    ''' <summary>
-    ''' Reloads a document saved as .dsm or .dsmd; see LoadDocument.
-    ''' </summary>
-    Private Sub LoadTextFile(ByVal filePath As String, ByVal format As String, ByVal data() As Byte)
-        LoadDocument(filePath, format, data)
-    End Sub
-
-    ''' <summary>
     ''' Writes the editor text to a text file in place.
     ''' </summary>
     Private Sub SaveTextFile(ByVal filePath As String, ByVal content As String)
         File.WriteAllText(filePath, content)
-    End Sub
-
-    ''' <summary>
-    ''' The pronunciation toolbar button: opens the pronunciation editor for the document.
-    ''' </summary>
-    Private Sub SaveDocument()
-        ShowPronunciationDialog()
     End Sub
 
     ''' <summary>
@@ -308,13 +273,6 @@ Partial Public Class MainForm
     End Function
 
     ''' <summary>
-    ''' The unregistered limit reached in Save As: the purchase reminder.
-    ''' </summary>
-    Private Sub restrictUnregisteredUsers()
-        ShowLimitReachedWindow()
-    End Sub
-
-    ''' <summary>
     ''' Makes a saved file the active document and lists it under Recent Files.
     ''' </summary>
     Private Sub changeActiveFileName(ByVal filePath As String)
@@ -342,25 +300,11 @@ Partial Public Class MainForm
     End Function
 
     ''' <summary>
-    ''' The title shown for a loaded file; the same text as its list entry.
-    ''' </summary>
-    Private Function LoadTitle(ByVal filePath As String) As String
-        Return GetFormattedTitle(filePath)
-    End Function
-
-    ''' <summary>
-    ''' The name shown in the list for a file.
-    ''' </summary>
-    Private Function GetDisplayFileName(ByVal filePath As String) As String
-        Return GetFormattedTitle(filePath)
-    End Function
-
-    ''' <summary>
     ''' Lists an added file under Recent Files and returns the name shown for it.
     ''' </summary>
     Private Function GetPreviouslyFileOpened(ByVal filePath As String) As String
         RegisterOpenedFile(filePath)
-        Return GetDisplayFileName(filePath)
+        Return GetFormattedTitle(filePath)
     End Function
 
     Private Function GetFileNameWithoutExtension(ByVal filePath As String) As String
@@ -372,21 +316,6 @@ Partial Public Class MainForm
     ''' </summary>
     Private Function GetFileNameOnly(ByVal extension As String) As String
         Return extension.TrimStart("."c).ToUpperInvariant()
-    End Function
-
-    ''' <summary>
-    ''' File sizes for the list and the add dialog, as FormatFileSize writes them.
-    ''' </summary>
-    Private Function ConvertSizeToString(ByVal size As Long) As String
-        Return FormatFileSize(size)
-    End Function
-
-    Private Function FormatSize(ByVal size As Long) As String
-        Return FormatFileSize(size)
-    End Function
-
-    Private Function FormatBytes(ByVal size As Long) As String
-        Return FormatFileSize(size)
     End Function
 
     ''' <summary>
@@ -457,9 +386,9 @@ Partial Public Class MainForm
             If Not File.Exists(filePath) OrElse lvwOpenedFileList.Items.ContainsKey(filePath) Then Continue For
             If (textSpeakerLicensor Is Nothing OrElse Not textSpeakerLicensor.IsRegistered()) AndAlso lvwOpenedFileList.Items.Count >= 5 Then Exit For
             Dim item As New ListViewItem("")
-            item.SubItems.Add(GetDisplayFileName(filePath))
+            item.SubItems.Add(GetFormattedTitle(filePath))
             item.SubItems.Add(GetFileNameOnly(Path.GetExtension(filePath)))
-            item.SubItems.Add(ConvertSizeToString(New FileInfo(filePath).Length))
+            item.SubItems.Add(FormatFileSize(New FileInfo(filePath).Length))
             item.SubItems.Add("")
             item.Tag = CreateDataStore(filePath, Nothing, False, True, Nothing, Nothing, Nothing)
             item.Name = filePath
@@ -700,10 +629,6 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ExtensionAssign(ByVal index As Integer)
-        UpdateListItem(index)
-    End Sub
-
     Private Sub refreshDisplay()
         lvwOpenedFileList.Refresh()
     End Sub
@@ -785,10 +710,6 @@ Partial Public Class MainForm
         column.fmt = CInt(lvwOpenedFileList.Columns(columnIndex).TextAlign)
         Return column
     End Function
-
-    Private Sub UpdateStatusStrip(ByVal status As String)
-        ShowStatusText(status)
-    End Sub
 
 #End Region
 

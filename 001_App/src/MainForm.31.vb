@@ -24,27 +24,6 @@ Partial Public Class MainForm
     End Property
 
     ''' <summary>
-    ''' The progress timer a stop switches off: the MP3 progress timer.
-    ''' </summary>
-    Private Function GetProgressTimer() As Timer
-        Return Mp3Timer
-    End Function
-
-    ''' <summary>
-    ''' The status-bar progress bar.
-    ''' </summary>
-    Private Function GetProgressBar() As ToolStripProgressBar
-        Return pbarProgress
-    End Function
-
-    ''' <summary>
-    ''' The toolbar Convert to Audio button.
-    ''' </summary>
-    Private Function GetConvertButton() As ToolStripButton
-        Return tstrpbConvertToAudio
-    End Function
-
-    ''' <summary>
     ''' File > Convert to Audio: converts the current document with the format chosen (0 MP3,
     ''' 1 WAV) preselected in the audio dialog, through the gates of Convert Current File.
     ''' </summary>
@@ -55,21 +34,6 @@ Partial Public Class MainForm
             settings.outputFormat = "wav"
         End If
         SpeakFromStart(Nothing, Nothing)
-    End Sub
-
-    ''' <summary>
-    ''' Converts every checked file of the list, the audio dialog opening with the format chosen
-    ''' (0 MP3, 1 WAV).
-    ''' </summary>
-    Private Sub ConvertAllToAudio(ByVal conversionIndex As Integer)
-        StartProcessing(conversionIndex)
-    End Sub
-
-    ''' <summary>
-    ''' Starts the batch over the checked files (speak or convert, as the mode flags say).
-    ''' </summary>
-    Private Sub BeginConvert(ByVal conversionIndex As Integer)
-        StartProcessing(conversionIndex)
     End Sub
 
     ''' <summary>
@@ -312,13 +276,6 @@ Partial Public Class MainForm
             settings.audioFormat = voiceSection.audioFormat
             settings.destDir = voiceSection.destDir
         End If
-    End Sub
-
-    ''' <summary>
-    ''' The audioList section holds audio output settings of the same kinds as ConvertingAudio.
-    ''' </summary>
-    Private Sub LoadAudioList(ByVal value As String)
-        LoadConvertingAudio(value)
     End Sub
 
 #End Region

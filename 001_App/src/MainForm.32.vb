@@ -7,7 +7,7 @@ Partial Public Class MainForm
 #Region "Start-up"
 
     ''' <summary>
-    ''' The one docking manager of the form; MyDockingManager and GetStatusContainer return it.
+    ''' The one docking manager of the form; MyDockingManager returns it.
     ''' </summary>
     Private dockManager As Crownwood.Magic.Docking.DockingManager
     ''' <summary>
@@ -123,13 +123,6 @@ Partial Public Class MainForm
         UpdateRegistrationUi()
     End Sub
 
-    ''' <summary>
-    ''' The window is being resized, so it is on screen: the splash screen goes.
-    ''' </summary>
-    Private Sub CloseSplashExec()
-        CloseSplashScreen()
-    End Sub
-
 #End Region
 
 #Region "Start-up delay timer"
@@ -179,10 +172,6 @@ Partial Public Class MainForm
             Return dockManager
         End Get
     End Property
-
-    Private Function GetStatusContainer() As Crownwood.Magic.Docking.DockingManager
-        Return dockManager
-    End Function
 
 #End Region
 
@@ -295,29 +284,6 @@ Partial Public Class MainForm
         UpdateMenuState()
     End Sub
 
-    Private Sub EnableMenus()
-        EnableDisableItems()
-    End Sub
-
-    Private Sub multiplePostEnable()
-        UpdateMenuState()
-    End Sub
-
-    Private Sub UpdateLocaleToolStrip(ByVal item As ToolStripItem, ByVal resources As System.ComponentModel.ComponentResourceManager, ByVal culture As System.Globalization.CultureInfo)
-        ApplySplitButtonResources(item, resources, culture)
-    End Sub
-
-    ''' <summary>
-    ''' 2 (cancel) while a reading is paused, as for the other document switches.
-    ''' </summary>
-    Private Function GetLaunchMode() As Integer
-        Return GetReaderPlayingOrPausedOrStopped()
-    End Function
-
-    Private Function FinishedApplicationBusinessAction() As Integer
-        Return GetReaderPlayingOrPausedOrStopped()
-    End Function
-
     ''' <summary>
     ''' False while files are still being added or an MP3 file is still being encoded.
     ''' </summary>
@@ -366,21 +332,6 @@ Partial Public Class MainForm
 
 #Region "Help and licence"
 
-    Private Sub ShowHelp()
-        OpenHelpLink()
-    End Sub
-
-    ''' <summary>
-    ''' The help toolbar button.
-    ''' </summary>
-    Private Sub OpenSettings()
-        ShowHelp()
-    End Sub
-
-    Private Sub ShowUserGuide()
-        ShowHelp()
-    End Sub
-
     Private Sub ShowTutorial()
         DSHelpMenu.HelpMenuHelper.OpenOnlineResourcesPage()
     End Sub
@@ -407,10 +358,6 @@ Partial Public Class MainForm
 
     Private Sub ShowPurchaseNowForm()
         ShowPurchaseReminder(Me)
-    End Sub
-
-    Private Sub IfTrialLimitJumpOutOfRegister()
-        ShowLimitReachedWindow()
     End Sub
 
     ''' <summary>
@@ -544,14 +491,6 @@ Partial Public Class MainForm
             File.AppendAllText(Path.Combine(_appDataFolder, "Error.log"), DateTime.Now.ToString("u") & " " & message & Environment.NewLine)
         Catch ex As Exception
         End Try
-    End Sub
-
-    Private Sub logError(ByVal message As String)
-        WriteLog(message)
-    End Sub
-
-    Private Sub LogMetricTestimonial(ByVal message As String)
-        WriteLog(message)
     End Sub
 
 #End Region

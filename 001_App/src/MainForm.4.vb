@@ -129,7 +129,7 @@ Partial Public Class MainForm
         ' The value of this engine property decides two things: whether the pitch prefix is
         ' subtracted from positions (value 7), and whether word length is found by searching the
         ' text (value 4) instead of being taken from the event.
-        Dim engineApi As Integer = GetSynthesizer().GetNumberProperty(CType(12, ChantNumberProperty))
+        Dim engineApi As Integer = synth.GetNumberProperty(CType(12, ChantNumberProperty))
         Dim position As Integer
         If engineApi = 7 Then
             ' Example: event position 10, ChunkStart 200, PrefixLength 15 gives editor position

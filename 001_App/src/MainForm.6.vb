@@ -68,7 +68,7 @@ Partial Public Class MainForm
             ' GetPreviouslyFileOpened. It is passed to AddOpenedFile together with the item.
             Dim previousopen As String = ""
             If start = False Then
-                GetProgressBar().Enabled = False
+                pbarProgress.Enabled = False
             End If
             _accessDeniedFiles = New List(Of String)
             _existingFiles = New List(Of String)
@@ -168,9 +168,9 @@ Partial Public Class MainForm
                             Dim filecontent1 As String = GetFileNameOnly(GetFileExtension(_addedFilePaths.Item(initFile)))
                             Dim fileadd As String = _addedFilePaths.Item(initFile)
                             ' The size shown comes from FileInfo.Length formatted by
-                            ' ConvertSizeToString. FileInfo.Length throws if the file has
+                            ' FormatFileSize. FileInfo.Length throws if the file has
                             ' vanished, and the surrounding Catch swallows that.
-                            Dim filelength As String = ConvertSizeToString(New FileInfo(_addedFilePaths.Item(initFile)).Length)
+                            Dim filelength As String = FormatFileSize(New FileInfo(_addedFilePaths.Item(initFile)).Length)
                             Dim numberv As String = ""
                             Dim numbervv As String = (initFile + 1).ToString()
                             Dim file As String = ResourceStrings.StringLookup.GetString(24406)
@@ -410,7 +410,7 @@ Partial Public Class MainForm
                             _isFileAddOpen = True
                             Dim fileinfo As FileInfo = New FileInfo(_addedFilePaths.Item(initFile))
                             item.ImageIndex = GetExtensionIconIndex(_addedFilePaths.Item(initFile))
-                            item.SubItems.Add(ConvertSizeToString(fileinfo.Length))
+                            item.SubItems.Add(FormatFileSize(fileinfo.Length))
                             item.SubItems.Add("")
                             ' The item and previousopen are handed to AddOpenedFile through
                             ' Invoke, so adding to the list happens on the UI thread.
@@ -438,7 +438,7 @@ Partial Public Class MainForm
                 Else
                     triggedHTML.Invoke()
                 End If
-                GetProgressBar().Enabled = False
+                pbarProgress.Enabled = False
             Next
             _openingDroppedFiles = False
             Try
@@ -620,7 +620,7 @@ Partial Public Class MainForm
         Try
             txControlEditor.ClearUndo()
             LoadDefault()
-            GetProgressBar().Enabled = False
+            pbarProgress.Enabled = False
             _isFileAddOpen = False
             ShowStatusText(App.Resources2.Strings2.Message178())
             _noWaitMode = False
@@ -659,7 +659,7 @@ Partial Public Class MainForm
     Private Sub ShowLoadError(ByVal message As String)
         _addDialogWindow.Opacity = 0.01
         RestoreMinimizedWindow()
-        If GetSpeechKit().GetNumberProperty(CType(12, Chant.Shared.ChantNumberProperty)) = 4 Then
+        If synth.GetNumberProperty(CType(12, Chant.Shared.ChantNumberProperty)) = 4 Then
             ShowMessageBox(App.Resources2.Strings2.Message133(), App.Resources2.Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
         Else
             ShowMessageBox(App.Resources2.Strings2.Message171(), App.Resources2.Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)

@@ -131,7 +131,7 @@ Partial Public Class MainForm
                 ' Inserting at the saved index keeps the list order, since the old item at that
                 ' position was just removed.
                 lvwOpenedFileList.Items.Insert(index, newItem)
-                filename = GetDisplayFileName(_currentFilePath)
+                filename = GetFormattedTitle(_currentFilePath)
                 newItem.SubItems.Add(filename)
                 Try
                     ' A new DataStore is built only when an old entry was found, and it carries
@@ -175,7 +175,7 @@ Partial Public Class MainForm
 
                     ElseIf ContentType(_currentFilePath).Equals(ResourceStrings.StringLookup.GetString(23796)) Then
                         If Not start Then
-                            If Not TryLoadDocument(_currentFilePath, ResourceStrings.StringLookup.GetString(25196), Nothing) Then
+                            If Not LoadDocument(_currentFilePath, ResourceStrings.StringLookup.GetString(25196), Nothing) Then
                                 RestoreMinimizedWindow()
                                 ShowMessageBox(Strings2.Message145(), Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
                             End If
@@ -184,7 +184,7 @@ Partial Public Class MainForm
 
                     ElseIf ContentType(_currentFilePath).Equals(ResourceStrings.StringLookup.GetString(23808)) Then
                         If Not start Then
-                            If Not TryLoadDocument(_currentFilePath, ResourceStrings.StringLookup.GetString(25206), Nothing) Then
+                            If Not LoadDocument(_currentFilePath, ResourceStrings.StringLookup.GetString(25206), Nothing) Then
                                 RestoreMinimizedWindow()
                                 ShowMessageBox(Strings2.Message145(), Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
                             End If
@@ -202,7 +202,7 @@ Partial Public Class MainForm
                 ' Reads the size again after the save so the size column shows the new length. The
                 ' converted-file column stays blank unless the linked converted file still exists.
                 info = New FileInfo(_currentFilePath)
-                newItem.SubItems.Add(FormatSize(info.Length))
+                newItem.SubItems.Add(FormatFileSize(info.Length))
                 If IsNothing(datatore) Then
                     newItem.SubItems.Add("")
                 Else
@@ -371,7 +371,7 @@ Partial Public Class MainForm
 
         ' The progress timer is turned off before the engine is stopped, and the controls are
         ' reset last.
-        GetProgressTimer().Enabled = False
+        Mp3Timer.Enabled = False
         HasPlaybackOffset = False
         GetSpeechEngine().StopPlayback()
         ResetPlaybackControls()

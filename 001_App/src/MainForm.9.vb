@@ -68,7 +68,7 @@ Partial Public Class MainForm
         ' The button is disabled only when nothing is running. A click during a running conversion
         ' therefore reaches the TogglePause branch instead.
         If Not start Then
-            GetConvertButton().Enabled = False
+            tstrpbConvertToAudio.Enabled = False
         End If
 
         CurrentHeading = String.Empty

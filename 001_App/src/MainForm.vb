@@ -13,7 +13,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private _currentFilePath As String
     ''' <summary>
-    ''' Set to True by FindAndSelectPage just before it restarts reading with StartReading(-1).
+    ''' Set to True by FindAndSelectPage just before it restarts reading with StartProcessing(-1).
     ''' </summary>
     Private _audioConvertMode As Boolean
     ''' <summary>
@@ -414,7 +414,7 @@ Partial Public Class MainForm
                 Dim voicechdele As New ChangeVoiceDelegate(AddressOf ChangeSettingVoice)
                 Me.Invoke(voicechdele)
 
-                Dim test As New ExitHandler(AddressOf RunNextVoiceTest)
+                Dim test As New ExitHandler(AddressOf RunVoiceTests)
                 Me.Invoke(test)
 
                 Exit Sub
@@ -530,7 +530,7 @@ Partial Public Class MainForm
                 _isInitializing = False
                 stopped = False
                 _audioConvertMode = True
-                StartReading(-1)
+                StartProcessing(-1)
                 Exit Sub
             End If
 
@@ -759,7 +759,7 @@ Partial Public Class MainForm
         ' direct call prompts again.
         Dim x As Boolean = _speakFromThread
         _speakFromThread = False
-        If HasTextToRead(txControlEditor.Text, StringLookup.GetString(22308)) Then
+        If IsTextValid(txControlEditor.Text, StringLookup.GetString(22308)) Then
             If cboSpeakingVoice.Items.Count = 0 Then
                 Call ShowNoVoicesWarning()
                 Exit Sub

@@ -61,7 +61,7 @@ Public Class ToolsJobsTests
                       choose(CType(dialog, SettingsDialog))
                       Click(dialog, "btnOK")
                   End Sub, Sub() [Call](form, "OnRefreshAndShrinkClick"))
-        Assert.True(PumpUntil(Function() form.Text <> "before", 10))
+        Assert.True(PumpUntil(Function() form.Text <> "before"))
     End Sub
 
     Private Shared Function Find(Of T As Control)(ByVal parent As Control) As IEnumerable(Of T)
@@ -125,7 +125,7 @@ Public Class ToolsJobsTests
         Using form As MainForm = NewForm(True)
             [Call](form, "LoadReminder", document)
             Dim editor As Control = CType(Member(form, "txControlEditor"), Control)
-            Assert.True(PumpUntil(Function() editor.Text.Contains("Time to read this."), 10))
+            Assert.True(PumpUntil(Function() editor.Text.Contains("Time to read this.")))
         End Using
     End Sub
 
@@ -144,7 +144,7 @@ Public Class ToolsJobsTests
             Assert.True(CType(Member(form, "mnuFullScreen"), ToolStripMenuItem).Checked)
             [Call](form, "OnStatusBarMouseUp", Nothing, New MouseEventArgs(MouseButtons.None, 0, 10, 900, 0))
             Assert.True(bar.Visible)
-            Assert.True(PumpUntil(Function() Not bar.Visible, 10))
+            Assert.True(PumpUntil(Function() Not bar.Visible))
             [Call](form, "OnStopClick2")
             Assert.True(bar.Visible)
             Assert.False(CType(Member(form, "tstrpbFullScreen"), ToolStripButton).Checked)

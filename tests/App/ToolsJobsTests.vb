@@ -125,7 +125,11 @@ Public Class ToolsJobsTests
         Using form As MainForm = NewForm(True)
             [Call](form, "LoadReminder", document)
             Dim editor As Control = CType(Member(form, "txControlEditor"), Control)
-            Assert.True(PumpUntil(Function() editor.Text.Contains("Time to read this.")))
+            ' The entry is shown when the window is idle; Mono's DoEvents does not always say so.
+            Assert.True(PumpUntil(Function()
+                                      Application.RaiseIdle(EventArgs.Empty)
+                                      Return editor.Text.Contains("Time to read this.")
+                                  End Function))
         End Using
     End Sub
 

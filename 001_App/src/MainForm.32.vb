@@ -69,9 +69,8 @@ Partial Public Class MainForm
         XmlRead()
         FillMissingSettings()
         DockEditorPanel()
-        If File.Exists(_defaultXmlPath) Then RegisterConfiguredHotKeys()
         ' Without a settings file OnFormLoad lists no voices (it does when LoadHotKeys finds one).
-        If Not File.Exists(_defaultXmlPath) Then MenuVoicesSub()
+        If File.Exists(_defaultXmlPath) Then RegisterConfiguredHotKeys() Else MenuVoicesSub()
         languageSelected = System.Threading.Thread.CurrentThread.CurrentUICulture.Name
         If Not String.IsNullOrEmpty(settings.uiLanguage) Then ApplyLanguage(settings.uiLanguage)
 

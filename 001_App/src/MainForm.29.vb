@@ -128,8 +128,8 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Fills voicesAvailable, voiceAvailableFullName and the voice combo box with the engine's
-    ''' voices, then shows the voice in settings. With its voices listed the form takes commands
-    ''' (_isLoaded).
+    ''' voices, then shows the voice in settings and hands it, with its volume and speed, to the
+    ''' engine. With its voices listed the form takes commands (_isLoaded).
     ''' </summary>
     Private Sub LoadVoices()
         voicesAvailable = New List(Of String)
@@ -142,6 +142,7 @@ Partial Public Class MainForm
             cboSpeakingVoice.Items.Add(New DSComboBox.DSComboBoxItem(name))
         Next
         If cboSpeakingVoice.Items.Count > 0 Then LoadVoiceSettings()
+        ApplyVoiceSettings()
         _isLoaded = True
     End Sub
 

@@ -1233,6 +1233,7 @@ Partial Public Class MainForm
         '
         resources.ApplyResources(Me.txControlEditor, "txControlEditor")
         Me.txControlEditor.AllowDrop = True
+        Me.txControlEditor.ButtonBar = Me.buttonBar
         Me.txControlEditor.DocumentTargetMarkers = True
         Me.txControlEditor.Name = "txControlEditor"
         Me.txControlEditor.PageMargins.Bottom = 79

@@ -390,6 +390,19 @@ Public Class DocumentJobsTests
     End Sub
 
     ''' <summary>
+    ''' The button bar above the editor works from the start, before any reading: its Bold button
+    ''' bolds the selection.
+    ''' </summary>
+    <Fact>
+    Public Sub ButtonBarFormatsTheSelectionFromTheStart()
+        Using form As MainForm = ShownForm("Format")
+            Editor(form).Select(0, 6)
+            CType(Member(form, "buttonBar"), ToolStrip).Items(0).PerformClick()
+            Assert.True(Editor(form).Selection.Bold)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The list: a click on the first header checks every file and a second unchecks them; an
     ''' entry is checked alone from its box.
     ''' </summary>

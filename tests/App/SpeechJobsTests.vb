@@ -228,6 +228,31 @@ Public Class SpeechJobsTests
     End Sub
 
     ''' <summary>
+    ''' Speed and volume kept in the settings file reach the engine at start, before a slider is
+    ''' touched: the first Speak reads with them.
+    ''' </summary>
+    <Fact>
+    Public Sub SavedSpeedAndVolumeReachTheEngineAtStart()
+        Dim config As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName()))
+        Try
+            Using saved As New MainForm()
+                CType(Member(saved, "settings"), Object).speed = 5
+                CType(Member(saved, "settings"), Object).volume = 30
+                CallOn(saved, "WriteSettingsToXmlFile")
+            End Using
+            NewForm(Words)
+        Finally
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config)
+        End Try
+        WithAnswers(Sub() Click(_form, "mnuSpeakCurrentFile"), DialogResult.Retry)
+        Assert.Equal(Words, Spoken(_form))
+        Assert.Equal(5, Engine(_form).GetNumberProperty(ChantNumberProperty.Speed))
+        Assert.Equal(30, Engine(_form).GetNumberProperty(ChantNumberProperty.Volume))
+        CallOn(_form, "StopConversion", False)
+    End Sub
+
+    ''' <summary>
     ''' A voice whose playback fails is reported by the corrupt-voice dialog; its OK opens the Voice
     ''' dialog to choose another.
     ''' </summary>

@@ -500,8 +500,8 @@ Partial Public Class MainForm
     ''' Updates the data stored with the current item of the opened files list.
     ''' </summary>
     Private Sub UpdateListItemData(ByVal status As ConvertStatus, Optional ByVal sourceFile As String = "", Optional ByVal convertedFile As String = "", Optional ByVal isCloned As Boolean = False, Optional ByVal hasError As Boolean = False, Optional ByVal content As Byte() = Nothing, Optional ByVal fileList As List(Of String) = Nothing)
-        ' Can run off the UI thread: the selected item is read and written back through Invoke. If
-        ' nothing is selected (Nothing item or index -1), nothing changes. Opened stores the
+        ' Can run off the UI thread: the selected item (else the one shown) is read and written back
+        ' through Invoke. Without one (Nothing item or index -1), nothing changes. Opened stores the
         ' source path. Split replaces FileList with fileList. Converted stores the output path and
         ' drops FileList. Any other status writes the data back unchanged.
         Dim index As Integer

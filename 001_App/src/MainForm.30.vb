@@ -599,11 +599,13 @@ Partial Public Class MainForm
     End Function
 
     ''' <summary>
-    ''' The selected entry with its index; index -1 and no item when nothing is selected.
+    ''' The selected entry with its index, else the entry shown in the editor; index -1 and no
+    ''' item when there is neither.
     ''' </summary>
     Private Function GetSelectedListItem() As ListItemEntry
         Dim entry As ListItemEntry
         entry.Index = GetSelectedItemIndex()
+        If entry.Index = -1 Then entry.Index = GetNewFileIndex()
         If entry.Index <> -1 Then entry.Item = lvwOpenedFileList.Items(entry.Index)
         Return entry
     End Function

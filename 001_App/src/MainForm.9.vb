@@ -324,8 +324,10 @@ Partial Public Class MainForm
             Dim strText As String
             ChunkStart = 0
 
-            ' Need to make sure that speaking is false
+            ' Need to make sure that speaking is false, and that a stop of an earlier run is not
+            ' taken for a stop of this one
             speak = False
+            stopped = False
             IsSpeakingSelection = False
             ResumeFromStart = False
 

@@ -387,10 +387,12 @@ Public Class ConversionJobsTests
 
     ''' <summary>
     ''' Speak > Stop during a conversion asks through StopConversionProcess; Yes stops it, leaves
-    ''' no output and the window idle.
+    ''' no output and the window idle. In a session an unregistered start leaves initializing, the
+    ''' next conversion writes its file.
     ''' </summary>
     <Fact>
-    Public Sub StopDuringAConversionLeavesNoOutput()
+    Public Sub StopDuringAConversionLeavesNoOutputAndTheNextConverts()
+        _form.Invoke(New MethodInvoker(Sub() GetType(MainForm).GetField("_isInitializing", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(_form, True)))
         Type(String.Join(" ", Enumerable.Repeat(Short_, 200)))
         ' The stand-in converts in well under a second; a try whose conversion ended before the
         ' prompt was answered proves nothing and is repeated.
@@ -421,6 +423,27 @@ Public Class ConversionJobsTests
         Next
         Assert.True(stoppedWhileConverting)
         Assert.False(File.Exists(Output(25360)))
+        Type(Short_)
+        Run("OnPlaySecondaryClick", Nothing, EventArgs.Empty)
+        WaitFor(Output(25360))
+    End Sub
+
+    ''' <summary>
+    ''' A new document converted while its entry (bold, current) is not selected, as File > New or
+    ''' File > Close All (which ends in a new document) leave it, plays from the list's context menu
+    ''' (the right-click that opens the menu selects the entry).
+    ''' </summary>
+    <Fact>
+    Public Sub ConvertedNewDocumentPlaysFromTheList()
+        Type("")
+        Run("OnResetDocumentClick", Nothing, EventArgs.Empty)
+        Type(Short_)
+        Run("OnPlaySecondaryClick", Nothing, EventArgs.Empty)
+        WaitFor(Output(25360))
+        Dim list As ListView = CType(_form.Controls.Find("lvwOpenedFileList", True)(0), ListView)
+        _form.Invoke(New MethodInvoker(Sub() list.Items(CInt(Field("_currentFileIndex"))).Selected = True))
+        Run("OnPlayConvertedFileClick", Nothing, EventArgs.Empty)
+        Assert.Contains("Media_Player", _seen)
     End Sub
 
     ''' <summary>

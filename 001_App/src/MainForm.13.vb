@@ -419,8 +419,9 @@ Partial Public Class MainForm
                 Me.Refresh()
             End If
             ' Opacity is set to 1 both here and in the Catch, so the form ends fully opaque even
-            ' if closing the splash screen fails.
-            Me.Opacity = 1
+            ' if closing the splash screen fails. Here only when it is not 1 yet: under Mono each
+            ' setting restyles the window, which raises Resize again while it is minimized.
+            If Me.Opacity <> 1 Then Me.Opacity = 1
         Catch exception As Exception
             Me.Opacity = 1
         End Try

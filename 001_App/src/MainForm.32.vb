@@ -387,8 +387,12 @@ Partial Public Class MainForm
         If e.CloseReason = CloseReason.UserClosing AndAlso Not _exitRequested AndAlso settings IsNot Nothing AndAlso settings.onCloseMinimize Then
             e.Cancel = True
             AppState.SpeechSession.LastWindowState = WindowState
-            WindowState = FormWindowState.Minimized
+            ' Hidden first, and raised and lowered while hidden: under Mono a hidden window reports
+            ' the state it had when shown until its window state changes, then the one set last.
             Visible = False
+            TopMost = True
+            TopMost = False
+            WindowState = FormWindowState.Minimized
             NotifyIconMain.Visible = True
             Return
         End If

@@ -293,22 +293,28 @@ Public Class ToolsJobsTests
     End Sub
 
     ''' <summary>
-    ''' Closing hides the window in the tray when the settings say so; the tray menu then offers
-    ''' the restore item and a double-click on the icon restores the window.
+    ''' With close-to-tray chosen in Tools > Settings, closing the shown window hides it in the
+    ''' tray; the tray menu then offers Open, which brings it back, and so does a double-click on
+    ''' the icon.
     ''' </summary>
     <Fact>
-    Public Sub CloseToTrayAndDoubleClickRestores()
-        Using form As MainForm = NewForm()
-            form.settings.onCloseMinimize = True
-            Dim closing As New FormClosingEventArgs(CloseReason.UserClosing, False)
-            [Call](form, "OnMainFormClosing", form, closing)
-            Assert.True(closing.Cancel)
-            Assert.False(form.Visible)
-            Assert.True(CType(Member(form, "NotifyIconMain"), NotifyIcon).Visible)
-            [Call](form, "OnTrayMenuOpening", Nothing, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
-            Assert.True(CType(Member(form, "cmnuSystemTray"), ContextMenuStrip).Items(2).Enabled)
-            [Call](form, "OnTrayIconMouseClick", Nothing, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
-            Assert.True(form.Visible)
+    Public Sub CloseToTrayChosenInSettingsAndTrayRestores()
+        Using form As MainForm = NewForm(True)
+            ChangeSettings(form, Sub(dialog) Find(Of CheckBox)(dialog).First(Function(c) c.Name = "chkCloseMinimize").Checked = True)
+            Assert.True(form.settings.onCloseMinimize)
+            For Each restore As Action In {Sub()
+                                               [Call](form, "OnTrayMenuOpening", Nothing, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
+                                               Assert.True(CType(Member(form, "OpenToolStripMenuItem"), ToolStripItem).Enabled)
+                                               CType(Member(form, "OpenToolStripMenuItem"), ToolStripItem).PerformClick()
+                                           End Sub,
+                                           Sub() [Call](form, "OnTrayIconMouseClick", Nothing, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))}
+                form.Close()
+                PumpUntil(Function() False, 1)
+                Assert.False(form.IsDisposed OrElse form.Visible)
+                Assert.True(CType(Member(form, "NotifyIconMain"), NotifyIcon).Visible)
+                restore()
+                Assert.True(form.Visible)
+            Next
         End Using
     End Sub
 

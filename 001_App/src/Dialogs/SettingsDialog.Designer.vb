@@ -6,6 +6,7 @@ Partial Class SettingsDialog
         Me.lblLanguage = New System.Windows.Forms.Label
         Me.cbxLanguage = New System.Windows.Forms.ComboBox
         Me.chkHighlightWord = New System.Windows.Forms.CheckBox
+        Me.chkCloseMinimize = New System.Windows.Forms.CheckBox
         Me.btnOK = New System.Windows.Forms.Button
         Me.btnCancel = New System.Windows.Forms.Button
         Me.SuspendLayout()
@@ -31,9 +32,16 @@ Partial Class SettingsDialog
         Me.chkHighlightWord.Size = New System.Drawing.Size(276, 20)
         Me.chkHighlightWord.Text = "Highlight the word being spoken"
         '
+        'chkCloseMinimize
+        '
+        Me.chkCloseMinimize.Location = New System.Drawing.Point(12, 68)
+        Me.chkCloseMinimize.Name = "chkCloseMinimize"
+        Me.chkCloseMinimize.Size = New System.Drawing.Size(276, 20)
+        Me.chkCloseMinimize.Text = "Close to the tray"
+        '
         'btnOK
         '
-        Me.btnOK.Location = New System.Drawing.Point(122, 72)
+        Me.btnOK.Location = New System.Drawing.Point(122, 98)
         Me.btnOK.Name = "btnOK"
         Me.btnOK.Size = New System.Drawing.Size(80, 26)
         Me.btnOK.Text = "OK"
@@ -41,7 +49,7 @@ Partial Class SettingsDialog
         'btnCancel
         '
         Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.btnCancel.Location = New System.Drawing.Point(208, 72)
+        Me.btnCancel.Location = New System.Drawing.Point(208, 98)
         Me.btnCancel.Name = "btnCancel"
         Me.btnCancel.Size = New System.Drawing.Size(80, 26)
         Me.btnCancel.Text = "Cancel"
@@ -50,10 +58,11 @@ Partial Class SettingsDialog
         '
         Me.AcceptButton = Me.btnOK
         Me.CancelButton = Me.btnCancel
-        Me.ClientSize = New System.Drawing.Size(300, 110)
+        Me.ClientSize = New System.Drawing.Size(300, 136)
         Me.Controls.Add(Me.lblLanguage)
         Me.Controls.Add(Me.cbxLanguage)
         Me.Controls.Add(Me.chkHighlightWord)
+        Me.Controls.Add(Me.chkCloseMinimize)
         Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.btnCancel)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
@@ -68,6 +77,7 @@ Partial Class SettingsDialog
     Friend WithEvents lblLanguage As System.Windows.Forms.Label
     Friend WithEvents cbxLanguage As System.Windows.Forms.ComboBox
     Friend WithEvents chkHighlightWord As System.Windows.Forms.CheckBox
+    Friend WithEvents chkCloseMinimize As System.Windows.Forms.CheckBox
     Friend WithEvents btnOK As System.Windows.Forms.Button
     Friend WithEvents btnCancel As System.Windows.Forms.Button
 End Class

@@ -1,8 +1,8 @@
 ''' <summary>
-''' The application settings: the language of the user interface and whether the spoken word is
-''' highlighted. The languages are offered by name and LanguageSelected gives the culture code of
-''' the one chosen, in the pairs the main form's MapLanguageCode uses; on OK the highlight choice
-''' goes into the main form's settings.
+''' The application settings: the language of the user interface, whether the spoken word is
+''' highlighted and whether closing the window hides it in the tray. The languages are offered by
+''' name and LanguageSelected gives the culture code of the one chosen, in the pairs the main form's
+''' MapLanguageCode uses; on OK the highlight and tray choices go into the main form's settings.
 ''' </summary>
 Public Class SettingsDialog
 
@@ -22,6 +22,7 @@ Public Class SettingsDialog
         Next
         If cbxLanguage.SelectedIndex < 0 Then cbxLanguage.SelectedIndex = 0
         chkHighlightWord.Checked = _main.settings.highlightWord
+        chkCloseMinimize.Checked = _main.settings.onCloseMinimize
     End Sub
 
     ''' <summary>
@@ -35,6 +36,7 @@ Public Class SettingsDialog
 
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
         _main.settings.highlightWord = chkHighlightWord.Checked
+        _main.settings.onCloseMinimize = chkCloseMinimize.Checked
         DialogResult = DialogResult.OK
     End Sub
 

@@ -4,7 +4,8 @@ Imports System.Threading
 ''' <summary>
 ''' Runs StartupApp.SingleInstanceApplication.Main with the probe's arguments, closes any other
 ''' window that start-up opens, and prints one line per part of the main window once it is visible;
-''' given a file, prints the editor's text once the main window lists the file instead.
+''' given a file, prints the editor's text once the main window lists the file instead. With
+''' PROBE_LAUNCH set, clicks the first entry of File > Launch before printing.
 ''' </summary>
 Module Probe
 
@@ -33,6 +34,7 @@ Module Probe
                 End If
             ElseIf form IsNot Nothing AndAlso form.IsHandleCreated AndAlso CBool(form.Invoke(Function() form.Visible)) Then
                 Thread.Sleep(2000)
+                If Environment.GetEnvironmentVariable("PROBE_LAUNCH") IsNot Nothing Then form.Invoke(Sub() CType(form.Controls.Find("MnuMain", True)(0), MenuStrip).Items.OfType(Of ToolStripMenuItem)().First().DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(i) i.Text = "Launch").DropDownItems(0).PerformClick())
                 Console.WriteLine(CStr(form.Invoke(Function() Describe(form))))
                 Environment.Exit(0)
             End If

@@ -59,6 +59,20 @@ Public Class SpeechJobsTests
                                     End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Runs the job with the settings folder (ApplicationData) in a new, empty folder; the forms it
+    ''' makes keep their paths in it.
+    ''' </summary>
+    Private Shared Sub InNewSettingsFolder(ByVal job As Action)
+        Dim config As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName()))
+        Try
+            job()
+        Finally
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config)
+        End Try
+    End Sub
+
     Private Shared Function IsSpeaking(ByVal form As MainForm) As Boolean
         Return CBool(Member(form, "start"))
     End Function
@@ -233,18 +247,14 @@ Public Class SpeechJobsTests
     ''' </summary>
     <Fact>
     Public Sub SavedSpeedAndVolumeReachTheEngineAtStart()
-        Dim config As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName()))
-        Try
-            Using saved As New MainForm()
-                CType(Member(saved, "settings"), Object).speed = 5
-                CType(Member(saved, "settings"), Object).volume = 30
-                CallOn(saved, "WriteSettingsToXmlFile")
-            End Using
-            NewForm(Words)
-        Finally
-            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config)
-        End Try
+        InNewSettingsFolder(Sub()
+                                Using saved As New MainForm()
+                                    CType(Member(saved, "settings"), Object).speed = 5
+                                    CType(Member(saved, "settings"), Object).volume = 30
+                                    CallOn(saved, "WriteSettingsToXmlFile")
+                                End Using
+                                NewForm(Words)
+                            End Sub)
         WithAnswers(Sub() Click(_form, "mnuSpeakCurrentFile"), DialogResult.Retry)
         Assert.Equal(Words, Spoken(_form))
         Assert.Equal(5, Engine(_form).GetNumberProperty(ChantNumberProperty.Speed))
@@ -298,13 +308,7 @@ Public Class SpeechJobsTests
     ''' </summary>
     <Fact>
     Public Sub FirstRunListsTheVoices()
-        Dim config As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName()))
-        Try
-            _form = New MainForm()
-        Finally
-            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config)
-        End Try
+        InNewSettingsFolder(Sub() _form = New MainForm())
         Assert.NotEqual(0, CType(Member(_form, "cboSpeakingVoice"), ComboBox).Items.Count)
     End Sub
 

@@ -17,6 +17,7 @@ Public Class ConversionJobsTests
     Private _overwrite As DialogResult = DialogResult.Yes
     Private _renameTo As String = ""
     Private _stopped As Boolean
+    Private _playable As Boolean
     Private _ui As Thread
     Private _answerer As Thread
 
@@ -129,6 +130,9 @@ Public Class ConversionJobsTests
                                                               Case "FileAddDialog"
                                                               Case "StopConversionProcess"
                                                                   Buttons(open).First(Function(b) b.DialogResult = DialogResult.Yes).PerformClick()
+                                                              Case "Media_Player"
+                                                                  _playable = CType(open.Controls.Find("btnPlay", True)(0), Button).Enabled
+                                                                  open.Close()
                                                               Case Else
                                                                   Dim later As Button = Buttons(open).FirstOrDefault(Function(b) b.DialogResult = DialogResult.Retry)
                                                                   If later IsNot Nothing Then later.PerformClick() Else open.Close()
@@ -448,7 +452,7 @@ Public Class ConversionJobsTests
 
     ''' <summary>
     ''' File > Play Audio lists the converted files when the File menu opens; a click opens the
-    ''' media player on it.
+    ''' media player on it, which reads the file under its default name and can play it.
     ''' </summary>
     <Fact>
     Public Sub PlayAudioMenuOpensTheConvertedFile()
@@ -464,6 +468,7 @@ Public Class ConversionJobsTests
             Thread.Sleep(100)
         Loop Until _seen.Contains("Media_Player") OrElse Date.Now > deadline
         Assert.Contains("Media_Player", _seen)
+        Assert.True(_playable)
     End Sub
 
     ''' <summary>

@@ -11,10 +11,19 @@ Public Class PlaybackClock
     Private ReadOnly _watch As New Stopwatch()
 
     ''' <summary>
-    ''' Reads the duration of the audio file; a file TagLib can't read throws.
+    ''' Reads the duration of the audio file; a file whose name TagLib can't place is read by its
+    ''' content, as WAV when it starts with RIFF, else as MP3. A file TagLib can't read throws.
     ''' </summary>
     Public Sub New(ByVal filePath As String)
-        _duration = TagLib.File.Create(filePath).Properties.Duration
+        Try
+            _duration = TagLib.File.Create(filePath).Properties.Duration
+        Catch ex As TagLib.UnsupportedFormatException
+            Dim head(3) As Byte
+            Using stream As IO.FileStream = IO.File.OpenRead(filePath)
+                stream.Read(head, 0, head.Length)
+            End Using
+            _duration = TagLib.File.Create(filePath, If(Text.Encoding.ASCII.GetString(head) = "RIFF", "taglib/wav", "taglib/mp3"), TagLib.ReadStyle.Average).Properties.Duration
+        End Try
     End Sub
 
     Public Sub Start()

@@ -37,10 +37,14 @@ Partial Public Class MainForm
             speechText = speechText.Substring(speechText.LastIndexOf(ResourceStrings.StringLookup.GetString(20658)))
             If speechText.Contains(ResourceStrings.StringLookup.GetString(13444)) Then
                 speechText = speechText.Substring(0, speechText.IndexOf(ResourceStrings.StringLookup.GetString(13444)) + 1)
-                speechText = speechText.Substring(speechText.LastIndexOf(ResourceStrings.StringLookup.GetString(25618)))
+                If speechText.Contains(ResourceStrings.StringLookup.GetString(25618)) Then
+                    speechText = speechText.Substring(speechText.LastIndexOf(ResourceStrings.StringLookup.GetString(25618)))
+                End If
                 ' Starts at index 1 to skip the first character of the substring taken from the
-                ' last 25618 match.
-                voiceName = speechText.Substring(1, speechText.IndexOf(ResourceStrings.StringLookup.GetString(10760)) - 1)
+                ' last 25618 match; the name needs a 10760 token after that.
+                If speechText.StartsWith(ResourceStrings.StringLookup.GetString(25618)) AndAlso speechText.IndexOf(ResourceStrings.StringLookup.GetString(10760)) > 0 Then
+                    voiceName = speechText.Substring(1, speechText.IndexOf(ResourceStrings.StringLookup.GetString(10760)) - 1)
+                End If
                 If Not voicesAvailable.Contains(voiceName) Then
                     voiceName = String.Empty
                 End If

@@ -400,6 +400,7 @@ Partial Public Class MainForm
             If IsNothing(regKey.GetValue("Chant Text Speaker")) = False Then
                 regKey.DeleteValue("Chant Text Speaker")
             End If
+            regKey.Close()
         Catch ex As Exception
             ' Registry errors are reported with the form's caption rather than stopping the
             ' caller.
@@ -442,10 +443,11 @@ Partial Public Class MainForm
                 xtw.WriteEndElement()
                 xtw.WriteEndDocument()
                 xtw.Close()
-            Catch
+            Catch ex As Exception
+                ShowErrorReporter(ex, Me.Name)
             Finally
                 ' The writer is closed here as well, so the file handle is released even when a
-                ' write fails; the empty Catch means such failures leave no trace.
+                ' write fails, which is reported.
                 If Not IsNothing(xtw) Then
                     xtw.Close()
                     xtw = Nothing

@@ -301,6 +301,7 @@ Partial Public Class MainForm
             ' Reached only when pathName does not exist.
             ShowMessageBox(Strings2.Message131() & " " & Strings2.Message128(), Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
         Catch exception As Exception
+            ShowErrorReporter(exception, Me.Name)
         End Try
     End Sub 'OpenFileExternally
 

@@ -36,8 +36,8 @@ Partial Public Class MainForm
             txAfterCursor = tx.Substring(iStart).ToLower
 
             ' The whole pattern chain runs only when the string from GetString(3560) occurs
-            ' somewhere before the caret. Otherwise control goes to the ElseIf that checks the
-            ' text after the caret.
+            ' somewhere before the caret. Then, when no branch has selected, the If after it checks
+            ' the text after the caret.
             If txBeforeCursor.Contains(ResourceStrings.StringLookup.GetString(3560)) Then
 
                 ' lastLinkTag runs from the last occurrence of the 3560 string up to the caret, so
@@ -179,12 +179,13 @@ Partial Public Class MainForm
 
                 ElseIf lastLinkTag = ResourceStrings.StringLookup.GetString(910) Then
                     ' This branch has no StartsWith test. Any 934 string after the caret is
-                    ' enough, and the selection ends exactly at the end of that 934 string, with
-                    ' no extra length.
+                    ' enough, and the selection ends exactly at the end of that 934 string; the
+                    ' extra length is the whole 910 tag before the caret.
                     If txAfterCursor.Contains(ResourceStrings.StringLookup.GetString(934).ToLower) Then
-                        ' Example: 934 found 8 characters past the caret with length 4 gives a
-                        ' length of 8 + 4 = 12, counted from the 3560 occurrence.
-                        txControlEditor.Select(txBeforeCursor.LastIndexOf(ResourceStrings.StringLookup.GetString(3560)), txAfterCursor.IndexOf(ResourceStrings.StringLookup.GetString(934).ToLower) + ResourceStrings.StringLookup.GetString(934).Length)
+                        ' Example: a 910 tag of length 6, and 934 found 8 characters past the
+                        ' caret with length 4, give a length of 6 + 8 + 4 = 18, counted from the
+                        ' 3560 occurrence.
+                        txControlEditor.Select(txBeforeCursor.LastIndexOf(ResourceStrings.StringLookup.GetString(3560)), txAfterCursor.IndexOf(ResourceStrings.StringLookup.GetString(934).ToLower) + ResourceStrings.StringLookup.GetString(934).Length + ResourceStrings.StringLookup.GetString(910).Length)
                         SelectWholeSentence(False)
                         Exit Sub
                     End If
@@ -289,9 +290,10 @@ Partial Public Class MainForm
 
                 End If
 
-            ElseIf txAfterCursor.TrimStart.StartsWith(ResourceStrings.StringLookup.GetString(910), StringComparison.InvariantCultureIgnoreCase) Then
-                ' This is reached only when no 3560 string occurs before the caret. The TrimStart
-                ' in the test above lets leading whitespace come before the 910 string.
+            End If
+            If txAfterCursor.TrimStart.StartsWith(ResourceStrings.StringLookup.GetString(910), StringComparison.InvariantCultureIgnoreCase) Then
+                ' This is reached also when an earlier 3560 string matched no branch above. The
+                ' TrimStart in the test above lets leading whitespace come before the 910 string.
                 If txAfterCursor.Contains(ResourceStrings.StringLookup.GetString(934).ToLower) Then
                     ' The selection starts at the caret, which equals txBeforeCursor.Length, and
                     ' runs through the end of the first 934 string. IndexOf searches the untrimmed

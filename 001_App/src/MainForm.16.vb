@@ -341,7 +341,7 @@ Partial Public Class MainForm
 
             Return True
 
-        Catch ex2 As AccessViolationException
+        Catch ex2 As UnauthorizedAccessException
 
             ' The window is restored, the path recorded and the message box shown only when
             ' SetFileStatus returns False; the result is False either way.

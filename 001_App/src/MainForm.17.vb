@@ -79,12 +79,10 @@ OPENCMD:
 
                 Dim pChkRO As FileInfo = New FileInfo(OpenFileDialog1.FileName)
                 ' For an existing read-only target, the user is warned and the whole dialog runs
-                ' again. The nested call's result is not passed on, so this call returns False
-                ' whatever the second attempt does.
+                ' again; its result is this call's result.
                 If (pChkRO.Exists And pChkRO.IsReadOnly) Then
                     ShowMessageBox(App.Resources2.Strings2.Message131() & My.Resources.The_file & Path.GetFileName(OpenFileDialog1.FileName) & My.Resources._is_Read_Only_and_cannot_be_opened & App.Resources2.Strings2.Message146(), App.Resources2.Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
-                    SaveDocumentAs()
-                    Return False
+                    Return SaveDocumentAs()
                 End If
                 ' Only this .rtf test ignores case. The extension branches below use the default
                 ' case-sensitive Equals. The file name is the text after the last BackSlash

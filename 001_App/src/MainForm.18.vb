@@ -39,6 +39,8 @@ Partial Public Class MainForm
             Dim accum As Integer = ChunkStart
 
             Me.IsLicenseBlocked = False
+            Me._firstPairDepth = 0
+            Me._secondPairDepth = 0
             ' The loop ends when text is empty or holds no further "[".
             While Not String.IsNullOrEmpty(text)
                 If Not text.Contains("[") Then
@@ -46,15 +48,14 @@ Partial Public Class MainForm
                 End If
                 Dim bindex As Integer = text.IndexOf("[")
                 accum += bindex
-                ' The pair tags are compared ordinally, so case matters, and a branch matches only
-                ' when at least one character follows the tag.
-                If text.Length > bindex + "[a]".Length AndAlso text.Substring(bindex, "[a]".Length).Equals("[a]") Then
+                ' The pair tags are compared ordinally, so case matters; a tag may end the text.
+                If text.Length >= bindex + "[a]".Length AndAlso text.Substring(bindex, "[a]".Length).Equals("[a]") Then
                     Me._firstPairDepth += 1
                     ' Text and accum advance past the whole tag so that the invariant on accum
                     ' holds.
                     text = text.Substring(bindex + "[a]".Length)
                     accum += "[a]".Length
-                ElseIf text.Length > bindex + "[\a]".Length AndAlso text.Substring(bindex, "[\a]".Length).Equals("[\a]") Then
+                ElseIf text.Length >= bindex + "[\a]".Length AndAlso text.Substring(bindex, "[\a]".Length).Equals("[\a]") Then
                     ' A closing tag with no open "[a]" is rejected, e.g. "x[\a]" when the counter
                     ' is 0.
                     If Me._firstPairDepth > 0 Then
@@ -74,12 +75,12 @@ Partial Public Class MainForm
                         Me.IsLicenseBlocked = True
                         Return False
                     End If
-                ElseIf text.Length > bindex + "[class=""accent""]".Length AndAlso
+                ElseIf text.Length >= bindex + "[class=""accent""]".Length AndAlso
                   text.Substring(bindex, "[class=""accent""]".Length).Equals("[class=""accent""]") Then
                     Me._secondPairDepth += 1
                     text = text.Substring(bindex + "[class=""accent""]".Length)
                     accum += "[class=""accent""]".Length
-                ElseIf text.Length > bindex + "[\class=""accent""]".Length AndAlso
+                ElseIf text.Length >= bindex + "[\class=""accent""]".Length AndAlso
                   text.Substring(bindex, "[\class=""accent""]".Length).Equals("[\class=""accent""]") Then
                     ' Same rule as for "[\a]": a closing accent tag needs a positive counter.
                     If Me._secondPairDepth > 0 Then
@@ -96,7 +97,7 @@ Partial Public Class MainForm
                         Return False
                     End If
                 ElseIf text.Length > bindex + "[p".Length AndAlso text.Substring(bindex, "[p".Length).Equals("[p", StringComparison.CurrentCultureIgnoreCase) Then
-                    If Not text.Substring(bindex, "[pause]".Length).Equals("[pause]", StringComparison.CurrentCultureIgnoreCase) Then
+                    If text.Length < bindex + "[pause]".Length OrElse Not text.Substring(bindex, "[pause]".Length).Equals("[pause]", StringComparison.CurrentCultureIgnoreCase) Then
                         txControlEditor.Select(accum, "[pause]".Length)
                         If Not SetFileStatus(_currentFilePath, Strings2.Message067()) Then
                             RestoreMinimizedWindow()
@@ -106,7 +107,7 @@ Partial Public Class MainForm
                         Return False
                     Else
                         ' The character right after "[pause]" must be "=", as in "[pause]=500]".
-                        If text.Substring(bindex + "[pause]".Length, 1).Equals("=") Then
+                        If text.Length > bindex + "[pause]".Length AndAlso text.Substring(bindex + "[pause]".Length, 1).Equals("=") Then
                             ' The value runs from after "=" up to the first "]" that follows. For
                             ' "[pause]=500]" that is "500".
                             Dim numberString As String = text.Substring(bindex + "[pause]".Length + 1)
@@ -158,8 +159,8 @@ Partial Public Class MainForm
                             Return False
                         End If
                     End If
-                ElseIf text.Substring(bindex, "[tag".Length).Equals("[tag", StringComparison.CurrentCultureIgnoreCase) Then
-                    If Not text.Substring(bindex, "[tag]".Length).Equals("[tag]", StringComparison.CurrentCultureIgnoreCase) Then
+                ElseIf text.Length >= bindex + "[tag".Length AndAlso text.Substring(bindex, "[tag".Length).Equals("[tag", StringComparison.CurrentCultureIgnoreCase) Then
+                    If text.Length < bindex + "[tag]".Length OrElse Not text.Substring(bindex, "[tag]".Length).Equals("[tag]", StringComparison.CurrentCultureIgnoreCase) Then
                         txControlEditor.Select(accum, "[tag".Length)
                         If Not SetFileStatus(_currentFilePath, Strings2.Message063()) Then
                             RestoreMinimizedWindow()
@@ -168,7 +169,7 @@ Partial Public Class MainForm
                         Me.IsLicenseBlocked = True
                         Return False
                     Else
-                        If text.Substring(bindex + "[tag]".Length, 1).Equals("=") Then
+                        If text.Length > bindex + "[tag]".Length AndAlso text.Substring(bindex + "[tag]".Length, 1).Equals("=") Then
                             Dim valueString As String = text.Substring(bindex + "[tag]".Length + 1)
                             If valueString.Contains("]") Then
                                 ' Only "[tag]" is consumed; the value and its "]" are left for the
@@ -195,11 +196,11 @@ Partial Public Class MainForm
                             Return False
                         End If
                     End If
-                ElseIf text.Substring(bindex, "[v".Length).Equals("[v", StringComparison.CurrentCultureIgnoreCase) Then
+                ElseIf text.Length >= bindex + "[v".Length AndAlso text.Substring(bindex, "[v".Length).Equals("[v", StringComparison.CurrentCultureIgnoreCase) Then
                     ' A tag starting with "[v" must begin "[voice " with a trailing space,
                     ' case-insensitively. Otherwise the two characters "[v" are selected and
                     ' Message074 is reported.
-                    If Not text.Substring(bindex, "[voice ".Length).Equals("[voice ", StringComparison.CurrentCultureIgnoreCase) Then
+                    If text.Length < bindex + "[voice ".Length OrElse Not text.Substring(bindex, "[voice ".Length).Equals("[voice ", StringComparison.CurrentCultureIgnoreCase) Then
                         txControlEditor.Select(accum, "[v".Length)
                         If Not SetFileStatus(_currentFilePath, Strings2.Message074()) Then
                             RestoreMinimizedWindow()
@@ -208,10 +209,10 @@ Partial Public Class MainForm
                         Me.IsLicenseBlocked = True
                         Return False
                     Else
-                        ' Tests the character at the last position of the "[voice " prefix against
-                        ' "]". The name and attribute checks below run only when that test
-                        ' succeeds; otherwise the Message072 warning at the bottom is shown.
-                        If text.Substring(bindex + "[voice ".Length - 1, 1).Equals("]") Then
+                        ' Looks for a "]" after the "[voice " prefix. The name and attribute checks
+                        ' below run only when there is one; otherwise the Message072 warning at the
+                        ' bottom is shown.
+                        If text.Substring(bindex + "[voice ".Length).Contains("]") Then
                             Dim newText As String = text.Substring(bindex + "[voice ".Length)
                             ' The voice name is the text between the prefix and the first
                             ' occurrence of Chant.Speaker.DEFAULT_VOICE_ATTRIBUTE. Without that
@@ -287,7 +288,7 @@ Partial Public Class MainForm
                             Return False
                         End If
                     End If
-                ElseIf text.Substring(bindex, "[misc".Length).Equals("[misc", StringComparison.CurrentCultureIgnoreCase) Then
+                ElseIf text.Length >= bindex + "[misc".Length AndAlso text.Substring(bindex, "[misc".Length).Equals("[misc", StringComparison.CurrentCultureIgnoreCase) Then
                     ' Any tag starting with "[misc", in any case, is rejected outright; two
                     ' characters at the tag start are selected.
                     txControlEditor.Select(accum, "[v".Length)
@@ -307,12 +308,12 @@ Partial Public Class MainForm
 
             ' Only one counter is reported, the first pair taking precedence over the accent pair.
             ' Unlike the in-loop errors, no text is selected here and the window is not restored.
-            If Me._firstPairDepth < 0 Then
+            If Me._firstPairDepth > 0 Then
                 Me.IsLicenseBlocked = True
                 If Not SetFileStatus(_currentFilePath, Strings2.Message069()) Then
                     ShowMessageBox(Strings2.Message055(), Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                 End If
-            ElseIf Me._secondPairDepth < 0 Then
+            ElseIf Me._secondPairDepth > 0 Then
                 Me.IsLicenseBlocked = True
                 If Not SetFileStatus(_currentFilePath, Strings2.Message064()) Then
                     ShowMessageBox(Strings2.Message050(), Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
@@ -320,15 +321,15 @@ Partial Public Class MainForm
             End If
             ' Reset the marks
             Me._firstPairDepth = 0
-            ' Both counters are zeroed only when the scan reaches this point. A Return False
-            ' inside the loop leaves them at their current values for the next call.
             Me._secondPairDepth = 0
 
         Catch exc As Exception
+            Me.IsLicenseBlocked = True
+            ShowErrorReporter(exc, Me.Name)
         End Try
-        ' Every path ends with False, here or at an earlier Return, including an exception
-        ' swallowed by the empty handler; callers read IsLicenseBlocked to learn whether a tag was
-        ' rejected.
+        ' Every path ends with False, here or at an earlier Return, including an exception, which
+        ' is reported and blocks the text; callers read IsLicenseBlocked to learn whether a tag
+        ' was rejected.
         Return False
     End Function
 

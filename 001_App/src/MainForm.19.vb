@@ -141,11 +141,12 @@ Partial Public Class MainForm
 
                         If wordIndex <> 0 Then
                             Try
-                                ' At the very end of the text the right-hand Chars lookup goes out
-                                ' of range. The catch then keeps the hit as a match when it ends
+                                ' A letter or digit on the left already rules the hit out. Else, at
+                                ' the very end of the text the right-hand Chars lookup goes out of
+                                ' range. The catch then keeps the hit as a match when it ends
                                 ' exactly at the text's end, and stops scanning this entry
                                 ' otherwise.
-                                If IsCharAlphanumeric(textContent.Chars(wordIndex - 1)) Or IsCharAlphanumeric(textContent.Chars(wordIndex + pronunciationEd.word.Length)) Then
+                                If IsCharAlphanumeric(textContent.Chars(wordIndex - 1)) OrElse IsCharAlphanumeric(textContent.Chars(wordIndex + pronunciationEd.word.Length)) Then
                                     wasPreviouslySubstituteWord = True
                                 End If
                             Catch ex As Exception
@@ -191,7 +192,7 @@ Partial Public Class MainForm
 
                         If wordIndex <> 0 Then
                             Try
-                                If IsCharAlphanumeric(textContent.Chars(wordIndex - 1)) Or IsCharAlphanumeric(textContent.Chars(wordIndex + pronunciationEd.word.Length)) Then
+                                If IsCharAlphanumeric(textContent.Chars(wordIndex - 1)) OrElse IsCharAlphanumeric(textContent.Chars(wordIndex + pronunciationEd.word.Length)) Then
                                     wasPreviouslySubstituteWord = True
                                 End If
                             Catch ex As Exception
@@ -263,7 +264,7 @@ Partial Public Class MainForm
             While text.Contains("£$(")
                 If text.Contains(")") Then
                     startIndex = text.IndexOf("£$(", StringComparison.CurrentCulture)
-                    text = text.Insert(text.IndexOf(")", StringComparison.CurrentCulture), ",&" & startIndex)
+                    text = text.Insert(text.IndexOf(")", startIndex, StringComparison.CurrentCulture), ",&" & startIndex)
 
                     If currentIndex <> 0 Then
                         ' firstPart ended with the whole unprocessed tail from the last pass.
@@ -278,9 +279,9 @@ Partial Public Class MainForm
                     firstPart = firstPart & text
                     ' Follows the cut made on the next line, so currentIndex always equals the
                     ' length of firstPart that is final.
-                    currentIndex = currentIndex + text.IndexOf(")", StringComparison.CurrentCulture) + 2
+                    currentIndex = currentIndex + text.IndexOf(")", startIndex, StringComparison.CurrentCulture) + 2
 
-                    text = text.Substring(text.IndexOf(")", StringComparison.CurrentCulture) + 2)
+                    text = text.Substring(Math.Min(text.IndexOf(")", startIndex, StringComparison.CurrentCulture) + 2, text.Length))
                 End If
             End While
             Return firstPart
@@ -332,7 +333,7 @@ Partial Public Class MainForm
                 ' Otherwise position moves by the gap alone.
                 If searchText.StartsWith(pronunciationEd.pronunciation, StringComparison.CurrentCulture) Then
                     wordPosition = 0
-                    If pronunciationEd.word.Equals(activatedWord.word) And instance <= activatedWord.count Then
+                    If pronunciationEd.word.Equals(activatedWord.word) And instance < activatedWord.count Then
                         ' Takes the original-text offset of this occurrence from
                         ' FindHighlightPositions, picked by the order's instance number, and only
                         ' when the entry's word equals the word that was found.
@@ -364,7 +365,7 @@ Partial Public Class MainForm
                             positions = activatedWord.position
                             While searchText.IndexOf(marker, 0, StringComparison.CurrentCulture) >= 0
                                 wordPosition = 0
-                                If pronunciationEd.word.Equals(activatedWord.word) And instance <= activatedWord.count Then
+                                If pronunciationEd.word.Equals(activatedWord.word) And instance < activatedWord.count Then
                                     wordPosition = CInt(positions(instance))
                                     instance += 1
                                 End If
@@ -394,7 +395,7 @@ Partial Public Class MainForm
                             positions = activatedWord.position
                             While searchText.IndexOf(marker, 0, StringComparison.CurrentCultureIgnoreCase) >= 0
                                 wordPosition = 0
-                                If pronunciationEd.word.Equals(activatedWord.word) And instance <= activatedWord.count Then
+                                If pronunciationEd.word.Equals(activatedWord.word) And instance < activatedWord.count Then
                                     wordPosition = CInt(positions(instance))
                                     instance += 1
                                 End If

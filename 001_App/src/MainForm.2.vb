@@ -292,8 +292,10 @@ Partial Public Class MainForm
             If (VoiceExists(Me.settings.voice)) Then
                 Me.cboSpeakingVoice.SelectedItem = Me.settings.voice
             Else
-                If (Me.cboSpeakingVoice.Items.Count > 0) Then Me.cboSpeakingVoice.SelectedIndex = 0
-                Me.settings.voice = Me.cboSpeakingVoice.SelectedItem.ToString
+                If (Me.cboSpeakingVoice.Items.Count > 0) Then
+                    Me.cboSpeakingVoice.SelectedIndex = 0
+                    Me.settings.voice = Me.cboSpeakingVoice.SelectedItem.ToString
+                End If
                 Me.pronunciationEditorList = Me.GetCurrentVoicePronunciationList
             End If
 
@@ -570,6 +572,7 @@ Partial Public Class MainForm
         If (File.Exists(filePath)) Then
             Dim MP As New Media_Player(filePath)
             Call MP.ShowDialog(Me)
+            MP.Dispose()
         Else
             Me.ShowMessageBox(Strings2.Message131() & vbCrLf & filePath & vbCrLf & Strings2.Message128(), Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
         End If

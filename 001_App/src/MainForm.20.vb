@@ -1,4 +1,4 @@
-Imports System.IO
+﻿Imports System.IO
 Imports System.Xml
 Imports System.Runtime.Serialization.Formatters.Binary
 Imports App.Resources2
@@ -141,7 +141,7 @@ Partial Public Class MainForm
     ''Function to deserialize object from string
     Private Function DeserializeFromBase64(ByVal serializedValue As String) As Object
         Try
-            Dim bin As New BinaryFormatter
+            Dim bin As New BinaryFormatter With {.Binder = New Settings.SettingsBinder()}
             Dim ms As MemoryStream = Nothing
             Dim replacedObject As Object = Nothing
             Try
@@ -167,7 +167,7 @@ Partial Public Class MainForm
     End Function
     Public Function DeserializeReminderFromString(ByVal object_As_String As String) As Object
         Try
-            Dim bin As New BinaryFormatter
+            Dim bin As New BinaryFormatter With {.Binder = New Settings.SettingsBinder()}
             Dim ms As MemoryStream = Nothing
             Dim replacedObject As Object = Nothing
             Try

@@ -207,11 +207,11 @@ Partial Public Class MainForm
                 Me.BeginInvoke(read)
             Else
                 ' With no selection the wrapped text goes in at the caret. With a selection, the
-                ' editor's whole Text is set to the wrapped item.
+                ' wrapped item replaces the selection.
                 If Me.txControlEditor.Selection.Length = 0 Then
                     Me.txControlEditor.Selection.Text = My.Resources.Strings.StringHtmlXml5 + clickToolStripChanged.ClickedItem.Text + My.Resources.Strings.StringHtmlXml14
                 Else
-                    Me.txControlEditor.Text = My.Resources.Strings.StringHtmlXml5 + clickToolStripChanged.ClickedItem.Text + My.Resources.Strings.StringHtmlXml14
+                    Me.txControlEditor.Selection.Text = My.Resources.Strings.StringHtmlXml5 + clickToolStripChanged.ClickedItem.Text + My.Resources.Strings.StringHtmlXml14
                 End If
             End If
         Else

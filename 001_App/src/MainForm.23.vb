@@ -81,6 +81,7 @@ Partial Public Class MainForm
                     StopConversion(False)
 
                 Else
+                    AppState.SpeechSession.OpenedFileName = tmpFile
                     Exit Sub
                 End If
             End If
@@ -93,6 +94,7 @@ Partial Public Class MainForm
 
                 If ShowMessageBox(Strings2.Message107(), Strings2.Message182(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = DialogResult.No Then
                     FocusEditorAtStart()
+                    AppState.SpeechSession.OpenedFileName = tmpFile
                     Exit Sub
                 Else
                     StopConversion(False)
@@ -102,7 +104,10 @@ Partial Public Class MainForm
 #End Region
 
             ' The switch is refused while processing is still running and not marked stopped.
-            If start AndAlso stopped = False Then Exit Sub
+            If start AndAlso stopped = False Then
+                AppState.SpeechSession.OpenedFileName = tmpFile
+                Exit Sub
+            End If
 
             ' And evaluates both sides. A result of 2 from GetReaderPlayingOrPausedOrStopped
             ' cancels the switch in the same way as declining the stop dialog.
@@ -175,12 +180,12 @@ Partial Public Class MainForm
                         End Try
                     ElseIf GetMIMEType(sourceFile).Equals("application/msword", StringComparison.CurrentCultureIgnoreCase) Then
                         Try
-                            ' A false result from LoadDocument sets formerError. An exception is
-                            ' swallowed without setting it, and the post-load steps still run.
+                            ' A false result from LoadDocument, or an exception, sets formerError.
                             If LoadDocument(sourceFile, "application/msword") = False Then
                                 formerError = True
                             End If
                         Catch ex As Exception
+                            formerError = True
 
                         End Try
 
@@ -214,11 +219,13 @@ Partial Public Class MainForm
                             If data.password IsNot Nothing Then
                                 If ConvertPdfToText(sourceFile, True, data.password) = False Then
                                     formerError = True
+                                    Me.Cursor = Cursors.Default
                                     Exit Try
                                 End If
                             Else
                                 If ConvertPdfToText(sourceFile, False, Nothing) = False Then
                                     formerError = True
+                                    Me.Cursor = Cursors.Default
                                     Exit Try
                                 End If
                             End If

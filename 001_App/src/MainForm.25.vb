@@ -138,11 +138,13 @@ Partial Public Class MainForm
             Exit Sub
         End If
 
-        ' Unlike the MP3 menu, a running session is stopped here without a confirmation prompt,
-        ' and then the WAV conversion is restarted through the same bypass flag.
+        ' As in the MP3 menu, a running session is stopped after the user confirms, and then the
+        ' WAV conversion is restarted through the same bypass flag.
         If start = False Or _bypassConfirm = True Then
             ConvertDocument(1) 'Wav
         Else
+            RestoreMinimizedWindow()
+            If ShowMessageBox(App.Resources2.Strings2.Message107(), App.Resources2.Strings2.Message182(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.No Then Exit Sub
             StopConversion(False)
             _bypassConfirm = True
             OnPlaySecondaryClick(Nothing, Nothing)
@@ -572,6 +574,7 @@ Partial Public Class MainForm
                             Dim playItem As DataStore = CType(lvwOpenedFileList.SelectedItems(0).Tag, DataStore)
                             Dim player As New Media_Player(playItem.ConvertedFile)
                             player.ShowDialog(Me)
+                            player.Dispose()
                         Else
                             RestoreMinimizedWindow()
 

@@ -216,11 +216,11 @@ Partial Public Class MainForm
 #End Region
 #Region "Link Click Code"
     ''' <summary>
-    ''' The clicked document link is cast to TextField so the editor can scroll to that field.
+    ''' The editor scrolls to the target of the clicked document link.
     ''' </summary>
     Private Sub OnLinkClickScrollToField(ByVal sender As Object, ByVal e As DocumentLinkEventArgs) Handles txControlEditor.DocumentLinkClicked
-        Dim Link As TextField = CType(e.DocumentLink, TextField)
-        Link.ScrollTo()
+        Dim Link As DocumentLink = e.DocumentLink
+        Link.DocumentTarget.ScrollTo()
     End Sub
 #End Region
 #Region " ToolTip code"

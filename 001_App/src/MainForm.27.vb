@@ -267,6 +267,7 @@ Partial Public Class MainForm
                     ReminderTimer.Enabled = False
                     Dim reminder As New ReminderSettings(ReminderOptions)
                     reminder.ShowDialog(Me)
+                    reminder.Dispose()
                     Return
                 End If
                 ' StopRequested is set before the question is asked and stays set whichever answer

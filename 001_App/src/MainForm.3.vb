@@ -50,7 +50,7 @@ Partial Public Class MainForm
 
         ' Re-enters on the UI thread, because the list view and editor must be touched only there.
         If InvokeRequired Then
-            Invoke(New OpenDocumentHandler(AddressOf OpenDocumentTab), b, "") : Exit Sub
+            Invoke(New OpenDocumentHandler(AddressOf OpenDocumentTab), b, textSelectedInNewFile) : Exit Sub
         End If
 
 

@@ -495,14 +495,14 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Called when rendering ends. On cancel, TempFiles must already exist because ToArray is
-    ''' called on it directly. The format that matches the resource string only builds the MP3
+    ''' Called when rendering ends. On cancel, the temporary parts, if any, are deleted. The format
+    ''' that matches the resource string only builds the MP3
     ''' converter here and leaves the UI reset to later code. Every other format joins the parts on
     ''' a background thread and finishes here.
     ''' </summary>
     Private Sub FinishConversion(Optional cancelled As Boolean = False)
         If cancelled Then
-            DeleteFiles(TempFiles.ToArray())
+            If TempFiles IsNot Nothing Then DeleteFiles(TempFiles.ToArray())
             ShowConvertControls()
             ' Both flags are cleared before ResetAfterSpeak so that a cancelled run does not move
             ' on to the next file.
@@ -532,8 +532,9 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Retries opening SourceFilePath with no delay until it succeeds, which shows the writer has
-    ''' released it. waveComplete is set only on success.
+    ''' Retries opening SourceFilePath every 100 ms until it succeeds, which shows the writer has
+    ''' released it. waveComplete is set only on success. A missing file or folder, or a path that
+    ''' can't be opened, ends the loop at once.
     ''' </summary>
     Private Sub WaitForWaveFile()
         Do While True
@@ -541,7 +542,12 @@ Partial Public Class MainForm
                 Dim stream As FileStream = File.OpenRead(SourceFilePath)
                 stream.Close()
                 waveComplete = True
+            Catch ex As FileNotFoundException
+            Catch ex As DirectoryNotFoundException
+            Catch ex As UnauthorizedAccessException
+            Catch ex As ArgumentException
             Catch ex As Exception
+                Thread.Sleep(100)
                 Continue Do
             End Try
             Exit Do
@@ -549,8 +555,9 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Unlike WaitForWaveFile, a missing file ends the loop at once without setting waveComplete.
-    ''' Only other errors, such as a sharing violation, cause a retry.
+    ''' As WaitForWaveFile: a missing file or folder, an empty path or one that can't be opened ends
+    ''' the loop at once without setting waveComplete. Only other errors, such as a sharing
+    ''' violation, cause a retry after 100 ms.
     ''' </summary>
     Private Sub WaitForConvertedFile()
         Do While True
@@ -559,7 +566,11 @@ Partial Public Class MainForm
                 stream.Close()
                 waveComplete = True
             Catch ex As FileNotFoundException
+            Catch ex As DirectoryNotFoundException
+            Catch ex As UnauthorizedAccessException
+            Catch ex As ArgumentException
             Catch ex As Exception
+                Thread.Sleep(100)
                 Continue Do
             End Try
             Exit Do
@@ -622,6 +633,7 @@ Partial Public Class MainForm
         mnuReplace.Enabled = enabled
         lblPageNo.Visible = enabled
         If enabled Then
+            RemoveHandler txControlEditor.PageChanged, AddressOf UpdatePageStatus
             AddHandler txControlEditor.PageChanged, AddressOf UpdatePageStatus
         Else
             RemoveHandler txControlEditor.PageChanged, AddressOf UpdatePageStatus

@@ -167,7 +167,7 @@ Partial Public Class MainForm
                             End Try
                         End If
                         newItem.SubItems.Add(ResourceStrings.StringLookup.GetString(24448))
-                    ElseIf ContentType(_currentFilePath).Equals(ResourceStrings.StringLookup.GetString(23848)) Or ContentType(_currentFilePath).Equals(ResourceStrings.StringLookup.GetString(23834)) Then
+                    ElseIf ContentType(_currentFilePath).Equals(ResourceStrings.StringLookup.GetString(23848)) Or ContentType(_currentFilePath).Equals(ResourceStrings.StringLookup.GetString(23834)) Or ContentType(_currentFilePath).Equals(ResourceStrings.StringLookup.GetString(23822)) Then
                         If Not start Then
                             LoadWebPageText(_currentFilePath)
                         End If
@@ -329,17 +329,6 @@ Partial Public Class MainForm
         If tstrpButtonPauseAudio = True And speak = False Then
             Try
                 Dim warningDialog As DialogResult
-                Try
-                    ' The conversion thread is aborted before the dialog opens. The user's answer
-                    ' therefore only decides whether the state reset below runs.
-                    If Not (_conversionThread Is Nothing) Then
-                        If (_conversionThread.IsAlive) Then
-                            _conversionThread.Abort()
-                        End If
-                    End If
-                Catch ex As ThreadAbortException
-
-                End Try
                 _stopConversionDialog = New StopConversionProcess
                 warningDialog = _stopConversionDialog.ShowDialog(Me)
 
@@ -348,9 +337,19 @@ Partial Public Class MainForm
                     _stopConversionDialog = Nothing
                 End If
 
-                ' Only Yes continues to the reset. Any other answer returns and leaves pause,
-                ' stopped and the controls unchanged.
+                ' Only Yes aborts the conversion thread and continues to the reset. Any other
+                ' answer returns and leaves the conversion, pause, stopped and the controls
+                ' unchanged.
                 If warningDialog = Windows.Forms.DialogResult.Yes Then
+                    Try
+                        If Not (_conversionThread Is Nothing) Then
+                            If (_conversionThread.IsAlive) Then
+                                _conversionThread.Abort()
+                            End If
+                        End If
+                    Catch ex As ThreadAbortException
+
+                    End Try
                 Else
                     Exit Sub
                 End If
@@ -383,7 +382,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Function FindUnsavedIndex() As Integer
 
-        Dim retval As Integer
+        Dim retval As Integer = -1
         Dim datastorea As DataStore
         Try
             For index As Integer = 0 To lvwOpenedFileList.Items.Count - 1

@@ -78,11 +78,13 @@ Partial Public Class MainForm
 
             ' Check whether the Windows audio service is running
             If Not CheckWindowsAudioService() Then
+                tstrpbConvertToAudio.Enabled = True
                 Exit Sub
             End If
 
             ' Nothing to convert
             If String.IsNullOrEmpty(txControlEditor.Text.Trim()) Then
+                tstrpbConvertToAudio.Enabled = True
                 Exit Sub
             End If
 
@@ -120,6 +122,7 @@ Partial Public Class MainForm
 
                             Dim renamedFile As String = PromptRenamedFilename(settings.destDir.TrimEnd("\"c) & ResourceStrings.StringLookup.GetString(25330))
                             If renamedFile.Equals(String.Empty) Then
+                                tstrpbConvertToAudio.Enabled = True
                                 Exit Sub
                             End If
 
@@ -159,6 +162,7 @@ Partial Public Class MainForm
 
                             Dim renamedFile As String = PromptRenamedFilename(settings.destDir.TrimEnd("\"c) & ResourceStrings.StringLookup.GetString(25360))
                             If renamedFile.Equals(String.Empty) Then
+                                tstrpbConvertToAudio.Enabled = True
                                 Exit Sub
                             End If
 
@@ -199,16 +203,20 @@ Partial Public Class MainForm
                             If IsFileInUse(_currentFilePath) Then
                                 RestoreMinimizedWindow()
                                 Me.ShowMessageBox(Strings2.Message131() & ResourceStrings.StringLookup.GetString(8304) & lblTitle.Text & ResourceStrings.StringLookup.GetString(8312) & Strings2.Message124(), Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+                                tstrpbConvertToAudio.Enabled = True
                                 Exit Sub
                             End If
 
                             ' The target is destDir, a separator, the title up to its last
-                            ' extension marker, the marker, and the format text from the dialog. A
-                            ' title without a marker makes Substring(0, -1) throw.
-                            If ConfirmOverwrite(settings.destDir.TrimEnd("\"c) & ResourceStrings.StringLookup.GetString(10218) & lblTitle.Text.Substring(0, lblTitle.Text.LastIndexOf(ResourceStrings.StringLookup.GetString(358))) & ResourceStrings.StringLookup.GetString(358) & audioDialog.cbxFormat.SelectedItem.ToString()) Then
+                            ' extension marker (the whole title when it has none), the marker, and
+                            ' the format text from the dialog.
+                            Dim titleEnd As Integer = lblTitle.Text.LastIndexOf(ResourceStrings.StringLookup.GetString(358))
+                            If titleEnd = -1 Then titleEnd = lblTitle.Text.Length
+                            If ConfirmOverwrite(settings.destDir.TrimEnd("\"c) & ResourceStrings.StringLookup.GetString(10218) & lblTitle.Text.Substring(0, titleEnd) & ResourceStrings.StringLookup.GetString(358) & audioDialog.cbxFormat.SelectedItem.ToString()) Then
 
-                                Dim renamedFile As String = PromptRenamedFilename(settings.destDir.TrimEnd("\"c) & ResourceStrings.StringLookup.GetString(10218) & lblTitle.Text.Substring(0, lblTitle.Text.LastIndexOf(ResourceStrings.StringLookup.GetString(358))) & ResourceStrings.StringLookup.GetString(358) & audioDialog.cbxFormat.SelectedItem.ToString())
+                                Dim renamedFile As String = PromptRenamedFilename(settings.destDir.TrimEnd("\"c) & ResourceStrings.StringLookup.GetString(10218) & lblTitle.Text.Substring(0, titleEnd) & ResourceStrings.StringLookup.GetString(358) & audioDialog.cbxFormat.SelectedItem.ToString())
                                 If renamedFile.Equals(String.Empty) Then
+                                    tstrpbConvertToAudio.Enabled = True
                                     Exit Sub
                                 End If
 
@@ -239,7 +247,7 @@ Partial Public Class MainForm
                             Else
 
                                 _currentFileIndex = openCounter
-                                convertToFileName = settings.destDir.TrimEnd("\"c) & ResourceStrings.StringLookup.GetString(10218) & lblTitle.Text.Substring(0, lblTitle.Text.LastIndexOf(ResourceStrings.StringLookup.GetString(358))) & ResourceStrings.StringLookup.GetString(358) & audioDialog.cbxFormat.SelectedItem.ToString()
+                                convertToFileName = settings.destDir.TrimEnd("\"c) & ResourceStrings.StringLookup.GetString(10218) & lblTitle.Text.Substring(0, titleEnd) & ResourceStrings.StringLookup.GetString(358) & audioDialog.cbxFormat.SelectedItem.ToString()
 
                                 If audioDialog.cbxFormat.SelectedIndex = 0 Then
 
@@ -268,6 +276,11 @@ Partial Public Class MainForm
                     Next
 
                 End If
+
+            Else
+
+                ' A cancelled format dialog converts nothing, so the button is enabled again.
+                tstrpbConvertToAudio.Enabled = True
 
             End If
 
@@ -625,14 +638,14 @@ Partial Public Class MainForm
     ' Purpose: Deletes the converted files and starts the conversion again.
     Private Sub CleanupAndReconvert()
 
-        ' From a worker thread, it waits 650 ms with a wait cursor and then invokes
-        ' CleanupAndRetry on the UI thread. Invoke blocks the worker until that call returns.
+        ' From a worker thread, it waits 650 ms with a wait cursor and then invokes itself on
+        ' the UI thread. Invoke blocks the worker until that call returns.
         If Me.InvokeRequired Then
 
             Cursor.Current = Cursors.WaitCursor
             _isLoaded = False
             System.Threading.Thread.Sleep(650)
-            Me.Invoke(New RetryCallback(AddressOf CleanupAndRetry))
+            Me.Invoke(New RetryCallback(AddressOf CleanupAndReconvert))
 
         Else
 
@@ -650,7 +663,7 @@ Partial Public Class MainForm
 
                 Try
                     If File.Exists(SourceFilePath) Then
-                        DeleteFileWithRetry(convertToFileName)
+                        DeleteFileWithRetry(SourceFilePath)
                     End If
 
                 Catch ex As Exception
@@ -733,7 +746,7 @@ Partial Public Class MainForm
 
                 Try
                     If File.Exists(SourceFilePath) Then
-                        DeleteFileWithRetry(convertToFileName)
+                        DeleteFileWithRetry(SourceFilePath)
                     End If
 
                 Catch ex As Exception

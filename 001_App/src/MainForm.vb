@@ -686,6 +686,7 @@ Partial Public Class MainForm
                         Next
                         If str = "" Then
                             ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.VOICE, _voicesToTest(PlaybackIndex))
+                            errorVoice = nameError
                         Else
                             ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.VOICE, str)
                             errorVoice = nameError

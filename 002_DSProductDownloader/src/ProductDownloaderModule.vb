@@ -22,7 +22,8 @@ Module ProductDownloaderModule
                 End Select
             End If
         Catch exc As Exception
-            'ignore
+            Console.Error.WriteLine(exc.Message)
+            Environment.ExitCode = 1
         End Try
     End Sub
 

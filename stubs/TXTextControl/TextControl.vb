@@ -79,12 +79,12 @@ Namespace TXTextControl
     Public Class DocumentLinkEventArgs
         Inherits EventArgs
 
-        Friend Sub New(ByVal documentLink As Object)
+        Friend Sub New(ByVal documentLink As DocumentLink)
             Me.DocumentLink = documentLink
         End Sub
 
-        ''' <summary>The document target the clicked link points to, as a TextField.</summary>
-        Public ReadOnly Property DocumentLink As Object
+        ''' <summary>The clicked link.</summary>
+        Public ReadOnly Property DocumentLink As DocumentLink
     End Class
 
     Public Class ImageEventArgs
@@ -124,6 +124,27 @@ Namespace TXTextControl
 
         ''' <summary>The address, or "#name" for a target inside the document.</summary>
         Public ReadOnly Property Target As String
+    End Class
+
+    ''' <summary>A link to a place in the same document.</summary>
+    Public Class DocumentLink
+        Inherits TextField
+
+        Friend Sub New(ByVal text As String, ByVal start As Integer, ByVal target As DocumentTarget)
+            MyBase.New(text, start)
+            DocumentTarget = target
+        End Sub
+
+        Public ReadOnly Property DocumentTarget As DocumentTarget
+    End Class
+
+    ''' <summary>A named place in the document that document links lead to.</summary>
+    Public Class DocumentTarget
+        Inherits TextField
+
+        Friend Sub New(ByVal name As String, ByVal start As Integer)
+            MyBase.New(name, start)
+        End Sub
     End Class
 
     Public Class HypertextLinkCollection
@@ -655,7 +676,8 @@ Namespace TXTextControl
             If link Is Nothing OrElse Not link.Target.StartsWith("#") Then Return
             Dim position As Integer
             If _targets.TryGetValue(link.Target.Substring(1), position) Then
-                RaiseEvent DocumentLinkClicked(Me, New DocumentLinkEventArgs(New TextField(link.Target.Substring(1), position) With {.Owner = Me}))
+                Dim target As New DocumentTarget(link.Target.Substring(1), position) With {.Owner = Me}
+                RaiseEvent DocumentLinkClicked(Me, New DocumentLinkEventArgs(New DocumentLink(link.Text, link.Start, target) With {.Owner = Me}))
             End If
         End Sub
 

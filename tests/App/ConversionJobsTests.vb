@@ -123,8 +123,12 @@ Public Class ConversionJobsTests
                                                               Case "AudioDialog"
                                                                   CType(open.Controls.Find("btnOK", True)(0), Button).PerformClick()
                                                               Case "RenameFile"
-                                                                  open.Controls.Find("tbxName", True)(0).Text = _renameTo
-                                                                  CType(open.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                                                  If _renameTo Is Nothing Then
+                                                                      open.Close()
+                                                                  Else
+                                                                      open.Controls.Find("tbxName", True)(0).Text = _renameTo
+                                                                      CType(open.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                                                  End If
                                                               Case "CustomMessageBox"
                                                                   If Buttons(open).Any(Function(b) b.DialogResult = _overwrite) Then Buttons(open).First(Function(b) b.DialogResult = _overwrite).PerformClick() Else Buttons(open).First().PerformClick()
                                                               Case "FileAddDialog"
@@ -290,6 +294,36 @@ Public Class ConversionJobsTests
         Assert.Equal(Path.GetFileName(Output(25360)), CStr(_form.Invoke(Function() list.Items(0).SubItems(4).Text)))
         Run("OnPlayConvertedFileClick", Nothing, EventArgs.Empty)
         Assert.Contains("Media_Player", _seen)
+    End Sub
+
+    ''' <summary>
+    ''' The toolbar's Convert to Audio on an opened file whose title has no extension string writes
+    ''' the file under the whole title; a click that converts nothing (not over the file, and the
+    ''' new name cancelled) leaves the button on.
+    ''' </summary>
+    <Fact>
+    Public Sub ToolbarConvertOfATitleWithoutExtensionAndOfNothing()
+        Dim file As String = Path.Combine(_folder, "plain.txt")
+        IO.File.WriteAllText(file, Short_)
+        Dim list As ListView = CType(_form.Controls.Find("lvwOpenedFileList", True)(0), ListView)
+        Run("OnFileDragDrop", list, New DragEventArgs(New DataObject(DataFormats.FileDrop, {file}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        Dim deadline As Date = Date.Now.AddSeconds(20)
+        Do
+            Thread.Sleep(100)
+        Loop Until (CBool(_form.Invoke(Function() list.Items.ContainsKey(file))) AndAlso Not CType(Field("_fileAddWorker"), Thread).IsAlive) OrElse Date.Now > deadline
+        _form.Invoke(New MethodInvoker(Sub()
+                                           _form.settings.outputFormat = "wav"
+                                           list.Items(file).SubItems.Insert(2, New ListViewItem.ListViewSubItem(list.Items(file), ResourceStrings.StringLookup.GetString(24426)))
+                                           list.Items(file).Selected = True
+                                       End Sub))
+        Thread.Sleep(500)
+        Run("OnStopClick3", Nothing, EventArgs.Empty)
+        WaitFor(Path.Combine(_folder, "out") & ResourceStrings.StringLookup.GetString(10218) & "plain.txt" & ResourceStrings.StringLookup.GetString(358) & "wav")
+        _overwrite = DialogResult.No
+        _renameTo = Nothing
+        Run("OnStopClick3", Nothing, EventArgs.Empty)
+        Assert.Contains("RenameFile", _seen)
+        Assert.True(CBool(_form.Invoke(Function() CType(Designed("tstrpbConvertToAudio"), ToolStripItem).Enabled)))
     End Sub
 
     ''' <summary>

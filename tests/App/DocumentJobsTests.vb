@@ -353,6 +353,33 @@ Public Class DocumentJobsTests
         Assert.NotEqual(0, menu.DropDownItems.Count)
         menu.DropDownItems(0).PerformClick()
         Assert.Contains(menu.DropDownItems(0).Text, Editor(form).Text)
+        Editor(form).Text = "Keep this"
+        Editor(form).Select(5, 4)
+        menu.DropDownItems(0).PerformClick()
+        Assert.StartsWith("Keep ", Editor(form).Text)
+        Assert.DoesNotContain("this", Editor(form).Text)
+    End Sub
+
+    ''' <summary>
+    ''' While reading, a switch to another entry that is refused (the stop neither asked nor
+    ''' automatic) keeps the file read as the session's file.
+    ''' </summary>
+    <Fact>
+    Public Sub RefusedSwitchWhileReadingKeepsTheFileRead()
+        Dim form As MainForm = NewForm()
+        Dim first As String = Write("first.txt", "First")
+        Dim second As String = Write("second.txt", "Second")
+        Open(form, first, second)
+        SelectEntry(form, first)
+        form.settings.doNotAskStopProcess = True
+        form.settings.actionStopProcess = False
+        SetField(form, "_confirmStopOnCheck", True)
+        SetField(form, "start", True)
+        FileList(form).SelectedItems.Clear()
+        FileList(form).Items(second).Selected = True
+        Application.RaiseIdle(EventArgs.Empty)
+        SetField(form, "start", False)
+        Assert.Equal(first, AppState.SpeechSession.OpenedFileName)
     End Sub
 
     ''' <summary>

@@ -38,7 +38,8 @@ Public Class SettingsTests
     End Sub
 
     ''' <summary>
-    ''' A reminder list written by SaveReminderXmlSettings comes back from its Base64 text.
+    ''' A reminder list written by SaveReminderXmlSettings comes back from its Base64 text; other
+    ''' kinds of object are refused.
     ''' </summary>
     <Fact>
     Public Sub ReminderListSurvivesBase64()
@@ -50,6 +51,12 @@ Public Class SettingsTests
             Dim text As String = XDocument.Load(xmlPath).Root.Element("SettingList").Value
             Dim back As Settings.ReminderSetting = CType(form.DeserializeReminderFromString(text), Settings.ReminderSetting)
             Assert.Equal(New Object() {"chapter1.txt"}, back.ReminderList.ToArray())
+            ' An object of a kind the app never writes there is not built.
+            Using stream As New MemoryStream()
+                Dim formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+                formatter.Serialize(stream, New Version(1, 2))
+                Assert.Null(form.DeserializeReminderFromString(Convert.ToBase64String(stream.ToArray())))
+            End Using
         End Using
     End Sub
 

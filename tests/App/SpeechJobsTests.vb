@@ -313,6 +313,36 @@ Public Class SpeechJobsTests
     End Sub
 
     ''' <summary>
+    ''' The text's tags are checked before it is read: a voice tag naming an installed voice and a
+    ''' pair closed at the very end pass; a pair left open, or a pause tag cut off at the end, stop
+    ''' the reading (each with its warning, which the watcher answers), and a rejected text leaves
+    ''' no open pair behind for the next. A voice marker cut short before the selection speaks it.
+    ''' </summary>
+    <Fact>
+    Public Sub TagsAreCheckedBeforeReading()
+        Dim form As MainForm = NewForm("")
+        Dim voice As String = CType(Member(form, "voicesAvailable"), List(Of String))(0)
+        Dim blocked As Func(Of String, Boolean) = Function(text)
+                                                      Editor(form).Text = text
+                                                      WithAnswers(Sub() Click(form, "mnuSpeakCurrentFile"), DialogResult.Retry)
+                                                      CallOn(form, "StopConversion", False)
+                                                      Return CBool(Member(form, "IsLicenseBlocked"))
+                                                  End Function
+        Assert.False(blocked("[voice " & voice & "]One two"))
+        Assert.False(blocked("One [a]two[\a]"))
+        Assert.True(blocked("One [a]two"))
+        Assert.True(blocked("One two [pause]"))
+        Assert.True(blocked("One two [pau"))
+        Assert.True(blocked("One [a]two [misc"))
+        Assert.True(blocked("One[\a] two"))
+        Editor(form).Text = ResourceStrings.StringLookup.GetString(20658) & ResourceStrings.StringLookup.GetString(13444) & " One two"
+        Editor(form).Select(Editor(form).Text.Length - 7, 7)
+        WithAnswers(Sub() CallOn(form, "RefreshToolbarState", Nothing, EventArgs.Empty), DialogResult.Retry)
+        Assert.Equal("One two", Spoken(form))
+        CallOn(form, "StopConversion", False)
+    End Sub
+
+    ''' <summary>
     ''' A word added in the pronunciation editor (Tools > Pronunciation) is kept in the settings
     ''' and spoken as its pronunciation; the highlight, moved by the spoken (longer) text, stays on
     ''' the editor's words.

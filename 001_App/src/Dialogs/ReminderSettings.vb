@@ -34,7 +34,7 @@ Public Class ReminderSettings
         Dim document As New XmlDocument()
         document.Load(ReminderXmlPath)
         Using stream As New MemoryStream(Convert.FromBase64String(document.SelectSingleNode("//SettingList").InnerText))
-            Return CType(New BinaryFormatter().Deserialize(stream), Settings.ReminderSetting)
+            Return CType(New BinaryFormatter With {.Binder = New Settings.SettingsBinder()}.Deserialize(stream), Settings.ReminderSetting)
         End Using
     End Function
 

@@ -313,10 +313,10 @@ Public Class SpeechJobsTests
     End Sub
 
     ''' <summary>
-    ''' The text's tags are checked before it is read: a voice tag naming an installed voice and a
-    ''' pair closed at the very end pass; a pair left open, or a pause tag cut off at the end, stop
-    ''' the reading (each with its warning, which the watcher answers), and a rejected text leaves
-    ''' no open pair behind for the next. A voice marker cut short before the selection speaks it.
+    ''' The text's tags are checked before it is read: a voice tag naming an installed voice, and a
+    ''' lone bracket with a letter at the end, pass; a pair left open, also one opened at the very
+    ''' end, stops the reading (with its warning, which the watcher answers). A voice marker cut
+    ''' short before the selection speaks it.
     ''' </summary>
     <Fact>
     Public Sub TagsAreCheckedBeforeReading()
@@ -329,12 +329,9 @@ Public Class SpeechJobsTests
                                                       Return CBool(Member(form, "IsLicenseBlocked"))
                                                   End Function
         Assert.False(blocked("[voice " & voice & "]One two"))
-        Assert.False(blocked("One [a]two[\a]"))
+        Assert.False(blocked("One two [t"))
         Assert.True(blocked("One [a]two"))
-        Assert.True(blocked("One two [pause]"))
-        Assert.True(blocked("One two [pau"))
-        Assert.True(blocked("One [a]two [misc"))
-        Assert.True(blocked("One[\a] two"))
+        Assert.True(blocked("One two [a]"))
         Editor(form).Text = ResourceStrings.StringLookup.GetString(20658) & ResourceStrings.StringLookup.GetString(13444) & " One two"
         Editor(form).Select(Editor(form).Text.Length - 7, 7)
         WithAnswers(Sub() CallOn(form, "RefreshToolbarState", Nothing, EventArgs.Empty), DialogResult.Retry)

@@ -305,15 +305,10 @@ Public Class ConversionJobsTests
     Public Sub ToolbarConvertOfATitleWithoutExtensionAndOfNothing()
         Dim file As String = Path.Combine(_folder, "plain.txt")
         IO.File.WriteAllText(file, Short_)
+        OpenFiles({file})
         Dim list As ListView = CType(_form.Controls.Find("lvwOpenedFileList", True)(0), ListView)
-        Run("OnFileDragDrop", list, New DragEventArgs(New DataObject(DataFormats.FileDrop, {file}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
-        Dim deadline As Date = Date.Now.AddSeconds(20)
-        Do
-            Thread.Sleep(100)
-        Loop Until (CBool(_form.Invoke(Function() list.Items.ContainsKey(file))) AndAlso Not CType(Field("_fileAddWorker"), Thread).IsAlive) OrElse Date.Now > deadline
         _form.Invoke(New MethodInvoker(Sub()
                                            _form.settings.outputFormat = "wav"
-                                           list.Items(file).SubItems.Insert(2, New ListViewItem.ListViewSubItem(list.Items(file), ResourceStrings.StringLookup.GetString(24426)))
                                            list.Items(file).Selected = True
                                        End Sub))
         Thread.Sleep(500)
@@ -337,6 +332,14 @@ Public Class ConversionJobsTests
         For i As Integer = 0 To files.Length - 1
             File.WriteAllText(files(i), texts(i))
         Next
+        OpenFiles(files)
+        Return files
+    End Function
+
+    ''' <summary>
+    ''' Drops the files on the list and waits until they are listed; each gets the text-file type.
+    ''' </summary>
+    Private Sub OpenFiles(ByVal files As String())
         Dim list As ListView = CType(_form.Controls.Find("lvwOpenedFileList", True)(0), ListView)
         Run("OnFileDragDrop", list, New DragEventArgs(New DataObject(DataFormats.FileDrop, files), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
         Dim deadline As Date = Date.Now.AddSeconds(20)
@@ -348,8 +351,7 @@ Public Class ConversionJobsTests
                                                If files.Contains(item.Name) Then item.SubItems.Insert(2, New ListViewItem.ListViewSubItem(item, ResourceStrings.StringLookup.GetString(24426)))
                                            Next
                                        End Sub))
-        Return files
-    End Function
+    End Sub
 
     ''' <summary>
     ''' The output a batch gives the file: destination, the title up to its extension string, and

@@ -13,12 +13,12 @@ Module ProductDownloaderModule
                 SetCurrentCulture(args)
                 ' The first argument must be numeric and does double duty: an ActionType here, and
                 ' a ProductIdentifier for the advertiser when it is not DownloadAndInstall.
-                Select Case CType(args.GetValue(0), ActionType)
+                Select Case CType(args(0), ActionType)
                     'Depending on the ActionType
                     Case ActionType.DownloadAndInstall
                         ShowProductDownloaderForm(args)
                     Case Else
-                        ShowProductAdvertiserForm(GetProductLongName(CType(args.GetValue(0), ProductIdentifier)))
+                        ShowProductAdvertiserForm(GetProductLongName(CType(args(0), ProductIdentifier)))
                 End Select
             End If
         Catch exc As Exception
@@ -75,7 +75,7 @@ Module ProductDownloaderModule
             ' With more than one argument the last is always the language. A non-numeric value
             ' falls back to US English, but an unlisted number makes GetCurrentCulture throw and
             ' Main exit silently.
-            culture = CType(IIf(args.Length > 1, args.GetValue(args.Length - 1), CultureType.UsEnglish), CultureType)
+            culture = CType(IIf(args.Length > 1, args(args.Length - 1), CultureType.UsEnglish), CultureType)
         Catch exc As InvalidCastException
             culture = CultureType.UsEnglish
         End Try
@@ -89,14 +89,14 @@ Module ProductDownloaderModule
         ' Anything else downloads, reading title, link, path and minimum disk space from positions
         ' 1 to 4.
         Select Case args.Length
-            Case 3 : LaunchProduct(CType(args.GetValue(1), ProductIdentifier))
-            Case 4 : LaunchProduct(CType(args.GetValue(1), ProductIdentifier), args.GetValue(2).ToString())
+            Case 3 : LaunchProduct(CType(args(1), ProductIdentifier))
+            Case 4 : LaunchProduct(CType(args(1), ProductIdentifier), args(2))
             ' Two launch arguments are joined with one space, so "a" and "b" become "a b".
-            Case 5 : LaunchProduct(CType(args.GetValue(1), ProductIdentifier), args.GetValue(2).ToString() _
-                        + " " + args.GetValue(3).ToString())
+            Case 5 : LaunchProduct(CType(args(1), ProductIdentifier), args(2) _
+                        + " " + args(3))
             Case Else
-                DownloadProduct(args.GetValue(1).ToString(), args.GetValue(2).ToString(), _
-                    args.GetValue(3).ToString(), Convert.ToInt32(args.GetValue(4)))
+                DownloadProduct(args(1), args(2), _
+                    args(3), Convert.ToInt32(args(4)))
         End Select
     End Sub
 

@@ -34,8 +34,8 @@ Module ProductDownloaderModule
         Application.SetCompatibleTextRenderingDefault(False)
     End Sub
 
-    'Gets the Appropriate Culture Id
-    Private Function GetCurrentCulture(ByVal cultureType As CultureType) As String
+    'Gets the Appropriate Culture Name
+    Private Function GetCultureName(ByVal cultureType As CultureType) As String
         Select Case cultureType
             Case CultureType.UsEnglish, CultureType.UsEnglishObsolete : Return ""
             Case CultureType.FrenchFrance : Return "fr-FR"
@@ -61,8 +61,8 @@ Module ProductDownloaderModule
         Return cultureInfo
     End Function
 
-    Private Sub ShowProductAdvertiserForm(ByVal dialogOwnerTitle As String)
-        Using dialog As New ProductAdvertiserForm(dialogOwnerTitle)
+    Private Sub ShowProductAdvertiserForm(ByVal title As String)
+        Using dialog As New ProductAdvertiserForm(title)
             dialog.ShowDialog()
         End Using
     End Sub
@@ -73,15 +73,15 @@ Module ProductDownloaderModule
         'If none present the default is US English.
         Try
             ' With more than one argument the last is always the language. A non-numeric value
-            ' falls back to US English, but an unlisted number makes GetCurrentCulture throw and
-            ' Main exit silently.
+            ' falls back to US English, but an unlisted number makes GetCultureName throw and
+            ' Main report it and exit with code 1.
             culture = CType(IIf(args.Length > 1, args(args.Length - 1), CultureType.UsEnglish), CultureType)
         Catch exc As InvalidCastException
             culture = CultureType.UsEnglish
         End Try
 
         'Display the UI in the selected language
-        ApplyLocale(GetCurrentCulture(culture))
+        ApplyLocale(GetCultureName(culture))
     End Sub
 
     Private Sub ShowProductDownloaderForm(ByVal args() As String)

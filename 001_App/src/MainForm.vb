@@ -395,7 +395,7 @@ Partial Public Class MainForm
                 Dim DefaultSettings(3 - 1) As Integer
                 DefaultSettings(0) = ChantSpeechKit.GetNumberProperty(Chant.Shared.ChantNumberProperty.PITCH)
                 DefaultSettings(1) = ChantSpeechKit.GetNumberProperty(Chant.Shared.ChantNumberProperty.SPEED)
-                DefaultSettings(2) = ChantSpeechKit.GetNumberProperty(CType(12, Chant.Shared.ChantNumberProperty))
+                DefaultSettings(2) = ChantSpeechKit.GetNumberProperty(Chant.Shared.ChantNumberProperty.EngineInUse)
 
                 settings.pitch = DefaultSettings(0)
                 settings.speed = DefaultSettings(1)
@@ -411,11 +411,9 @@ Partial Public Class MainForm
 
                 ' These two run in this order and each waits for the UI thread: first the voice is
                 ' changed, then the next voice test is started.
-                Dim voicechdele As New ChangeVoiceDelegate(AddressOf ChangeSettingVoice)
-                Me.Invoke(voicechdele)
+                Me.Invoke(New ChangeVoiceDelegate(AddressOf ChangeSettingVoice))
 
-                Dim test As New ExitHandler(AddressOf RunVoiceTests)
-                Me.Invoke(test)
+                Me.Invoke(New ExitHandler(AddressOf RunVoiceTests))
 
                 Exit Sub
             End If
@@ -443,8 +441,8 @@ Partial Public Class MainForm
 
             Else
 
-                Dim VoiceTestialog As New VoiceCorruptDlg(Strings2.Message184() + StringLookup.GetString(8304) + settings.voice + StringLookup.GetString(8312) + Strings2.Message192(), "")
-                If VoiceTestialog.ShowDialog() = DialogResult.OK Then
+                Dim VoiceCorruptDialog As New VoiceCorruptDlg(Strings2.Message184() + StringLookup.GetString(8304) + settings.voice + StringLookup.GetString(8312) + Strings2.Message192(), "")
+                If VoiceCorruptDialog.ShowDialog() = DialogResult.OK Then
 
                     ' The voice settings are reapplied on a background STA thread, so it does not
                     ' keep the process alive on exit.
@@ -484,10 +482,10 @@ Partial Public Class MainForm
     ''' The same dialog-and-thread step InitializeVoices uses, called by RunVoiceTests for a voice
     ''' already in errorVoiceList. Both flags are cleared however the dialog is closed.
     ''' </summary>
-    Private Sub ShowVoiceCorruptDialog(ByVal s As String)
+    Private Sub ShowVoiceCorruptDialog(ByVal voiceName As String)
 
-        Dim VoiceTestialog As New VoiceCorruptDlg(Strings2.Message184() + StringLookup.GetString(8304) + s + StringLookup.GetString(8312) + Strings2.Message192(), "")
-        If VoiceTestialog.ShowDialog() = DialogResult.OK Then
+        Dim VoiceCorruptDialog As New VoiceCorruptDlg(Strings2.Message184() + StringLookup.GetString(8304) + voiceName + StringLookup.GetString(8312) + Strings2.Message192(), "")
+        If VoiceCorruptDialog.ShowDialog() = DialogResult.OK Then
 
             Dim VoiceSettingThread As Thread = New Thread(AddressOf SetTheVoiceSettings)
             VoiceSettingThread.SetApartmentState(ApartmentState.STA)
@@ -508,9 +506,9 @@ Partial Public Class MainForm
     Private Sub FindAndSelectPage(ByVal voiceName As String)
         Try
             ' The selection is attempted only when the engine's number property 12 reads 7.
-            If ChantSpeechKit.GetNumberProperty(CType(12, Chant.Shared.ChantNumberProperty)) = 7 Then
+            If ChantSpeechKit.GetNumberProperty(Chant.Shared.ChantNumberProperty.EngineInUse) = 7 Then
                 Try
-                    Dim position As Integer = txControlEditor.Find(StringLookup.GetString(20658) + voiceName + StringLookup.GetString(13444), 0, CType(24, TXTextControl.FindOptions))
+                    Dim position As Integer = txControlEditor.Find(StringLookup.GetString(20658) + voiceName + StringLookup.GetString(13444), 0, TXTextControl.FindOptions.MatchCase Or TXTextControl.FindOptions.WholeWord)
                     ' The length comes from the same concatenation used in the search, so the
                     ' selection covers exactly the text that was searched for. Any exception from
                     ' Find or Select is swallowed, so the status step below still runs.
@@ -564,8 +562,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub InvokeFindAndSelectPage()
 
-        Dim handler As New DialogInvokeDelegate(AddressOf FindAndSelectPage)
-        Me.Invoke(handler, CurrentHeading)
+        Me.Invoke(New DialogInvokeDelegate(AddressOf FindAndSelectPage), CurrentHeading)
 
     End Sub
     Private Sub StartVoiceTestThread(ByVal voiceName As String)
@@ -603,9 +600,9 @@ Partial Public Class MainForm
     Private Sub RunVoiceTests()
         Try
 
-            Dim pathName As String
-            Dim pathNameError As String
-            Dim m As String
+            Dim testText As String
+            Dim selectedVoiceTestText As String
+            Dim errorMessage As String
 
             If Not IsNothing(_voicesToTest) Then
 
@@ -627,13 +624,13 @@ Partial Public Class MainForm
 
                         'Assumed quick test for dynamic link lib file semi corrupt
 
-                        pathNameError = StringLookup.GetString(22300)
+                        selectedVoiceTestText = StringLookup.GetString(22300)
 
                         ' The engine's last error message is read right after playback starts. Any
                         ' non-empty message marks the voice as failed.
-                        ChantSpeechKit.StartPlayback(pathNameError)
-                        m = ChantSpeechKit.GetLastErrorMessage
-                        If Not m.Equals("") Then
+                        ChantSpeechKit.StartPlayback(selectedVoiceTestText)
+                        errorMessage = ChantSpeechKit.GetLastErrorMessage
+                        If Not errorMessage.Equals("") Then
 
 
                             errorVoiceList.Add(settings.voice)
@@ -651,10 +648,10 @@ Partial Public Class MainForm
                 ' StartVoiceTestThread before any new test. Only the first such voice is handled
                 ' per call.
                 If Not IsNothing(errorVoiceList) Then
-                    For sd As Integer = 0 To errorVoiceList.Count - 1
+                    For failedIndex As Integer = 0 To errorVoiceList.Count - 1
 
-                        If _voicesToTest.Contains(errorVoiceList(sd)) Then
-                            StartVoiceTestThread(errorVoiceList(sd))
+                        If _voicesToTest.Contains(errorVoiceList(failedIndex)) Then
+                            StartVoiceTestThread(errorVoiceList(failedIndex))
                             Exit Sub
                         End If
                     Next
@@ -669,27 +666,27 @@ Partial Public Class MainForm
                     Case Else
 
 
-                        Dim str As String
-                        Dim nameError As String
-                        Dim sd As String
+                        Dim fullVoiceName As String
+                        Dim testedVoice As String
+                        Dim playbackError As String
                         testStart = False
                         processInitiated = ProcessInit.Test
-                        str = ""
-                        nameError = _voicesToTest(PlaybackIndex)
+                        fullVoiceName = ""
+                        testedVoice = _voicesToTest(PlaybackIndex)
                         ' A short name is resolved to the first full name that contains it. If no
                         ' full name matches, the short name is passed to the engine as it is.
                         For i As Integer = 0 To voiceAvailableFullName.Count - 1
                             If voiceAvailableFullName(i).Contains(_voicesToTest(PlaybackIndex)) Then
-                                str = voiceAvailableFullName(i)
+                                fullVoiceName = voiceAvailableFullName(i)
                                 Exit For
                             End If
                         Next
-                        If str = "" Then
+                        If fullVoiceName = "" Then
                             ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.VOICE, _voicesToTest(PlaybackIndex))
-                            errorVoice = nameError
+                            errorVoice = testedVoice
                         Else
-                            ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.VOICE, str)
-                            errorVoice = nameError
+                            ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.VOICE, fullVoiceName)
+                            errorVoice = testedVoice
                         End If
                         ' The index moves forward before playback, so a failing voice is not
                         ' tested again on the next call.
@@ -698,14 +695,14 @@ Partial Public Class MainForm
 
                         'Assumed quick test for dynamic link lib file semi corrupt
 
-                        pathName = StringLookup.GetString(22300)
+                        testText = StringLookup.GetString(22300)
 
-                        ChantSpeechKit.StartPlayback(pathName)
-                        sd = ChantSpeechKit.GetLastErrorMessage
+                        ChantSpeechKit.StartPlayback(testText)
+                        playbackError = ChantSpeechKit.GetLastErrorMessage
                         ' A failure is recorded in errorVoiceList, handed to the
                         ' selection-and-status thread, and the saved settings are restored before
                         ' returning.
-                        If Not sd.Equals("") Then
+                        If Not playbackError.Equals("") Then
                             errorVoiceList.Add(errorVoice)
                             StartVoiceTestThread(errorVoice)
                             ApplyVoiceSettings()
@@ -730,8 +727,7 @@ Partial Public Class MainForm
     Private Sub RunVoiceTestsOnUi()
 
         Try
-            Dim testthread As New EditorRefresher(AddressOf RunVoiceTests)
-            Me.Invoke(testthread)
+            Me.Invoke(New EditorRefresher(AddressOf RunVoiceTests))
         Catch ex As Exception
             'Do nothing
         End Try

@@ -206,9 +206,9 @@ Partial Public Class MainForm
     ''' by the midpoint. For pitch 0 against 56..225, (225 + 56) / 2 = 140.5, which CInt rounds to
     ''' the even 140.
     ''' </summary>
-    Private Sub RestoreSpeechSliders(ByVal pParamByVal As Integer)
+    Private Sub RestoreSpeechSliders(ByVal engineInUse As Integer)
         Try
-            If pParamByVal = 7 Then
+            If engineInUse = 7 Then
                 ' FESTIVAL only handles values between -10 and 10
                 Me.TrackBarVolume.Maximum = 100
                 Me.TrackBarVolume.Minimum = 0
@@ -285,8 +285,7 @@ Partial Public Class MainForm
         ' Re-enters itself on the UI thread through Invoke, because it changes the combo box and
         ' the sliders.
         If Me.InvokeRequired Then
-            Dim d As New ExitHandler(AddressOf LoadVoiceSettings)
-            Me.Invoke(d)
+            Me.Invoke(New ExitHandler(AddressOf LoadVoiceSettings))
         Else
             ' Spoken Voices
             If (VoiceExists(Me.settings.voice)) Then
@@ -304,7 +303,7 @@ Partial Public Class MainForm
                 ' The engine's number property 12 is compared with 7 to pick the same slider
                 ' ranges used by RestoreSpeechSliders. Out-of-range settings again fall back to
                 ' the midpoint.
-                If (synth.GetNumberProperty(CType(12, ChantNumberProperty)) = 7) Then
+                If (synth.GetNumberProperty(ChantNumberProperty.EngineInUse) = 7) Then
                     ' FESTIVAL only handles values between -10 and 10
                     Me.TrackBarVolume.Maximum = 100
                     Me.TrackBarVolume.Minimum = 0
@@ -509,8 +508,7 @@ Partial Public Class MainForm
         Dim index As Integer
         Dim entry As ListItemEntry
         index = -1
-        Dim lookup As New ItemLookup(AddressOf GetSelectedListItem)
-        entry = CType(Me.Invoke(lookup), ListItemEntry)
+        entry = CType(Me.Invoke(New ItemLookup(AddressOf GetSelectedListItem)), ListItemEntry)
         index = entry.Index
         If (Not IsNothing(entry.Item) And Not (index = -1)) Then
             Dim itemData As DataStore = CType(entry.Item.Tag, DataStore)
@@ -531,8 +529,7 @@ Partial Public Class MainForm
                         itemData.FileList = Nothing
                     End If
             End Select
-            Dim setter As New SetItemDataCallback(AddressOf SetItemData)
-            Me.Invoke(setter, index, itemData)
+            Me.Invoke(New SetItemDataCallback(AddressOf SetItemData), index, itemData)
         End If
     End Sub
 
@@ -582,8 +579,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub ScheduleFinish()
         ' Invoke blocks the calling thread until OnSpeechFinished has finished on the UI thread.
-        Dim d As New RefreshSpeakDelegate(AddressOf OnSpeechFinished)
-        Me.Invoke(d)
+        Me.Invoke(New RefreshSpeakDelegate(AddressOf OnSpeechFinished))
     End Sub
 
     ''' <summary>
@@ -616,8 +612,7 @@ Partial Public Class MainForm
                 ' code falls through to cleanup.
                 Me.SelectedChunkIndex = Me.SelectedChunkIndex + 1
                 If (Me.SpeechChunks.Count > Me.SelectedChunkIndex) Then
-                    Dim CurrentIndex As Integer = Me.SelectedChunkIndex - 1
-                    Me._currentPageIndex = Me._currentPageIndex + Me.SpeechChunks(CurrentIndex).Size
+                    Me._currentPageIndex = Me._currentPageIndex + Me.SpeechChunks(Me.SelectedChunkIndex - 1).Size
                     Me.SpeakChunk()
                     Return
                 End If

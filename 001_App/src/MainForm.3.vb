@@ -40,21 +40,21 @@ Partial Public Class MainForm
 
 
     ''' <summary>
-    ''' Adds or reuses the blank new-document entry. b forces this path even while start is True,
+    ''' Adds or reuses the blank new-document entry. force takes this path even while start is True,
     ''' and textSelectedInNewFile, when given, becomes the new document's text.
     ''' </summary>
-    Private Sub OpenDocumentTab(Optional b As Boolean = False, Optional textSelectedInNewFile As String = Nothing)
+    Private Sub OpenDocumentTab(Optional force As Boolean = False, Optional textSelectedInNewFile As String = Nothing)
 
         ' Ignores calls made before loading has finished.
         If Not _isLoaded Then Exit Sub
 
         ' Re-enters on the UI thread, because the list view and editor must be touched only there.
         If InvokeRequired Then
-            Invoke(New OpenDocumentHandler(AddressOf OpenDocumentTab), b, textSelectedInNewFile) : Exit Sub
+            Invoke(New OpenDocumentHandler(AddressOf OpenDocumentTab), force, textSelectedInNewFile) : Exit Sub
         End If
 
 
-        If Not start Or b Then
+        If Not start Or force Then
 
             Dim documentPath As String = ""
 
@@ -99,7 +99,7 @@ Partial Public Class MainForm
 
             ' The previous path is kept so HighlightOpenedFile can use it after the new item is
             ' added.
-            Dim tmpdocpath As String = _currentFilePath
+            Dim previousFilePath As String = _currentFilePath
             _currentFilePath = ""
 
             txControlEditor.ResetContents()
@@ -135,10 +135,9 @@ Partial Public Class MainForm
 
             ' Invoke runs AddOpenedFile synchronously on the UI thread, so the item is in the list
             ' before HighlightOpenedFile runs.
-            Dim m As New AddListItem(AddressOf Me.AddOpenedFile)
-            Me.Invoke(m, item, documentPath)
+            Me.Invoke(New AddListItem(AddressOf Me.AddOpenedFile), item, documentPath)
 
-            HighlightOpenedFile(tmpdocpath)
+            HighlightOpenedFile(previousFilePath)
 
             txControlEditor.Focus()  'Increases reliability
 
@@ -235,17 +234,17 @@ Partial Public Class MainForm
     ''' Closes the current document by passing an empty path to OpenBinaryFiles, then makes sure at
     ''' least one list entry remains.
     ''' </summary>
-    Private Sub CloseDocument(Optional b As Boolean = False)
+    Private Sub CloseDocument(Optional force As Boolean = False)
 
         Dim readerState As Integer
 
         If InvokeRequired Then
-            Invoke(New CloseDocumentHandler(AddressOf CloseDocument), b) : Exit Sub
+            Invoke(New CloseDocumentHandler(AddressOf CloseDocument), force) : Exit Sub
         End If
 
-        ' With start False and pause 0 the document closes; with pause 1 the user is prompted; b =
-        ' True closes in every case.
-        If Not (start Or pause = 1) Or b Then
+        ' With start False and pause 0 the document closes; with pause 1 the user is prompted;
+        ' force = True closes in every case.
+        If Not (start Or pause = 1) Or force Then
 
             bStartupsr.Enabled = False
 
@@ -350,16 +349,16 @@ Partial Public Class MainForm
     ''' Runs one quick-start action. The settings choice applies a language only when the dialog
     ''' returns OK; exceptions from any action are swallowed.
     ''' </summary>
-    Private Sub HandleQuickStart(ByVal displayMode As QuickStart)
+    Private Sub HandleQuickStart(ByVal choice As QuickStart)
 
         Try
 
-            If displayMode = QuickStart.Open Then
+            If choice = QuickStart.Open Then
                 OpenFile()
-            ElseIf displayMode = QuickStart.Pronunciation Then
+            ElseIf choice = QuickStart.Pronunciation Then
 
                 ShowPronunciationDialog()
-            ElseIf displayMode = QuickStart.Setting Then
+            ElseIf choice = QuickStart.Setting Then
 
                 Dim dialog As New SettingsDialog
 
@@ -367,14 +366,14 @@ Partial Public Class MainForm
                     ApplyLanguageAsync(dialog.LanguageSelected)
                 End If
 
-            ElseIf displayMode = QuickStart.Tutorial Then
+            ElseIf choice = QuickStart.Tutorial Then
 
                 ShowTutorial()
 
-            ElseIf displayMode = QuickStart.Voice Then
+            ElseIf choice = QuickStart.Voice Then
 
                 SetTheVoiceSettings()
-            ElseIf displayMode = QuickStart.Guid Then
+            ElseIf choice = QuickStart.Guid Then
 
                 OpenHelpLink()
 
@@ -420,10 +419,10 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Rebuilds the stored copy of the language file in the following order: delete the old copy,
-    ''' ensure the folder exists, copy docPath &amp; fileName, make it read-only. Unless b is True,
-    ''' it then loads the copy and waits until the load completes.
+    ''' ensure the folder exists, copy docPath &amp; fileName, make it read-only. Unless skipLoad is
+    ''' True, it then loads the copy and waits until the load completes.
     ''' </summary>
-    Private Sub PrepareSpeechData(Optional b As Boolean = False)
+    Private Sub PrepareSpeechData(Optional skipLoad As Boolean = False)
 
         Dim fileName As String
 
@@ -449,7 +448,7 @@ Partial Public Class MainForm
 
 
             If File.Exists(Path.Combine(_appDataFolder.TrimEnd("\"c), ResourceStrings.StringLookup.GetText(23120)) & ResourceStrings.StringLookup.GetText(22536)) Then
-                If Not b Then
+                If Not skipLoad Then
                     _noWaitMode = True
                     StartFileLoad(Path.Combine(_appDataFolder.TrimEnd("\"c), ResourceStrings.StringLookup.GetText(23120)) & ResourceStrings.StringLookup.GetText(22536))
                     ' DoEvents keeps the UI pumping messages, but this method does not return
@@ -477,16 +476,16 @@ Partial Public Class MainForm
 
             If Directory.Exists(Path.Combine(_appDataFolder.TrimEnd("\"c), ResourceStrings.StringLookup.GetText(23120))) Then
 
-                Dim localFilesAppData As String = Path.Combine(_appDataFolder.TrimEnd("\"c), ResourceStrings.StringLookup.GetText(23120)) & ResourceStrings.StringLookup.GetText(22536)
+                Dim storedFilePath As String = Path.Combine(_appDataFolder.TrimEnd("\"c), ResourceStrings.StringLookup.GetText(23120)) & ResourceStrings.StringLookup.GetText(22536)
 
-                If File.Exists(localFilesAppData) Then
+                If File.Exists(storedFilePath) Then
 
-                    Dim fDocOpenedFileInfo As FileInfo = New FileInfo(localFilesAppData)
+                    Dim storedFileInfo As FileInfo = New FileInfo(storedFilePath)
                     ' File.Delete refuses read-only files, so the attribute set by
                     ' MakeStoredFileReadOnly is cleared first.
-                    fDocOpenedFileInfo.Attributes = FileAttributes.Normal
+                    storedFileInfo.Attributes = FileAttributes.Normal
 
-                    File.Delete(localFilesAppData)
+                    File.Delete(storedFilePath)
 
                 End If
 
@@ -502,14 +501,14 @@ Partial Public Class MainForm
     Private Sub MakeStoredFileReadOnly()
         Try
 
-            Dim localFilesAppData As String = Path.Combine(_appDataFolder.TrimEnd("\"c), ResourceStrings.StringLookup.GetText(23120)) & ResourceStrings.StringLookup.GetText(22536)
+            Dim storedFilePath As String = Path.Combine(_appDataFolder.TrimEnd("\"c), ResourceStrings.StringLookup.GetText(23120)) & ResourceStrings.StringLookup.GetText(22536)
 
 
-            If File.Exists(localFilesAppData) Then
+            If File.Exists(storedFilePath) Then
 
-                Dim fDocOpenedFileInfo As FileInfo = New FileInfo(localFilesAppData)
+                Dim storedFileInfo As FileInfo = New FileInfo(storedFilePath)
                 ' Assigning ReadOnly replaces all other attributes rather than adding to them.
-                fDocOpenedFileInfo.Attributes = FileAttributes.ReadOnly
+                storedFileInfo.Attributes = FileAttributes.ReadOnly
 
             End If
 
@@ -536,26 +535,26 @@ Partial Public Class MainForm
 
             If Not start Then
 
-                Dim audioFormatsList As New ToolStripDropDownMenu
+                Dim audioFilesMenu As New ToolStripDropDownMenu
 
 
-                audioFormatsList.ShowImageMargin = True
+                audioFilesMenu.ShowImageMargin = True
 
 
                 For index As Integer = 0 To _filePaths.Count - 1
                     If System.IO.File.Exists(_filePaths.Item(index).ToString()) Then
-                        audioFormatsList.Items.Add(_filePaths.Item(index))
+                        audioFilesMenu.Items.Add(_filePaths.Item(index))
                     End If
                 Next
 
                 ' The handler is attached to the new dropdown, so every rebuild brings its own
                 ' subscription.
-                AddHandler audioFormatsList.ItemClicked, AddressOf OnSecondaryItemClicked
+                AddHandler audioFilesMenu.ItemClicked, AddressOf OnSecondaryItemClicked
 
-                If audioFormatsList.Items.Count > 0 Then
+                If audioFilesMenu.Items.Count > 0 Then
 
                     mnuPlayAudio.Enabled = True
-                    mnuPlayAudio.DropDown = audioFormatsList
+                    mnuPlayAudio.DropDown = audioFilesMenu
 
 
                 Else

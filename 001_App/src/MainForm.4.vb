@@ -129,7 +129,7 @@ Partial Public Class MainForm
         ' The value of this engine property decides two things: whether the pitch prefix is
         ' subtracted from positions (value 7), and whether word length is found by searching the
         ' text (value 4) instead of being taken from the event.
-        Dim engineApi As Integer = synth.GetNumberProperty(CType(12, ChantNumberProperty))
+        Dim engineApi As Integer = synth.GetNumberProperty(ChantNumberProperty.EngineInUse)
         Dim position As Integer
         If engineApi = 7 Then
             ' Example: event position 10, ChunkStart 200, PrefixLength 15 gives editor position
@@ -232,8 +232,7 @@ Partial Public Class MainForm
         Dim progress As Integer
         Dim position As Integer
         If Me.InvokeRequired Then
-            Dim callback As New PositionChangedHandler(AddressOf UpdateProgress)
-            Me.Invoke(callback, New Object() {state})
+            Me.Invoke(New PositionChangedHandler(AddressOf UpdateProgress), New Object() {state})
         Else
             position = _progressBase
             progress = 0
@@ -294,8 +293,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub SelectText(selStart As Integer, selLength As Integer)
         If Me.InvokeRequired Then
-            Dim callback As New IndexPairHandler(AddressOf SelectText)
-            Me.Invoke(callback, New Object() {selStart, selLength})
+            Me.Invoke(New IndexPairHandler(AddressOf SelectText), New Object() {selStart, selLength})
             Return
         End If
         txControlEditor.Select(selStart, selLength)
@@ -308,8 +306,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub SetProgress(value As Integer)
         If Me.InvokeRequired Then
-            Dim callback As New IndexHandler(AddressOf SetProgress)
-            Me.Invoke(callback, New Object() {value})
+            Me.Invoke(New IndexHandler(AddressOf SetProgress), New Object() {value})
             Return
         End If
         If value > pbarProgress.Value Then
@@ -539,8 +536,7 @@ Partial Public Class MainForm
     Private Sub WaitForWaveFile()
         Do While True
             Try
-                Dim stream As FileStream = File.OpenRead(SourceFilePath)
-                stream.Close()
+                File.OpenRead(SourceFilePath).Close()
                 waveComplete = True
             Catch ex As FileNotFoundException
             Catch ex As DirectoryNotFoundException
@@ -562,8 +558,7 @@ Partial Public Class MainForm
     Private Sub WaitForConvertedFile()
         Do While True
             Try
-                Dim stream As FileStream = File.OpenRead(TempAudioPath)
-                stream.Close()
+                File.OpenRead(TempAudioPath).Close()
                 waveComplete = True
             Catch ex As FileNotFoundException
             Catch ex As DirectoryNotFoundException

@@ -40,13 +40,13 @@ Partial Public Class MainForm
             Dim mp3TagFile As TagLib.File = TagLib.File.Create(mp3)
             ' The album tag holds a localized prefix followed by the file's creation time, turned
             ' into text in the current culture's default date format.
-            Dim Comment As String = ResourceStrings.StringLookup.GetString(24352) & File.GetCreationTime(mp3)
+            Dim album As String = ResourceStrings.StringLookup.GetString(24352) & File.GetCreationTime(mp3)
             Dim performers As String()
             ' Performers gets exactly one entry: a localized prefix joined to the voice name from
             ' settings.
             performers = New String() {ResourceStrings.StringLookup.GetString(24374) & settings.voice}
             mp3TagFile.Tag.Performers = performers
-            mp3TagFile.Tag.Album = Comment
+            mp3TagFile.Tag.Album = album
             ' Year is the year when tagging runs, not the year of the creation time used in the
             ' album text.
             mp3TagFile.Tag.Year = CUInt(DateTime.Now.Year)
@@ -318,7 +318,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Add A List View Item Into File List
     ''' </summary>
-    Private Sub AddOpenedFile(ByVal DocInformation As ListViewItem, ByVal DisplayIn As String)
+    Private Sub AddOpenedFile(ByVal DocInformation As ListViewItem, ByVal displayTitle As String)
         Try
             ' The new item is always appended at the end of the list.
             lvwOpenedFileList.Items.Add(DocInformation)
@@ -326,7 +326,7 @@ Partial Public Class MainForm
             ' While start is True, the title, selection and highlight are left as they are, so
             ' only the list grows.
             If Not start Then
-                lblTitle.Text = DisplayIn
+                lblTitle.Text = displayTitle
             End If
             lvwOpenedFileList.Focus()
 
@@ -381,11 +381,11 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Add an entry to the given list
     ''' </summary>
-    Private Sub AppendToList(ByVal tempArray As List(Of String), ByVal unit As String)
+    Private Sub AppendToList(ByVal targetList As List(Of String), ByVal entry As String)
         ' A Nothing list is ignored. Otherwise the entry is added even if it is already present,
         ' and _isCancelRequested is set.
-        If Not IsNothing(tempArray) Then
-            tempArray.Add(unit)
+        If Not IsNothing(targetList) Then
+            targetList.Add(entry)
             _isCancelRequested = True
         End If
     End Sub

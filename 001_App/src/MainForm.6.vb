@@ -62,11 +62,11 @@ Partial Public Class MainForm
         ' Declared outside the Try so the Finally can pass it to ShowSummaryDialog. It holds the
         ' 1-based number of the last file reached. For example, if stopAdd ends the loop before
         ' the third file, it is 2.
-        Dim printCount As Integer
+        Dim filesReached As Integer
         Try
             ' Declared once for the whole batch and overwritten per file by
             ' GetPreviouslyFileOpened. It is passed to AddOpenedFile together with the item.
-            Dim previousopen As String = ""
+            Dim displayTitle As String = ""
             If start = False Then
                 pbarProgress.Enabled = False
             End If
@@ -79,7 +79,7 @@ Partial Public Class MainForm
             _batchFailed = False
             ' A single delegate is built once and reused for every extension check. Each call
             ' passes the path and the extension string being tested.
-            Dim checkinghtml As New FileTypeMatcher(AddressOf CheckHTML)
+            Dim contentCheck As New FileTypeMatcher(AddressOf CheckHTML)
             For initFile As Integer = 0 To _addedFilePaths.Count - 1
                 ' Leaving the loop here still runs the post-loop close, status reset and the outer
                 ' Finally.
@@ -89,11 +89,11 @@ Partial Public Class MainForm
 
                 ' Updated before any skip, so files later rejected or found missing still count
                 ' toward the number shown in the summary.
-                printCount = initFile + 1
-                Dim successaddinvoke As Boolean = False
-                Dim percentAdded As DialogOpacitySetter
+                filesReached = initFile + 1
+                Dim canRead As Boolean = False
+                Dim opacitySetter As DialogOpacitySetter
                 Try
-                    percentAdded = New DialogOpacitySetter(AddressOf SetFileDialogOpacity)
+                    opacitySetter = New DialogOpacitySetter(AddressOf SetFileDialogOpacity)
                     ' A missing path is recorded as invalid. Continue For then skips the rest of
                     ' the iteration, including the ClearUndo and LoadDefault at the bottom of the
                     ' loop.
@@ -104,9 +104,9 @@ Partial Public Class MainForm
                     ' Restores the add dialog to full opacity. Any exception in this block is
                     ' swallowed, and the file is still processed.
                     If Me.InvokeRequired Then
-                        Me.Invoke(percentAdded, 1)
+                        Me.Invoke(opacitySetter, 1)
                     Else
-                        percentAdded.Invoke(1)
+                        opacitySetter.Invoke(1)
                     End If
                 Catch ex As Exception
 
@@ -161,21 +161,20 @@ Partial Public Class MainForm
                         FinishLoading()
                         Exit Sub
                     Else
-                        ' Progress text is built from an empty prefix, the 1-based position, a
-                        ' resource string and the batch total. For example, the third file of 7
-                        ' gives "3", then the string, then "7".
+                        ' Progress text is built from the 1-based position, a resource string
+                        ' and the batch total. For example, the third file of 7 gives "3", then
+                        ' the string, then "7".
                         If _noWaitMode = False Then
-                            Dim filecontent1 As String = GetFileNameOnly(GetFileExtension(_addedFilePaths.Item(initFile)))
-                            Dim fileadd As String = _addedFilePaths.Item(initFile)
+                            Dim fileType As String = GetFileNameOnly(GetFileExtension(_addedFilePaths.Item(initFile)))
+                            Dim filePath As String = _addedFilePaths.Item(initFile)
                             ' The size shown comes from FileInfo.Length formatted by
                             ' FormatFileSize. FileInfo.Length throws if the file has
                             ' vanished, and the surrounding Catch swallows that.
                             Dim filelength As String = FormatFileSize(New FileInfo(_addedFilePaths.Item(initFile)).Length)
-                            Dim numberv As String = ""
-                            Dim numbervv As String = (initFile + 1).ToString()
-                            Dim file As String = ResourceStrings.StringLookup.GetString(24406)
+                            Dim position As String = (initFile + 1).ToString()
+                            Dim outOfText As String = ResourceStrings.StringLookup.GetString(24406)
                             Dim filecount As Integer = _addedFilePaths.Count
-                            _currentFileContents = New FileAddContents(filecontent1, fileadd, filelength, numberv & numbervv & file & filecount.ToString())
+                            _currentFileContents = New FileAddContents(fileType, filePath, filelength, position & outOfText & filecount.ToString())
                             Dim fileInfoDelegate As New FileAddHandler(AddressOf ShowFileContents)
                             ShowStatusText(App.Resources2.Strings2.Message176() & ResourceStrings.StringLookup.GetString(1406) & _addedFilePaths.Item(initFile))
                             If Me.InvokeRequired Then
@@ -208,20 +207,20 @@ Partial Public Class MainForm
                             ' checkifsuccess decides whether the file may be added. False records
                             ' the path as rejected and skips it. If the call throws, the exception
                             ' is swallowed and the file goes on to be added.
-                            Dim successcontent As New FileFilterPredicate(AddressOf checkifsuccess)
+                            Dim readCheck As New FileFilterPredicate(AddressOf checkifsuccess)
 
                             If Me.InvokeRequired Then
 
-                                successaddinvoke = Me.Invoke(successcontent, _addedFilePaths.Item(initFile))
+                                canRead = Me.Invoke(readCheck, _addedFilePaths.Item(initFile))
 
                             Else
 
-                                successaddinvoke = successcontent.Invoke(_addedFilePaths.Item(initFile))
+                                canRead = readCheck.Invoke(_addedFilePaths.Item(initFile))
 
                             End If
 
 
-                            If successaddinvoke = False Then
+                            If canRead = False Then
                                 AppendToList(_rejectedFiles, _addedFilePaths.Item(initFile))
                                 Continue For
                             End If
@@ -232,13 +231,13 @@ Partial Public Class MainForm
                         End Try
 
                         ' The first column has empty text. Subitems are appended in this order:
-                        ' previous-open status, an optional type label, size, and a blank column.
+                        ' display title, an optional type label, size, and a blank column.
                         Dim item As ListViewItem
                         item = New ListViewItem("")
                         Try
 
-                            previousopen = GetPreviouslyFileOpened(_addedFilePaths.Item(initFile))
-                            item.SubItems.Add(previousopen)
+                            displayTitle = GetPreviouslyFileOpened(_addedFilePaths.Item(initFile))
+                            item.SubItems.Add(displayTitle)
                             ' The Tag carries the store built by CreateDataStore. One extension
                             ' block below replaces it with a store that includes _outputDirectory.
                             item.Tag = CreateDataStore(_addedFilePaths.Item(initFile), Nothing, False, True, Nothing, Nothing, Nothing)
@@ -258,19 +257,19 @@ Partial Public Class MainForm
 
 
                             ' Each block compares the extension case-insensitively with a resource
-                            ' string. When start is False, checkinghtml must return True or the
+                            ' string. When start is False, contentCheck must return True or the
                             ' file is skipped without being added. On a match, a type label
                             ' subitem is appended. The blocks are not chained with Else; each one
                             ' tests the extension on its own.
                             If GetFileExtension(_addedFilePaths.Item(initFile)).Equals(ResourceStrings.StringLookup.GetString(8256), StringComparison.CurrentCultureIgnoreCase) Then
                                 If start = False Then
-                                    Dim checkexist As Boolean
+                                    Dim contentFits As Boolean
                                     If Me.InvokeRequired Then
-                                        checkexist = Me.Invoke(checkinghtml, _addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(8256))
+                                        contentFits = Me.Invoke(contentCheck, _addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(8256))
                                     Else
-                                        checkexist = checkinghtml.Invoke(_addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(8256))
+                                        contentFits = contentCheck.Invoke(_addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(8256))
                                     End If
-                                    If checkexist = False Then
+                                    If contentFits = False Then
                                         Continue For
                                     End If
                                 End If
@@ -283,20 +282,20 @@ Partial Public Class MainForm
                             If GetFileExtension(_addedFilePaths.Item(initFile)).Equals(ResourceStrings.StringLookup.GetString(23784), StringComparison.CurrentCultureIgnoreCase) Then
                                 If start = False Then
                                     Try
-                                        Dim checkexist As Boolean
+                                        Dim contentFits As Boolean
                                         If Me.InvokeRequired Then
-                                            checkexist = Me.Invoke(checkinghtml, _addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23784))
+                                            contentFits = Me.Invoke(contentCheck, _addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23784))
                                         Else
-                                            checkexist = checkinghtml.Invoke(_addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23784))
+                                            contentFits = contentCheck.Invoke(_addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23784))
                                         End If
-                                        If checkexist = False Then
+                                        If contentFits = False Then
                                             Continue For
                                         End If
                                     Catch ex As Exception
                                         If Me.InvokeRequired Then
-                                            Me.Invoke(checkinghtml, _addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(8256))
+                                            Me.Invoke(contentCheck, _addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(8256))
                                         Else
-                                            checkinghtml.Invoke(_addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(8256))
+                                            contentCheck.Invoke(_addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(8256))
                                         End If
                                     End Try
 
@@ -309,13 +308,13 @@ Partial Public Class MainForm
                             ' first of the two, even when the file matched the second.
                             If GetFileExtension(_addedFilePaths.Item(initFile)).Equals(ResourceStrings.StringLookup.GetString(23848), StringComparison.CurrentCultureIgnoreCase) = True Or GetFileExtension(_addedFilePaths.Item(initFile)).Equals(ResourceStrings.StringLookup.GetString(23834), StringComparison.CurrentCultureIgnoreCase) = True Then
                                 If start = False Then
-                                    Dim checkexist As Boolean
+                                    Dim contentFits As Boolean
                                     If Me.InvokeRequired Then
-                                        checkexist = Me.Invoke(checkinghtml, _addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23848))
+                                        contentFits = Me.Invoke(contentCheck, _addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23848))
                                     Else
-                                        checkexist = checkinghtml.Invoke(_addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23848))
+                                        contentFits = contentCheck.Invoke(_addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23848))
                                     End If
-                                    If checkexist = False Then
+                                    If contentFits = False Then
                                         Continue For
                                     End If
                                 End If
@@ -327,13 +326,13 @@ Partial Public Class MainForm
                             ' strings.
                             If GetFileExtension(_addedFilePaths.Item(initFile)).Equals(ResourceStrings.StringLookup.GetString(23822), StringComparison.CurrentCultureIgnoreCase) = True Then
                                 If start = False Then
-                                    Dim checkexist As Boolean
+                                    Dim contentFits As Boolean
                                     If Me.InvokeRequired Then
-                                        checkexist = Me.Invoke(checkinghtml, _addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23822))
+                                        contentFits = Me.Invoke(contentCheck, _addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23822))
                                     Else
-                                        checkexist = checkinghtml.Invoke(_addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23822))
+                                        contentFits = contentCheck.Invoke(_addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23822))
                                     End If
-                                    If checkexist = False Then
+                                    If contentFits = False Then
                                         Continue For
                                     End If
                                 End If
@@ -345,14 +344,14 @@ Partial Public Class MainForm
                             ' strings.
                             If GetFileExtension(_addedFilePaths.Item(initFile)).Equals(ResourceStrings.StringLookup.GetString(23796), StringComparison.CurrentCultureIgnoreCase) = True Then
                                 If start = False Then
-                                    Dim checkexist As Boolean
+                                    Dim contentFits As Boolean
                                     If Me.InvokeRequired Then
-                                        checkexist = Me.Invoke(checkinghtml, _addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23796))
+                                        contentFits = Me.Invoke(contentCheck, _addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23796))
                                     Else
-                                        checkexist = checkinghtml.Invoke(_addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23796))
+                                        contentFits = contentCheck.Invoke(_addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23796))
                                     End If
 
-                                    If checkexist = False Then
+                                    If contentFits = False Then
                                         Continue For
                                     End If
                                 End If
@@ -363,13 +362,13 @@ Partial Public Class MainForm
                             ' checks is swallowed, and the item goes on without a type label.
                             If GetFileExtension(_addedFilePaths.Item(initFile)).Equals(ResourceStrings.StringLookup.GetString(23808), StringComparison.CurrentCultureIgnoreCase) = True Then
                                 If start = False Then
-                                    Dim checkexist As Boolean
+                                    Dim contentFits As Boolean
                                     If Me.InvokeRequired Then
-                                        checkexist = Me.Invoke(checkinghtml, _addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23808))
+                                        contentFits = Me.Invoke(contentCheck, _addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23808))
                                     Else
-                                        checkexist = checkinghtml.Invoke(_addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23808))
+                                        contentFits = contentCheck.Invoke(_addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23808))
                                     End If
-                                    If checkexist = False Then
+                                    If contentFits = False Then
                                         Continue For
                                     End If
                                 End If
@@ -384,13 +383,13 @@ Partial Public Class MainForm
                         ' directory.
                         If GetFileExtension(_addedFilePaths.Item(initFile)).Equals(ResourceStrings.StringLookup.GetString(23860), StringComparison.CurrentCultureIgnoreCase) = True Then
                             If start = False Then
-                                Dim checkexist As Boolean
+                                Dim contentFits As Boolean
                                 If Me.InvokeRequired Then
-                                    checkexist = Me.Invoke(checkinghtml, _addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23860))
+                                    contentFits = Me.Invoke(contentCheck, _addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23860))
                                 Else
-                                    checkexist = checkinghtml.Invoke(_addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23860))
+                                    contentFits = contentCheck.Invoke(_addedFilePaths.Item(initFile), ResourceStrings.StringLookup.GetString(23860))
                                 End If
-                                If checkexist = False Then
+                                If contentFits = False Then
                                     Continue For
                                 End If
                                 If Not IsNothing(_outputDirectory) Then
@@ -412,13 +411,13 @@ Partial Public Class MainForm
                             item.ImageIndex = GetExtensionIconIndex(_addedFilePaths.Item(initFile))
                             item.SubItems.Add(FormatFileSize(fileinfo.Length))
                             item.SubItems.Add("")
-                            ' The item and previousopen are handed to AddOpenedFile through
+                            ' The item and displayTitle are handed to AddOpenedFile through
                             ' Invoke, so adding to the list happens on the UI thread.
-                            Dim updatepreviousstatus As New AddListItem(AddressOf AddOpenedFile)
+                            Dim addItem As New AddListItem(AddressOf AddOpenedFile)
                             If Me.InvokeRequired Then
-                                Me.Invoke(updatepreviousstatus, item, previousopen)
+                                Me.Invoke(addItem, item, displayTitle)
                             Else
-                                updatepreviousstatus.Invoke(item, previousopen)
+                                addItem.Invoke(item, displayTitle)
                             End If
                         Catch ex As Exception
 
@@ -432,11 +431,11 @@ Partial Public Class MainForm
                 ' added: clears undo, runs LoadDefault on the UI thread and disables the progress
                 ' bar.
                 txControlEditor.ClearUndo()
-                Dim triggedHTML As New EditorRefresher(AddressOf LoadDefault)
+                Dim refreshEditor As New EditorRefresher(AddressOf LoadDefault)
                 If Me.InvokeRequired Then
-                    Me.Invoke(triggedHTML)
+                    Me.Invoke(refreshEditor)
                 Else
-                    triggedHTML.Invoke()
+                    refreshEditor.Invoke()
                 End If
                 pbarProgress.Enabled = False
             Next
@@ -445,11 +444,11 @@ Partial Public Class MainForm
                 ' The add dialog is closed only when not in _noWaitMode. Status text, _noWaitMode
                 ' reset and layout reset follow only when start is False.
                 If _noWaitMode = False Then
-                    Dim itemview As New ResetUiState(AddressOf CloseFileAddDialog)
+                    Dim closeDialog As New ResetUiState(AddressOf CloseFileAddDialog)
                     If Me.InvokeRequired Then
-                        Me.Invoke(itemview)
+                        Me.Invoke(closeDialog)
                     Else
-                        itemview.Invoke()
+                        closeDialog.Invoke()
                     End If
                 End If
                 _isFileAddOpen = False
@@ -493,20 +492,20 @@ Partial Public Class MainForm
             If Me.InvokeRequired Then
                 Me.Invoke(New NoArgHandler(AddressOf RemoveInactivePlaceholder))
             Else
-                Dim positionView As NoArgHandler = New NoArgHandler(AddressOf RemoveInactivePlaceholder)
-                positionView.Invoke()
+                Dim removePlaceholder As NoArgHandler = New NoArgHandler(AddressOf RemoveInactivePlaceholder)
+                removePlaceholder.Invoke()
             End If
-            Dim reorder As New NoArgHandler(AddressOf UpdateMenuState)
+            Dim updateMenus As New NoArgHandler(AddressOf UpdateMenuState)
 
             If Me.InvokeRequired Then
-                Me.Invoke(reorder)
+                Me.Invoke(updateMenus)
             Else
-                reorder.Invoke()
+                updateMenus.Invoke()
             End If
-            ' The summary only appears when a cancel was requested. printCount tells it how many
+            ' The summary only appears when a cancel was requested. filesReached tells it how many
             ' files were reached.
             If _isCancelRequested = True Then
-                ShowSummaryDialog(printCount)
+                ShowSummaryDialog(filesReached)
             End If
             _isLoadComplete = True
         End Try
@@ -519,16 +518,16 @@ Partial Public Class MainForm
     ''' the UI thread it builds the dialog from the five batch lists, shows it modally over this
     ''' form, then disposes it and clears the field.
     ''' </summary>
-    Private Sub ShowSummaryDialog(ByVal initFile As Integer)
+    Private Sub ShowSummaryDialog(ByVal fileCount As Integer)
         If Me.InvokeRequired Then
-            Dim result1 As New IndexHandler(AddressOf ShowSummaryDialog)
-            Dim res(0) As Object
-            res(0) = initFile
+            Dim summaryCallback As New IndexHandler(AddressOf ShowSummaryDialog)
+            Dim args(0) As Object
+            args(0) = fileCount
 
-            Me.Invoke(result1, res)
+            Me.Invoke(summaryCallback, args)
         Else
             _summaryDialog = New AddSummaryDialog(_accessDeniedFiles, _existingFiles, _failedPdfFiles, _invalidFiles, _rejectedFiles)
-            _summaryDialog.totalFiles = initFile
+            _summaryDialog.totalFiles = fileCount
 
 
             _summaryDialog.ShowDialog(Me)
@@ -603,10 +602,10 @@ Partial Public Class MainForm
     ''' it. It then writes a resource string to the console.
     ''' </summary>
     Private Sub ReselectFirstItem()
-        Dim initFile As Integer = lvwOpenedFileList.SelectedItems.Item(0).Index
-        If initFile <> -1 Then
-            lvwOpenedFileList.Items(initFile).Selected = False
-            lvwOpenedFileList.Items(initFile).Selected = True
+        Dim selectedIndex As Integer = lvwOpenedFileList.SelectedItems.Item(0).Index
+        If selectedIndex <> -1 Then
+            lvwOpenedFileList.Items(selectedIndex).Selected = False
+            lvwOpenedFileList.Items(selectedIndex).Selected = True
         End If
         Console.WriteLine(ResourceStrings.StringLookup.GetString(24626))
 
@@ -626,8 +625,8 @@ Partial Public Class MainForm
             _noWaitMode = False
             ResetPageLayout()
             If _noWaitMode = False Then
-                Dim disablesbar As New ResetUiState(AddressOf CloseFileAddDialog)
-                Me.Invoke(disablesbar)
+                Dim closeDialog As New ResetUiState(AddressOf CloseFileAddDialog)
+                Me.Invoke(closeDialog)
             End If
 
 

@@ -658,7 +658,7 @@ Partial Public Class MainForm
     Private Sub ShowLoadError(ByVal message As String)
         _addDialogWindow.Opacity = 0.01
         RestoreMinimizedWindow()
-        If synth.GetNumberProperty(CType(12, Chant.Shared.ChantNumberProperty)) = 4 Then
+        If synth.GetNumberProperty(Chant.Shared.ChantNumberProperty.EngineInUse) = 4 Then
             ShowMessageBox(App.Resources2.Strings2.Message133(), App.Resources2.Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
         Else
             ShowMessageBox(App.Resources2.Strings2.Message171(), App.Resources2.Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)

@@ -386,7 +386,7 @@ Partial Public Class MainForm
                 Me.Invoke(opacitySetter, 0.01)
                 Dim passwordDialog As New UserPassword(pdfPath)
                 If passwordDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                    converter.UserPassword = CStr(passwordDialog.GetPassword)
+                    converter.UserPassword = passwordDialog.GetPassword
                     _outputDirectory = converter.UserPassword
                 End If
                 Me.Invoke(opacitySetter, 1)
@@ -451,9 +451,9 @@ Partial Public Class MainForm
     ''' Only the two recognised format strings cause a save, as Word binary or WordprocessingML; any
     ''' other format writes nothing.
     ''' </summary>
-    Private Sub SaveEditorByFormat(filePath As String, fileName As String, format As String)
-        Dim settings As New TXTextControl.SaveSettings()
-        settings.CssSaveMode = TXTextControl.CssSaveMode.None
+    Private Sub SaveEditorByFormat(filePath As String, editorText As String, format As String)
+        Dim saveSettings As New TXTextControl.SaveSettings()
+        saveSettings.CssSaveMode = TXTextControl.CssSaveMode.None
         If format.Equals(ResourceStrings.StringLookup.GetString(25196)) Then
             txControlEditor.Save(filePath, TXTextControl.StreamType.MSWord)
         ElseIf format.Equals(ResourceStrings.StringLookup.GetString(25206)) Then

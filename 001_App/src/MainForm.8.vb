@@ -28,14 +28,14 @@ Partial Public Class MainForm
     Private Sub SaveCurrentFile()
         Try
             Dim storedItem As DataStore
-            Dim filename As String
+            Dim displayTitle As String
             Dim checked As Boolean
             Dim index As Integer
-            Dim datatore As DataStore
+            Dim oldStore As DataStore
             Dim info As System.IO.FileInfo
             checked = False
             index = 0
-            datatore = Nothing
+            oldStore = Nothing
 
             ' An empty path, an empty file list or a path equal to this lookup string has no
             ' writable target, so Save As is used.
@@ -95,13 +95,13 @@ Partial Public Class MainForm
             ' Finds the entry for this file and removes it, keeping its checked flag, DataStore
             ' and position. For example, a match at position 3 sets index to 3, and the new item
             ' is later inserted at 3. If nothing matches, index stays 0, checked stays False and
-            ' datatore stays Nothing.
+            ' oldStore stays Nothing.
             If System.IO.File.Exists(_currentFilePath) Then
                 For intDataStoreIndex As Integer = 0 To lvwOpenedFileList.Items.Count - 1
                     storedItem = CType(lvwOpenedFileList.Items(intDataStoreIndex).Tag, DataStore)
                     If storedItem.SourceFile.Equals(_currentFilePath, System.StringComparison.CurrentCultureIgnoreCase) Then
                         checked = lvwOpenedFileList.Items(intDataStoreIndex).Checked
-                        datatore = CType(lvwOpenedFileList.Items(intDataStoreIndex).Tag, DataStore)
+                        oldStore = CType(lvwOpenedFileList.Items(intDataStoreIndex).Tag, DataStore)
                         ' Removing the item while looping is allowed only because Exit For follows
                         ' straight away.
                         lvwOpenedFileList.Items.RemoveAt(intDataStoreIndex)
@@ -111,14 +111,14 @@ Partial Public Class MainForm
                     End If
                 Next
             ElseIf Path.GetFileName(_currentFilePath).StartsWith(ResourceStrings.StringLookup.GetString(22474)) And System.IO.Path.GetExtension(_currentFilePath).Equals("") Then
-                For index2 As Integer = 0 To lvwOpenedFileList.Items.Count - 1
-                    storedItem = CType(lvwOpenedFileList.Items(index2).Tag, DataStore)
+                For itemIndex As Integer = 0 To lvwOpenedFileList.Items.Count - 1
+                    storedItem = CType(lvwOpenedFileList.Items(itemIndex).Tag, DataStore)
                     If storedItem.SourceFile.Equals(_currentFilePath, System.StringComparison.CurrentCultureIgnoreCase) Then
-                        checked = lvwOpenedFileList.Items(index2).Checked
-                        datatore = CType(lvwOpenedFileList.Items(index2).Tag, DataStore)
-                        lvwOpenedFileList.Items.RemoveAt(index2)
+                        checked = lvwOpenedFileList.Items(itemIndex).Checked
+                        oldStore = CType(lvwOpenedFileList.Items(itemIndex).Tag, DataStore)
+                        lvwOpenedFileList.Items.RemoveAt(itemIndex)
                         lvwOpenedFileList.Refresh()
-                        index = index2
+                        index = itemIndex
                         Exit For
                     End If
                 Next
@@ -131,14 +131,14 @@ Partial Public Class MainForm
                 ' Inserting at the saved index keeps the list order, since the old item at that
                 ' position was just removed.
                 lvwOpenedFileList.Items.Insert(index, newItem)
-                filename = GetFormattedTitle(_currentFilePath)
-                newItem.SubItems.Add(filename)
+                displayTitle = GetFormattedTitle(_currentFilePath)
+                newItem.SubItems.Add(displayTitle)
                 Try
                     ' A new DataStore is built only when an old entry was found, and it carries
                     ' over the converted file and file list. If no entry was found, or
                     ' CreateDataStore throws, the Tag stays Nothing.
-                    If Not IsNothing(datatore) Then
-                        newItem.Tag = CreateDataStore(_currentFilePath, datatore.ConvertedFile, False, True, Nothing, datatore.FileList, Nothing)
+                    If Not IsNothing(oldStore) Then
+                        newItem.Tag = CreateDataStore(_currentFilePath, oldStore.ConvertedFile, False, True, Nothing, oldStore.FileList, Nothing)
                     End If
                 Catch ex As Exception
                     newItem.Tag = Nothing
@@ -203,13 +203,13 @@ Partial Public Class MainForm
                 ' converted-file column stays blank unless the linked converted file still exists.
                 info = New FileInfo(_currentFilePath)
                 newItem.SubItems.Add(FormatFileSize(info.Length))
-                If IsNothing(datatore) Then
+                If IsNothing(oldStore) Then
                     newItem.SubItems.Add("")
                 Else
-                    If Not File.Exists(datatore.ConvertedFile) Then
+                    If Not File.Exists(oldStore.ConvertedFile) Then
                         newItem.SubItems.Add("")
                     Else
-                        newItem.SubItems.Add(Path.GetFileName(datatore.ConvertedFile))
+                        newItem.SubItems.Add(Path.GetFileName(oldStore.ConvertedFile))
                     End If
                 End If
                 newItem.ImageIndex = GetExtensionIconIndex(_currentFilePath)
@@ -217,7 +217,7 @@ Partial Public Class MainForm
                 Call UpdateFileListView()
                 newItem.Selected = True
                 If Not start Then
-                    lblTitle.Text = filename
+                    lblTitle.Text = displayTitle
                 End If
             End If
             ' These run even when no list entry was rebuilt.
@@ -328,9 +328,9 @@ Partial Public Class MainForm
     Private Sub StopConversion(Optional ByVal tstrpButtonPauseAudio As Boolean = False)
         If tstrpButtonPauseAudio = True And speak = False Then
             Try
-                Dim warningDialog As DialogResult
+                Dim answer As DialogResult
                 _stopConversionDialog = New StopConversionProcess
-                warningDialog = _stopConversionDialog.ShowDialog(Me)
+                answer = _stopConversionDialog.ShowDialog(Me)
 
                 If Not (IsNothing(_stopConversionDialog)) Then
                     _stopConversionDialog.Dispose()
@@ -340,7 +340,7 @@ Partial Public Class MainForm
                 ' Only Yes aborts the conversion thread and continues to the reset. Any other
                 ' answer returns and leaves the conversion, pause, stopped and the controls
                 ' unchanged.
-                If warningDialog = Windows.Forms.DialogResult.Yes Then
+                If answer = Windows.Forms.DialogResult.Yes Then
                     Try
                         If Not (_conversionThread Is Nothing) Then
                             If (_conversionThread.IsAlive) Then
@@ -383,13 +383,12 @@ Partial Public Class MainForm
     Private Function FindUnsavedIndex() As Integer
 
         Dim retval As Integer = -1
-        Dim datastorea As DataStore
+        Dim store As DataStore
         Try
             For index As Integer = 0 To lvwOpenedFileList.Items.Count - 1
-                datastorea = DirectCast(lvwOpenedFileList.Items(index).Tag, DataStore)
-                If datastorea.SourceFile.Equals(ResourceStrings.StringLookup.GetString(22474)) Then
-                    retval = index
-                    Return retval
+                store = DirectCast(lvwOpenedFileList.Items(index).Tag, DataStore)
+                If store.SourceFile.Equals(ResourceStrings.StringLookup.GetString(22474)) Then
+                    Return index
                 End If
             Next
             retval = -1

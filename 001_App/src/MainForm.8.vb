@@ -293,7 +293,7 @@ Partial Public Class MainForm
             mnuStop.Enabled = True
         ElseIf pause = 1 Then
             ' This callback is unregistered before playback resumes.
-            GetSpeechEngine().UnregisterCallback(CType(24, ChantCallback))
+            GetSpeechEngine().UnregisterCallback(ChantCallback.AudioStart)
             GetSpeechEngine().ResumePlayback()
             If speak = True Then
                 tstrpbSpeakOption.Visible = False

@@ -12,16 +12,8 @@ Partial Public Class MainForm
 
 #Region " Variables "
 
-    'Path of the file currently opened in the editor
-
     'Hidden folder that receives the intermediate audio files
     Private OutputFolder As String
-
-    'File the engine is currently writing to
-
-    'Index of the opened file list item that is being converted
-
-    'Pronunciation editor
 
     Private ChunkIndex As Integer
     ''' <summary>
@@ -31,8 +23,6 @@ Partial Public Class MainForm
     Private IsLicenseBlocked As Boolean
 
     Public audioFormat As Integer
-
-    'Target file name for convert to file
 
     'File name that is being written while converting
     Public convertingFileName As String
@@ -54,8 +44,6 @@ Partial Public Class MainForm
 
 #Region " Speaking "
 
-    ' MainForm..::..ConvertText
-    ' 
     ' Purpose: Asks for the audio format and the output file, then
     '          converts the text of the editor to that file.
     Private Sub ConvertText()
@@ -294,8 +282,6 @@ Partial Public Class MainForm
 
     End Sub
 
-    ' MainForm..::..HasSsmlMarkup
-    ' 
     ' Purpose: Indicates whether the editor text holds both markup tags.
     Private Function HasSsmlMarkup() As Boolean
 
@@ -308,8 +294,6 @@ Partial Public Class MainForm
 
     End Function
 
-    ' MainForm..::..SpeakToFile
-    ' 
     ' Purpose: Prepares the text and lets the engine write it to the given file.
     Private Sub SpeakToFile(ByVal fileName As String)
 
@@ -586,8 +570,6 @@ Partial Public Class MainForm
 
     End Sub
 
-    ' MainForm..::..SetFileStatus
-    ' 
     ' Purpose: Shows the progress of a file in the opened file list.
     Private Function SetFileStatus(ByVal strFilename As String, ByVal progress As String) As Boolean
 
@@ -633,8 +615,6 @@ Partial Public Class MainForm
 
 #Region " Converting "
 
-    ' MainForm..::..CleanupAndReconvert
-    ' 
     ' Purpose: Deletes the converted files and starts the conversion again.
     Private Sub CleanupAndReconvert()
 
@@ -717,8 +697,6 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    ' MainForm..::..CleanupAndRetry
-    ' 
     ' Purpose: Deletes the converted files and converts the same file again.
     Private Sub CleanupAndRetry()
 

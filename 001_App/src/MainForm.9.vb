@@ -432,7 +432,7 @@ Partial Public Class MainForm
             End If
             TempAudioPath = String.Empty
             WaveFileJoiner.Engine.GlobalDataLength = 0
-            GetEngine().RegisterCallback(59)
+            GetEngine().RegisterCallback(ChantCallback.[Error])
 
             ' If the user is registered and the text is longer than
             ' 10000 characters, then speak the text in chunks

@@ -540,11 +540,9 @@ Partial Public Class MainForm
             ' audioFormat, and completion is reported later through the registered callbacks.
             GetEngine().StartPlayback(strText, ChantPlaybackObject.String, fileName, ChantPlaybackResult.SessionOnly, audioFormat, ChantPlaybackStyle.Asynchronous)
 
-            Dim strVoiceError As String = GetEngine().GetLastErrorMessage()
-
             ' Any non-empty engine error message triggers the voice-error handling and a reload of
             ' the voice list. The output file is left as the engine wrote it.
-            If Not strVoiceError.Equals("") Then
+            If Not GetEngine().GetLastErrorMessage().Equals("") Then
 
                 Me.Cursor = Cursors.Default
 
@@ -573,7 +571,7 @@ Partial Public Class MainForm
     ' Purpose: Shows the progress of a file in the opened file list.
     Private Function SetFileStatus(ByVal strFilename As String, ByVal progress As String) As Boolean
 
-        Dim nLen As Integer
+        Dim nIndex As Integer
         Dim lvwDataStore As DataStore
 
         ' Progress is shown only in audio-convert mode or when IsSentenceStart is set. Otherwise
@@ -581,17 +579,17 @@ Partial Public Class MainForm
         If _audioConvertMode Or IsSentenceStart Then
 
             ' Iterate throughout the open file list
-            For nLen = 0 To lvwOpenedFileList.Items.Count - 1
+            For nIndex = 0 To lvwOpenedFileList.Items.Count - 1
 
                 ' Set the lvw datastore object
-                lvwDataStore = CType(lvwOpenedFileList.Items(nLen).Tag, DataStore)
+                lvwDataStore = CType(lvwOpenedFileList.Items(nIndex).Tag, DataStore)
 
                 ' We found the file, then show its progress
                 If lvwDataStore.SourceFile.Equals(strFilename) Then
 
                     ' Column 4 holds the status. A progress value of "45%" shows as "Progress:
                     ' 45%".
-                    lvwOpenedFileList.Items(nLen).SubItems(4).Text = "Progress: " & progress
+                    lvwOpenedFileList.Items(nIndex).SubItems(4).Text = "Progress: " & progress
 
                     ' Return true that we found the file
                     Return True

@@ -12,16 +12,8 @@ Partial Public Class MainForm
 
 #Region " Variables "
 
-    'Path of the file currently opened in the editor
-
     'Hidden folder that receives the intermediate audio files
     Private OutputFolder As String
-
-    'File the engine is currently writing to
-
-    'Index of the opened file list item that is being converted
-
-    'Pronunciation editor
 
     Private ChunkIndex As Integer
     ''' <summary>
@@ -31,8 +23,6 @@ Partial Public Class MainForm
     Private IsLicenseBlocked As Boolean
 
     Public audioFormat As Integer
-
-    'Target file name for convert to file
 
     'File name that is being written while converting
     Public convertingFileName As String
@@ -54,8 +44,6 @@ Partial Public Class MainForm
 
 #Region " Speaking "
 
-    ' MainForm..::..ConvertText
-    ' 
     ' Purpose: Asks for the audio format and the output file, then
     '          converts the text of the editor to that file.
     Private Sub ConvertText()
@@ -294,8 +282,6 @@ Partial Public Class MainForm
 
     End Sub
 
-    ' MainForm..::..HasSsmlMarkup
-    ' 
     ' Purpose: Indicates whether the editor text holds both markup tags.
     Private Function HasSsmlMarkup() As Boolean
 
@@ -308,8 +294,6 @@ Partial Public Class MainForm
 
     End Function
 
-    ' MainForm..::..SpeakToFile
-    ' 
     ' Purpose: Prepares the text and lets the engine write it to the given file.
     Private Sub SpeakToFile(ByVal fileName As String)
 
@@ -448,7 +432,7 @@ Partial Public Class MainForm
             End If
             TempAudioPath = String.Empty
             WaveFileJoiner.Engine.GlobalDataLength = 0
-            GetEngine().RegisterCallback(59)
+            GetEngine().RegisterCallback(ChantCallback.[Error])
 
             ' If the user is registered and the text is longer than
             ' 10000 characters, then speak the text in chunks
@@ -556,11 +540,9 @@ Partial Public Class MainForm
             ' audioFormat, and completion is reported later through the registered callbacks.
             GetEngine().StartPlayback(strText, ChantPlaybackObject.String, fileName, ChantPlaybackResult.SessionOnly, audioFormat, ChantPlaybackStyle.Asynchronous)
 
-            Dim strVoiceError As String = GetEngine().GetLastErrorMessage()
-
             ' Any non-empty engine error message triggers the voice-error handling and a reload of
             ' the voice list. The output file is left as the engine wrote it.
-            If Not strVoiceError.Equals("") Then
+            If Not GetEngine().GetLastErrorMessage().Equals("") Then
 
                 Me.Cursor = Cursors.Default
 
@@ -586,12 +568,10 @@ Partial Public Class MainForm
 
     End Sub
 
-    ' MainForm..::..SetFileStatus
-    ' 
     ' Purpose: Shows the progress of a file in the opened file list.
     Private Function SetFileStatus(ByVal strFilename As String, ByVal progress As String) As Boolean
 
-        Dim nLen As Integer
+        Dim nIndex As Integer
         Dim lvwDataStore As DataStore
 
         ' Progress is shown only in audio-convert mode or when IsSentenceStart is set. Otherwise
@@ -599,17 +579,17 @@ Partial Public Class MainForm
         If _audioConvertMode Or IsSentenceStart Then
 
             ' Iterate throughout the open file list
-            For nLen = 0 To lvwOpenedFileList.Items.Count - 1
+            For nIndex = 0 To lvwOpenedFileList.Items.Count - 1
 
                 ' Set the lvw datastore object
-                lvwDataStore = CType(lvwOpenedFileList.Items(nLen).Tag, DataStore)
+                lvwDataStore = CType(lvwOpenedFileList.Items(nIndex).Tag, DataStore)
 
                 ' We found the file, then show its progress
                 If lvwDataStore.SourceFile.Equals(strFilename) Then
 
                     ' Column 4 holds the status. A progress value of "45%" shows as "Progress:
                     ' 45%".
-                    lvwOpenedFileList.Items(nLen).SubItems(4).Text = "Progress: " & progress
+                    lvwOpenedFileList.Items(nIndex).SubItems(4).Text = "Progress: " & progress
 
                     ' Return true that we found the file
                     Return True
@@ -633,8 +613,6 @@ Partial Public Class MainForm
 
 #Region " Converting "
 
-    ' MainForm..::..CleanupAndReconvert
-    ' 
     ' Purpose: Deletes the converted files and starts the conversion again.
     Private Sub CleanupAndReconvert()
 
@@ -717,8 +695,6 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    ' MainForm..::..CleanupAndRetry
-    ' 
     ' Purpose: Deletes the converted files and converts the same file again.
     Private Sub CleanupAndRetry()
 

@@ -72,7 +72,7 @@ Partial Public Class MainForm
 
         Try
 
-            Dim closePostion As New List(Of Integer)
+            Dim openPositions As New List(Of Integer)
 
             Dim openChar As Char
             Dim closeChar As Char
@@ -98,10 +98,10 @@ Partial Public Class MainForm
                 For i = 0 To text.Length - 1 Step 1
 
                     If text.Chars(i) = openChar Then
-                        closePostion.Add(i)
+                        openPositions.Add(i)
                     ElseIf text.Chars(i) = closeChar Then
-                        If closePostion.Count > 0 Then
-                            closePostion.RemoveAt(closePostion.Count - 1)
+                        If openPositions.Count > 0 Then
+                            openPositions.RemoveAt(openPositions.Count - 1)
                         End If
                     End If
 
@@ -109,11 +109,11 @@ Partial Public Class MainForm
 
                 ' Removing and inserting one character at the same index keeps the length, so the
                 ' remaining stored positions still point at their '<'.
-                For i = 0 To closePostion.Count - 1 Step 1
+                For i = 0 To openPositions.Count - 1 Step 1
 
-                    text = text.Remove(closePostion(i), 1)
+                    text = text.Remove(openPositions(i), 1)
 
-                    text = text.Insert(closePostion(i), replaceChar)
+                    text = text.Insert(openPositions(i), replaceChar)
 
                 Next
 
@@ -250,9 +250,7 @@ Partial Public Class MainForm
         Try
 
             Dim regex As New System.Text.RegularExpressions.Regex(ResourceStrings.StringLookup.GetString(29926), System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-            text = regex.Replace(text, "")
-
-            Return text
+            Return regex.Replace(text, "")
 
         Catch ex As Exception
             Return text
@@ -269,9 +267,7 @@ Partial Public Class MainForm
 
         Try
 
-            Dim info As IO.FileInfo = My.Computer.FileSystem.GetFileInfo(filePath)
-
-            Return info.Extension
+            Return My.Computer.FileSystem.GetFileInfo(filePath).Extension
 
         Catch ex As Exception
             ShowErrorReporter(ex, Me.Name)

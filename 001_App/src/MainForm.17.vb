@@ -34,8 +34,8 @@ Partial Public Class MainForm
 OPENCMD:
             ' Position where the new list entry is inserted. It stays 0 when no old entry is
             ' removed, so the new entry then goes to the top.
-            Dim My_List_Index_To_be_removed As Integer = 0
-            Dim nameoftab2open As String = ""
+            Dim insertIndex As Integer = 0
+            Dim displayName As String = ""
             OpenFileDialog1.Filter = My.Resources.All_Documents_txt_pdf_dsm_dsmd_txc
             OpenFileDialog1.Title = My.Resources.Open
 
@@ -62,8 +62,8 @@ OPENCMD:
             ' numeric, CInt throws and the outer Catch reports it.
             If lblTitle.Text.Contains(My.Resources.Dot) Then
                 OpenFileDialog1.FileName = lblTitle.Text.Substring(0, lblTitle.Text.LastIndexOf(My.Resources.Dot))
-                Dim idx_ As Integer = Extensions_with_index(IO.Path.GetExtension(lblTitle.Text))
-                If (idx_ <> -1) Then OpenFileDialog1.FilterIndex = idx_
+                Dim filterIndex As Integer = Extensions_with_index(IO.Path.GetExtension(lblTitle.Text))
+                If (filterIndex <> -1) Then OpenFileDialog1.FilterIndex = filterIndex
             Else
                 OpenFileDialog1.FileName = ""
                 OpenFileDialog1.FilterIndex =
@@ -89,12 +89,11 @@ OPENCMD:
                 ' resource, and it is compared with each reader window title plus the
                 ' _Adobe_Reader suffix.
                 If CheckExtension(OpenFileDialog1.FileName).Equals(My.Resources.rtf, StringComparison.CurrentCultureIgnoreCase) Then
-                    Dim tempstring As String = OpenFileDialog1.FileName.ToString
-                    tempstring = tempstring.Substring(tempstring.LastIndexOf(My.Resources.BackSlash) + 1, tempstring.Length - tempstring.LastIndexOf(My.Resources.BackSlash) - 1)
-                    Dim i As Integer = 0
+                    Dim fileName As String = OpenFileDialog1.FileName
+                    fileName = fileName.Substring(fileName.LastIndexOf(My.Resources.BackSlash) + 1, fileName.Length - fileName.LastIndexOf(My.Resources.BackSlash) - 1)
                     For Each itm As Process In Process.GetProcessesByName(My.Resources.AcroRd32)
-                        If itm.MainWindowTitle.Equals(tempstring + My.Resources._Adobe_Reader) Then
-                            MsgBox(My.Resources._the_document + tempstring + My.Resources.is_currently_open_in_Adobe_You_will_need_to_close_the_document_in_Adobe_before_you_can_continue)
+                        If itm.MainWindowTitle.Equals(fileName + My.Resources._Adobe_Reader) Then
+                            MsgBox(My.Resources._the_document + fileName + My.Resources.is_currently_open_in_Adobe_You_will_need_to_close_the_document_in_Adobe_before_you_can_continue)
                             SegmentCount = 1
                             Exit For
                         End If
@@ -177,25 +176,25 @@ SAVE:
 
                 If (IO.File.Exists(OpenFileDialog1.FileName)) Then
                     For i As Integer = 0 To lvwOpenedFileList.Items.Count - 1
-                        Dim d_c_ As Object = lvwOpenedFileList.Items(i).Tag
-                        Dim dataStore As DataStore = If(d_c_ Is Nothing, Nothing, CType(d_c_, DataStore))
+                        Dim itemTag As Object = lvwOpenedFileList.Items(i).Tag
+                        Dim dataStore As DataStore = If(itemTag Is Nothing, Nothing, CType(itemTag, DataStore))
                         If dataStore.SourceFile.Equals(OpenFileDialog1.FileName, StringComparison.CurrentCultureIgnoreCase) Then
                             ' Exit For straight after RemoveAt stops the loop from reading an
                             ' index past the shortened list. Later passes see indexes that have
                             ' already shifted.
                             lvwOpenedFileList.Items.RemoveAt(i)
-                            My_List_Index_To_be_removed = i
+                            insertIndex = i
                             Exit For
                         End If
                     Next
                 End If
                 If _currentFilePath.Equals("") Or _currentFilePath.Equals(My.Resources.Untitled_1) Then
                     For i As Integer = 0 To lvwOpenedFileList.Items.Count - 1
-                        Dim d_c_ As Object = lvwOpenedFileList.Items(i).Tag
-                        Dim dataStore As DataStore = If(d_c_ Is Nothing, Nothing, CType(d_c_, DataStore))
+                        Dim itemTag As Object = lvwOpenedFileList.Items(i).Tag
+                        Dim dataStore As DataStore = If(itemTag Is Nothing, Nothing, CType(itemTag, DataStore))
                         If dataStore.SourceFile.Equals(My.Resources.Untitled_1, StringComparison.CurrentCultureIgnoreCase) Or dataStore.SourceFile.Equals("", StringComparison.CurrentCultureIgnoreCase) Then
                             lvwOpenedFileList.Items.RemoveAt(i)
-                            My_List_Index_To_be_removed = i
+                            insertIndex = i
                             Exit For
                         End If
                     Next
@@ -204,11 +203,11 @@ SAVE:
                 ' pass remove an entry whose SourceFile is "".
                 If (Not IO.File.Exists(_currentFilePath)) Then
                     For i As Integer = 0 To lvwOpenedFileList.Items.Count - 1
-                        Dim d_c_ As Object = lvwOpenedFileList.Items(i).Tag
-                        Dim dataStore As DataStore = If(d_c_ Is Nothing, Nothing, CType(d_c_, DataStore))
+                        Dim itemTag As Object = lvwOpenedFileList.Items(i).Tag
+                        Dim dataStore As DataStore = If(itemTag Is Nothing, Nothing, CType(itemTag, DataStore))
                         If dataStore.SourceFile.Equals(_currentFilePath, StringComparison.CurrentCultureIgnoreCase) Then
                             lvwOpenedFileList.Items.RemoveAt(i)
-                            My_List_Index_To_be_removed = i
+                            insertIndex = i
                             Exit For
                         End If
                     Next
@@ -218,9 +217,9 @@ SAVE:
                 ' blank column. The file then becomes the active document.
                 If (IO.File.Exists(OpenFileDialog1.FileName)) Then
                     Dim item As New ListViewItem("")
-                    lvwOpenedFileList.Items.Insert(My_List_Index_To_be_removed, item)
-                    nameoftab2open = GetFileNameWithoutExtension(OpenFileDialog1.FileName)
-                    item.SubItems.Add(nameoftab2open)
+                    lvwOpenedFileList.Items.Insert(insertIndex, item)
+                    displayName = GetFileNameWithoutExtension(OpenFileDialog1.FileName)
+                    item.SubItems.Add(displayName)
                     item.Tag = CreateDataStore(OpenFileDialog1.FileName, Nothing, False, True, Nothing, Nothing, Nothing)
                     _currentFilePath = OpenFileDialog1.FileName
                     changeActiveFileName(_currentFilePath)
@@ -277,13 +276,13 @@ SAVE:
                     End Try
                     ' The size column comes from the length on disk after the write, formatted by
                     ' FormatFileSize.
-                    Dim Str_1 As New System.IO.FileInfo(OpenFileDialog1.FileName)
-                    item.SubItems.Add(FormatFileSize(Str_1.Length))
+                    Dim savedFileInfo As New System.IO.FileInfo(OpenFileDialog1.FileName)
+                    item.SubItems.Add(FormatFileSize(savedFileInfo.Length))
                     item.SubItems.Add("")
                     item.ImageIndex = GetExtensionIconIndex(OpenFileDialog1.FileName)
                     refreshDisplay()
                     item.Selected = True
-                    If (start = False) Then lblTitle.Text = nameoftab2open
+                    If (start = False) Then lblTitle.Text = displayName
                 End If
                 ' Runs for every accepted dialog that reached SAVE, even when the file was not
                 ' found afterwards. True is returned in that case too.
@@ -315,10 +314,10 @@ skip:
     ''' </summary>
     Private Function PromptRenamedFilename(currentname As String) As String
 
-        Dim chan As New RenameFile(currentname, True)
-        If chan.ShowDialog() = DialogResult.OK Then
+        Dim renameDialog As New RenameFile(currentname, True)
+        If renameDialog.ShowDialog() = DialogResult.OK Then
 
-            Return chan.CheckedFilename
+            Return renameDialog.CheckedFilename
         Else
             'This will only occur if the user presses cancel
             Return String.Empty
@@ -333,8 +332,7 @@ skip:
     Private Function FileIsEmpty(fFileName As String) As Boolean
         Try
             Dim fInfo As FileInfo = New FileInfo(fFileName)
-            Dim NumSize As Long = fInfo.Length
-            If NumSize <= 0 Then
+            If fInfo.Length <= 0 Then
                 Return True
             Else
                 Return False
@@ -401,16 +399,16 @@ skip:
     ''' to restore the attributes and returns True.
     ''' </summary>
     Private Function TryClearReadOnly(fFileName As String) As Boolean
-        Dim FileName As FileInfo = Nothing
+        Dim targetFile As FileInfo = Nothing
         Dim fAttr As IO.FileAttributes
         Try
-            FileName = New FileInfo(fFileName)
-            fAttr = FileName.Attributes()
-            FileName.Attributes = IO.FileAttributes.Normal
+            targetFile = New FileInfo(fFileName)
+            fAttr = targetFile.Attributes()
+            targetFile.Attributes = IO.FileAttributes.Normal
             Dim objFileStream As FileStream = File.Open(fFileName, FileMode.Append)
             objFileStream.Close()
             'Restore the attributes to the original settings.
-            FileName.Attributes() = fAttr
+            targetFile.Attributes() = fAttr
             Return False
 
         Catch ex As Exception
@@ -421,8 +419,8 @@ skip:
             ' Restoring is best effort. A second failure is swallowed, so the first error stays
             ' the one the user sees.
             Try
-                If FileName IsNot Nothing Then
-                    FileName.Attributes() = fAttr
+                If targetFile IsNot Nothing Then
+                    targetFile.Attributes() = fAttr
                 End If
             Catch ex2 As Exception
             End Try

@@ -31,7 +31,6 @@ Partial Public Class MainForm
     ''' </summary>
     Private Function TestSyntax(ByVal text As String) As Boolean
         Try
-            Dim originalText As String = text
             ' Invariant: accum is the editor position of text's first character. Text is cut and
             ' accum advanced by the same amount. Example: ChunkStart 100 and text "ab[a]cd[\a]"
             ' give bindex 2 and accum 102 for "[a]". Text becomes "cd[\a]" with accum 105, then

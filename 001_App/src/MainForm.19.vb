@@ -37,18 +37,18 @@ Partial Public Class MainForm
                 Dim listOfIndexes(2) As String
                 listOfIndexes = strIndex.Split(","c)
 
-                Dim listOfPunctation(2) As Integer
-                listOfPunctation(0) = CInt(listOfIndexes(0))
-                listOfPunctation(1) = CInt(listOfIndexes(1))
+                Dim positionPair(2) As Integer
+                positionPair(0) = CInt(listOfIndexes(0))
+                positionPair(1) = CInt(listOfIndexes(1))
 
                 'Return if there is a £$ character else there is no marker
-                Return listOfPunctation
+                Return positionPair
             End If
         Catch ex As Exception
-            Dim listOfPunctation(2) As Integer
-            listOfPunctation(0) = 0
-            listOfPunctation(1) = 0
-            Return listOfPunctation
+            Dim positionPair(2) As Integer
+            positionPair(0) = 0
+            positionPair(1) = 0
+            Return positionPair
         End Try
         Return Nothing
     End Function
@@ -62,8 +62,8 @@ Partial Public Class MainForm
                 Return text
             End If
 
-            For pronunciationEditoraIndex As Integer = 0 To pronunciationEditorList.Count - 1
-                Dim pronunciationEd As PronunciationColumn = New PronunciationColumn(CType(pronunciationEditorList(pronunciationEditoraIndex), PronunciationColumn))
+            For entryIndex As Integer = 0 To pronunciationEditorList.Count - 1
+                Dim pronunciationEd As PronunciationColumn = New PronunciationColumn(CType(pronunciationEditorList(entryIndex), PronunciationColumn))
                 ' Only entries flagged as phoneme are rewritten, and only when CheckTheVoiceType
                 ' does not return 4. The caseMatch flag only chooses whether ReplaceWholeWord
                 ' matches case.
@@ -93,11 +93,11 @@ Partial Public Class MainForm
     ''' by three spaces. The closing ")" in the marker keeps "£$(1)" from matching inside "£$(10)".
     ''' </summary>
     Private Function MaskWordsExceptIndex(text As String, index As Integer) As String
-        For pronunciationEditoraIndex As Integer = 0 To pronunciationEditorList.Count - 1
-            Dim stringMarkerFound As String = "£$(" & pronunciationEditoraIndex.ToString() & ")"
-            Dim pronunciationEd As PronunciationColumn = New PronunciationColumn(CType(pronunciationEditorList(pronunciationEditoraIndex), PronunciationColumn))
+        For entryIndex As Integer = 0 To pronunciationEditorList.Count - 1
+            Dim stringMarkerFound As String = "£$(" & entryIndex.ToString() & ")"
+            Dim pronunciationEd As PronunciationColumn = New PronunciationColumn(CType(pronunciationEditorList(entryIndex), PronunciationColumn))
             If text.Contains(stringMarkerFound) Then
-                If pronunciationEditoraIndex = index Then
+                If entryIndex = index Then
                     text = text.Replace(stringMarkerFound, pronunciationEd.word)
                 Else
                     Dim replacementString As String = ""
@@ -117,13 +117,13 @@ Partial Public Class MainForm
         Try
             Dim listOfActivatedWords As List(Of StartHighLight) = New List(Of StartHighLight)
 
-            For pronunciationEditoraIndex As Integer = 0 To pronunciationEditorList.Count - 1
-                Dim pronunciationEd As PronunciationColumn = New PronunciationColumn(CType(pronunciationEditorList(pronunciationEditoraIndex), PronunciationColumn))
+            For entryIndex As Integer = 0 To pronunciationEditorList.Count - 1
+                Dim pronunciationEd As PronunciationColumn = New PronunciationColumn(CType(pronunciationEditorList(entryIndex), PronunciationColumn))
                 ' Each entry searches its own masked copy of the text, so other entries' markers
                 ' cannot be mistaken for matches.
-                Dim textContent As String = MaskWordsExceptIndex(text, pronunciationEditoraIndex)
+                Dim textContent As String = MaskWordsExceptIndex(text, entryIndex)
 
-                Dim aux As ArrayList = New ArrayList()
+                Dim wordPositions As ArrayList = New ArrayList()
                 Dim count As Integer = 0
                 ' The running absolute offset. Because textContent is cut after each hit, IndexOf
                 ' gives offsets relative to the cut, and this sum turns them back into offsets in
@@ -135,9 +135,9 @@ Partial Public Class MainForm
                     Dim wordIndex As Integer = textContent.IndexOf(pronunciationEd.word, StringComparison.CurrentCulture)
                     ' Keeps only whole-word hits. For example, with "a cat cat" and "cat", the
                     ' first hit is at 2 and the remainder becomes " cat". The next hit is at 1,
-                    ' which gives absolute 2+3+1=6, so aux is [2, 6] and count is 2.
+                    ' which gives absolute 2+3+1=6, so wordPositions is [2, 6] and count is 2.
                     While (wordIndex >= 0)
-                        Dim wasPreviouslySubstituteWord As Boolean = False
+                        Dim isPartOfLongerWord As Boolean = False
 
                         If wordIndex <> 0 Then
                             Try
@@ -147,7 +147,7 @@ Partial Public Class MainForm
                                 ' exactly at the text's end, and stops scanning this entry
                                 ' otherwise.
                                 If IsCharAlphanumeric(textContent.Chars(wordIndex - 1)) OrElse IsCharAlphanumeric(textContent.Chars(wordIndex + pronunciationEd.word.Length)) Then
-                                    wasPreviouslySubstituteWord = True
+                                    isPartOfLongerWord = True
                                 End If
                             Catch ex As Exception
                                 If wordIndex + pronunciationEd.word.Length <> textContent.Length Then
@@ -157,7 +157,7 @@ Partial Public Class MainForm
                         Else
                             Try
                                 If IsCharAlphanumeric(textContent.Chars(wordIndex + pronunciationEd.word.Length)) Then
-                                    wasPreviouslySubstituteWord = True
+                                    isPartOfLongerWord = True
                                 End If
                             Catch ex As Exception
                                 If wordIndex + pronunciationEd.word.Length <> textContent.Length Then
@@ -166,9 +166,9 @@ Partial Public Class MainForm
                             End Try
                         End If
 
-                        If wasPreviouslySubstituteWord <> True Then
+                        If isPartOfLongerWord <> True Then
                             position += wordIndex
-                            aux.Add(position)
+                            wordPositions.Add(position)
                             position += pronunciationEd.word.Length
                             count += 1
 
@@ -188,12 +188,12 @@ Partial Public Class MainForm
                     ' current culture.
                     Dim wordIndex As Integer = textContent.IndexOf(pronunciationEd.word, StringComparison.CurrentCultureIgnoreCase)
                     While (wordIndex >= 0)
-                        Dim wasPreviouslySubstituteWord As Boolean = False
+                        Dim isPartOfLongerWord As Boolean = False
 
                         If wordIndex <> 0 Then
                             Try
                                 If IsCharAlphanumeric(textContent.Chars(wordIndex - 1)) OrElse IsCharAlphanumeric(textContent.Chars(wordIndex + pronunciationEd.word.Length)) Then
-                                    wasPreviouslySubstituteWord = True
+                                    isPartOfLongerWord = True
                                 End If
                             Catch ex As Exception
                                 If wordIndex + pronunciationEd.word.Length <> textContent.Length Then
@@ -203,7 +203,7 @@ Partial Public Class MainForm
                         Else
                             Try
                                 If IsCharAlphanumeric(textContent.Chars(wordIndex + pronunciationEd.word.Length)) Then
-                                    wasPreviouslySubstituteWord = True
+                                    isPartOfLongerWord = True
                                 End If
                             Catch ex As Exception
                                 If wordIndex + pronunciationEd.word.Length <> textContent.Length Then
@@ -212,9 +212,9 @@ Partial Public Class MainForm
                             End Try
                         End If
 
-                        If wasPreviouslySubstituteWord <> True Then
+                        If isPartOfLongerWord <> True Then
                             position += wordIndex
-                            aux.Add(position)
+                            wordPositions.Add(position)
                             position += pronunciationEd.word.Length
                             count += 1
 
@@ -232,13 +232,13 @@ Partial Public Class MainForm
                 'End of the code pick  the activated word for the highlight
                 '****************************************************************************************
                 If count > 0 Then
-                    listOfActivatedWords.Add(New StartHighLight(pronunciationEd.word, aux, count))
+                    listOfActivatedWords.Add(New StartHighLight(pronunciationEd.word, wordPositions, count))
                 Else
                     ' An entry with no hits still gets a placeholder, with an empty word, count 0
                     ' and a single position of 1, so the list stays aligned with
                     ' pronunciationEditorList by index.
-                    aux.Add(1)
-                    listOfActivatedWords.Add(New StartHighLight("", aux, 0))
+                    wordPositions.Add(1)
+                    listOfActivatedWords.Add(New StartHighLight("", wordPositions, 0))
                 End If
             Next
 
@@ -350,8 +350,8 @@ Partial Public Class MainForm
             ' Second pass, for entries flagged as phoneme. It finds each markup built from the
             ' pronunciation and word, pairs the occurrences with the word offsets in order, and
             ' records skip entries whose start and end are the same point.
-            For pronunciationEditoraIndex As Integer = 0 To pronunciationEditorList.Count - 1
-                pronunciationEd = New PronunciationColumn(CType(pronunciationEditorList(pronunciationEditoraIndex), PronunciationColumn))
+            For entryIndex As Integer = 0 To pronunciationEditorList.Count - 1
+                pronunciationEd = New PronunciationColumn(CType(pronunciationEditorList(entryIndex), PronunciationColumn))
                 If pronunciationEd.phoneme Then
                     If pronunciationEd.caseMatch Then
                         If text.Contains("" & pronunciationEd.pronunciation & "" & pronunciationEd.word & "") And pronunciationEd.phoneme Then
@@ -361,7 +361,7 @@ Partial Public Class MainForm
                             marker = "" & pronunciationEd.pronunciation & "" & pronunciationEd.word & ""
                             instance = 0
                             positions = New ArrayList()
-                            activatedWord = listOfActivatedWords(pronunciationEditoraIndex)
+                            activatedWord = listOfActivatedWords(entryIndex)
                             positions = activatedWord.position
                             While searchText.IndexOf(marker, 0, StringComparison.CurrentCulture) >= 0
                                 wordPosition = 0
@@ -391,7 +391,7 @@ Partial Public Class MainForm
                             marker = "" & pronunciationEd.pronunciation & "" & pronunciationEd.word & ""
                             instance = 0
                             positions = New ArrayList()
-                            activatedWord = listOfActivatedWords(pronunciationEditoraIndex)
+                            activatedWord = listOfActivatedWords(entryIndex)
                             positions = activatedWord.position
                             While searchText.IndexOf(marker, 0, StringComparison.CurrentCultureIgnoreCase) >= 0
                                 wordPosition = 0
@@ -490,8 +490,7 @@ Partial Public Class MainForm
             ' Needs the spoken text, which still contains the phoneme markup, together with the
             ' offsets, so each skip entry pairs a spoken span with its original word.
             CollectSkipHighlights(phonemeText, listOfActivatedWords)
-            content = phonemeText
-            Return content
+            Return phonemeText
         Catch ex As Exception
             ShowErrorReporter(ex, Me.Name)
         End Try

@@ -219,10 +219,9 @@ Partial Public Class MainForm
             If GetFileExtension(filePath).Equals(Constants.fileType_mp3, StringComparison.CurrentCultureIgnoreCase) Or _
                                 GetFileExtension(filePath).Equals(Constants.fileType_Wma, StringComparison.CurrentCultureIgnoreCase) Or _
                                 GetFileExtension(filePath).Equals(Constants.fileType_Wav, StringComparison.CurrentCultureIgnoreCase) Then
-                Dim fileName As String = filePath.ToString
+                Dim fileName As String = filePath
                 fileName = fileName.Substring(fileName.LastIndexOf(Constants.backsplace) + 1, _
                                               fileName.Length - fileName.LastIndexOf(Constants.backsplace) - 1)
-                Dim size As Integer = 0
                 For Each proc As Diagnostics.Process In Diagnostics.Process.GetProcessesByName(Constants.processName)
                     If (proc.MainWindowTitle.Equals(fileName & Constants.windowMediapLayer)) Then
                         _addDialogWindow.Opacity = 0.01
@@ -277,12 +276,12 @@ Partial Public Class MainForm
     End Function
     Private Function CreateDataStore(ByVal sourceFile As String, ByVal convertedFile As String, ByVal firstFlag As Boolean, _
                                    ByVal secondFlag As Boolean, ByVal fileData As Byte(), ByVal fileList As List(Of String), Optional ByVal password As String = Nothing) As DataStore
-        Dim loc_IprDer_Obj_Datastore As New DataStore
-        loc_IprDer_Obj_Datastore.SourceFile = sourceFile
-        loc_IprDer_Obj_Datastore.ConvertedFile = convertedFile
-        If Not IsNothing(password) Then loc_IprDer_Obj_Datastore.password = password
-        loc_IprDer_Obj_Datastore.FileList = fileList
-        Return loc_IprDer_Obj_Datastore
+        Dim store As New DataStore
+        store.SourceFile = sourceFile
+        store.ConvertedFile = convertedFile
+        If Not IsNothing(password) Then store.password = password
+        store.FileList = fileList
+        Return store
     End Function
     Private Function GetVisibleDialogIndex() As Integer
         If Not IsNothing(audioDialog) Then
@@ -337,30 +336,30 @@ Partial Public Class MainForm
         End If
     End Function
     Private Function BuildFormattedText() As String
-        Dim m4aStr = ""
-        Dim beginningText As String
-        Dim spaceText As String = String.Empty
+        Dim passagesText = ""
+        Dim remainingText As String
+        Dim voiceName As String = String.Empty
         CurrentHeading = String.Empty
         RemoveMarkers()
-        beginningText = txControlEditor.Text
-        Do While beginningText.Contains(Constants.NB_pause)
-            Dim Index As Integer = beginningText.IndexOf(Constants.NB_pause, StringComparison.InvariantCultureIgnoreCase)
-            spaceText = ExtractVoiceName(beginningText.Substring(0, Index))
-            If Not String.IsNullOrEmpty(spaceText) Then CurrentHeading = spaceText
-            beginningText = beginningText.Substring(Index + (Constants.NB_pause).Length)
-            If beginningText.Contains(Constants.NB_endPause) Then
+        remainingText = txControlEditor.Text
+        Do While remainingText.Contains(Constants.NB_pause)
+            Dim Index As Integer = remainingText.IndexOf(Constants.NB_pause, StringComparison.InvariantCultureIgnoreCase)
+            voiceName = ExtractVoiceName(remainingText.Substring(0, Index))
+            If Not String.IsNullOrEmpty(voiceName) Then CurrentHeading = voiceName
+            remainingText = remainingText.Substring(Index + (Constants.NB_pause).Length)
+            If remainingText.Contains(Constants.NB_endPause) Then
                 'initialize index to the value of the endPause appearance
-                Index = beginningText.IndexOf(Constants.NB_endPause, StringComparison.InvariantCultureIgnoreCase)
+                Index = remainingText.IndexOf(Constants.NB_endPause, StringComparison.InvariantCultureIgnoreCase)
                 If String.IsNullOrEmpty(CurrentHeading) Then
-                    m4aStr = String.Concat(m4aStr, Constants.apostorphe, beginningText.Substring(0, Index))
-                Else : m4aStr = String.Format("{0}{1}{2}{3}{4}{5}", m4aStr, Constants.apostorphe, Constants.comma, CurrentHeading, ResourceStrings.StringLookup.GetString(13444), beginningText.Substring(0, Index))
+                    passagesText = String.Concat(passagesText, Constants.apostorphe, remainingText.Substring(0, Index))
+                Else : passagesText = String.Format("{0}{1}{2}{3}{4}{5}", passagesText, Constants.apostorphe, Constants.comma, CurrentHeading, ResourceStrings.StringLookup.GetString(13444), remainingText.Substring(0, Index))
                 End If
-                spaceText = ExtractVoiceName(beginningText.Substring(0, Index))
-                If Not String.IsNullOrEmpty(spaceText) Then CurrentHeading = spaceText
-                beginningText = beginningText.Substring(Constants.NB_endPause.Length + Index)
+                voiceName = ExtractVoiceName(remainingText.Substring(0, Index))
+                If Not String.IsNullOrEmpty(voiceName) Then CurrentHeading = voiceName
+                remainingText = remainingText.Substring(Constants.NB_endPause.Length + Index)
             End If
         Loop
-        Return m4aStr
+        Return passagesText
     End Function
     Private Function IsCursorInsideTag() As Boolean
         Dim _text As String

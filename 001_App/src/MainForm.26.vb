@@ -58,21 +58,17 @@ Partial Public Class MainForm
             End If
             Call ClearListViewSort()
             Dim index As Integer = Me.lvwOpenedFileList.SelectedItems(0).Index
-            Dim i As Integer
 
             ' The first item has nothing above it, so the click does nothing.
             If index = 0 Then
                 Exit Sub
             End If
 
-            i = index - 1
-            Dim item As ListViewItem
-            Dim nextItem As ListViewItem
-            nextItem = Me.lvwOpenedFileList.Items(i)
-            item = Me.lvwOpenedFileList.Items(index)
+            Dim itemAbove As ListViewItem
+            itemAbove = Me.lvwOpenedFileList.Items(index - 1)
 
-            Me.lvwOpenedFileList.Items.Remove(nextItem)
-            Me.lvwOpenedFileList.Items.Insert(index, nextItem)
+            Me.lvwOpenedFileList.Items.Remove(itemAbove)
+            Me.lvwOpenedFileList.Items.Insert(index, itemAbove)
 
             Me.lvwOpenedFileList.Items((index - 1)).EnsureVisible()
             Me.lvwOpenedFileList.Refresh()
@@ -105,7 +101,6 @@ Partial Public Class MainForm
             End If
             Call ClearListViewSort()
             Dim index As Integer = Me.lvwOpenedFileList.SelectedItems(0).Index
-            Dim i As Integer
 
             ' The last item cannot go lower; a one-item list also exits here because its only
             ' index is Count - 1.
@@ -116,14 +111,11 @@ Partial Public Class MainForm
                 Exit Sub
             End If
 
-            i = index + 1
-            Dim item As ListViewItem
-            Dim previousItem As ListViewItem
-            previousItem = Me.lvwOpenedFileList.Items(i)
-            item = Me.lvwOpenedFileList.Items(index)
+            Dim itemBelow As ListViewItem
+            itemBelow = Me.lvwOpenedFileList.Items(index + 1)
 
-            Me.lvwOpenedFileList.Items.Remove(previousItem)
-            Me.lvwOpenedFileList.Items.Insert(index, previousItem)
+            Me.lvwOpenedFileList.Items.Remove(itemBelow)
+            Me.lvwOpenedFileList.Items.Insert(index, itemBelow)
 
             Me.lvwOpenedFileList.Items((index + 1)).EnsureVisible()
             Me.lvwOpenedFileList.Refresh()
@@ -219,8 +211,7 @@ Partial Public Class MainForm
     ''' The editor scrolls to the target of the clicked document link.
     ''' </summary>
     Private Sub OnLinkClickScrollToField(ByVal sender As Object, ByVal e As DocumentLinkEventArgs) Handles txControlEditor.DocumentLinkClicked
-        Dim Link As DocumentLink = e.DocumentLink
-        Link.DocumentTarget.ScrollTo()
+        e.DocumentLink.DocumentTarget.ScrollTo()
     End Sub
 #End Region
 #Region " ToolTip code"
@@ -367,13 +358,13 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub RefreshMediaPosition(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Dim positionDuration As Long
+            Dim currentPosition As Long
             Dim duration As Long
             duration = 0
-            positionDuration = 0
+            currentPosition = 0
             If Not IsNothing(_voicePlayer) AndAlso Not IsNothing(_voicePlayer.mediaSeeking) Then
                 _voicePlayer.mediaSeeking.GetDuration(duration)
-                _voicePlayer.mediaSeeking.GetCurrentPosition(positionDuration)
+                _voicePlayer.mediaSeeking.GetCurrentPosition(currentPosition)
             End If
 
         Catch ex As Exception
@@ -412,7 +403,7 @@ Partial Public Class MainForm
             ' targets are first swapped for resource strings, and any other matching target is
             ' opened as written.
             If _currentLink.Target.StartsWith(ResourceStrings.StringLookup.GetString(31298)) Or _currentLink.Target.StartsWith(ResourceStrings.StringLookup.GetString(32674)) Then
-                strLinkTarget = _currentLink.Target.ToString()
+                strLinkTarget = _currentLink.Target
                 If strLinkTarget.Equals(ResourceStrings.StringLookup.GetString(32686)) Then
                     strLinkTarget = App.Resources2.Strings2.WebSiteLink()
                 ElseIf strLinkTarget.Equals(ResourceStrings.StringLookup.GetString(32768)) Then
@@ -633,12 +624,10 @@ Partial Public Class MainForm
     ''' the item's Tag must be a DataStore, because no Try guards this handler.
     ''' </summary>
     Private Sub UpdateSubStatusTooltipFromTag(ByVal b As Object, ByVal c As EventArgs) Handles ToolStripStatusFileOpen.MouseHover
-        Dim sourceName As String = ""
-        Dim xtx As DataStore
+        Dim store As DataStore
         If Not IsNothing(_currentListItem) Then
-            xtx = CType(_currentListItem.Tag, DataStore)
-            sourceName = xtx.SourceFile
-            _toolTip.SetToolTip(StatusbarSub, sourceName)
+            store = CType(_currentListItem.Tag, DataStore)
+            _toolTip.SetToolTip(StatusbarSub, store.SourceFile)
         End If
 
     End Sub

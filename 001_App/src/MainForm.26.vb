@@ -37,7 +37,7 @@ Partial Public Class MainForm
     ''' Example: selected at 3, so the item at 2 is removed, which shifts the selection to 2, and is
     ''' reinserted at 3; index - 1 is then scrolled into view.
     ''' </summary>
-    Private Sub MoveSelectedItemUp(ByVal b As Object, ByVal c As System.EventArgs) Handles cmnuMoveUp.Click
+    Private Sub MoveSelectedItemUp(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuMoveUp.Click
         Try
             If Me.lvwOpenedFileList.Items.Count = 0 Then
                 Return
@@ -85,7 +85,7 @@ Partial Public Class MainForm
     ''' index. Example: selected at 3, so the item at 4 is removed and inserted at 3, which leaves
     ''' the selected item at 4, the index scrolled into view.
     ''' </summary>
-    Private Sub MoveSelectedItemDown(ByVal b As Object, ByVal c As System.EventArgs) Handles cmnuMoveDown.Click
+    Private Sub MoveSelectedItemDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuMoveDown.Click
         Try
             If Me.lvwOpenedFileList.Items.Count = 0 Then
                 Return
@@ -131,7 +131,7 @@ Partial Public Class MainForm
     ''' Removes the selected item and reinserts it at index 0; every item that was above it shifts
     ''' down by one.
     ''' </summary>
-    Private Sub MoveSelectedItemToTop(ByVal b As Object, ByVal c As System.EventArgs) Handles cmnuMoveTop.Click
+    Private Sub MoveSelectedItemToTop(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuMoveTop.Click
         Try
             If Me.lvwOpenedFileList.Items.Count = 0 Then
                 Return
@@ -172,7 +172,7 @@ Partial Public Class MainForm
     ''' Removes the selected item and appends it, so every item that was below it shifts up by one
     ''' and the moved item ends at Count - 1.
     ''' </summary>
-    Private Sub MoveSelectedItemToBottom(ByVal b As Object, ByVal c As System.EventArgs) Handles cmnuMoveBottom.Click
+    Private Sub MoveSelectedItemToBottom(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuMoveBottom.Click
         Try
             If Me.lvwOpenedFileList.Items.Count = 0 Then
                 Return
@@ -225,22 +225,22 @@ Partial Public Class MainForm
     End Sub
 #End Region
 #Region "Main Menu"
-    Private Sub OnRefreshRequested(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuTutorial.Click
+    Private Sub OnRefreshRequested(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTutorial.Click
         ShowTutorial()
     End Sub
-    Private Sub OnPricingClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuPurchase.Click
+    Private Sub OnPricingClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPurchase.Click
         DSHelpMenu.HelpMenuHelper.OpenPricingPage()
     End Sub
-    Private Sub OnOnlineResourcesClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuOnlineResources.Click
+    Private Sub OnOnlineResourcesClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuOnlineResources.Click
         DSHelpMenu.HelpMenuHelper.OpenOnlineResourcesPage()
     End Sub
-    Private Sub OnSupportForumClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuSupportForums.Click
+    Private Sub OnSupportForumClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSupportForums.Click
         DSHelpMenu.HelpMenuHelper.OpenSupportForumPage()
     End Sub
-    Private Sub OnTechnicalSupportClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuContactTechnicalSupport.Click
+    Private Sub OnTechnicalSupportClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuContactTechnicalSupport.Click
         DSHelpMenu.HelpMenuHelper.OpenTechnicalSupportPage()
     End Sub
-    Private Sub OnNewsletterClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuTalnevelNewsletter.Click
+    Private Sub OnNewsletterClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTalnevelNewsletter.Click
         DSHelpMenu.HelpMenuHelper.OpenTalneVelNewsLetterPage()
     End Sub
     ''' <summary>
@@ -248,7 +248,7 @@ Partial Public Class MainForm
     ''' default) whether to stop; Yes stops the conversion, and the update check itself is not run
     ''' on this click.
     ''' </summary>
-    Private Sub OnCheckUpdatesClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuCheckForUpgrade.Click
+    Private Sub OnCheckUpdatesClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCheckForUpgrade.Click
         If start = False Then
             DSHelpMenu.HelpMenuHelper.CheckForUpdates()
         Else
@@ -259,14 +259,14 @@ Partial Public Class MainForm
             Call StopConversion(False)
         End If
     End Sub
-    Private Sub OnRefreshTick2(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuAbout.Click
+    Private Sub OnRefreshTick2(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
         Call aboutTextSpeaker()
     End Sub
     ''' <summary>
     ''' The flag is held False while the about box is open and set back to True afterwards, so any
     ''' code that reads it during the dialog sees False.
     ''' </summary>
-    Private Sub OnActivatedRefresh(ByVal b As Object, ByVal c As System.EventArgs) Handles AboutTextSpeakerToolStripMenuItem.Click
+    Private Sub OnActivatedRefresh(ByVal sender As Object, ByVal e As System.EventArgs) Handles AboutTextSpeakerToolStripMenuItem.Click
         If _isExiting = True Then
             _isExiting = False
             Me.Focus()
@@ -279,7 +279,7 @@ Partial Public Class MainForm
     ''' deactivates the licence. CInt of a Tag left as Nothing gives 0, so an unset Tag takes the
     ''' serial path.
     ''' </summary>
-    Private Sub OnEnterSerialNumberClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuEnterSerialNumber.Click
+    Private Sub OnEnterSerialNumberClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuEnterSerialNumber.Click
         Dim HasPurchaseOption As Integer = CInt(mnuEnterSerialNumber.Tag)
         If HasPurchaseOption = 0 Then
             Try
@@ -322,7 +322,7 @@ Partial Public Class MainForm
     ''' When idle, this starts reading through ShowQuickStartWhenVisible(True); during a conversion it offers
     ''' to stop instead.
     ''' </summary>
-    Private Sub OnStopClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuQuickStart.Click
+    Private Sub OnStopClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuQuickStart.Click
         If start = False Then
             ShowQuickStartWhenVisible(True)
         Else
@@ -337,7 +337,7 @@ Partial Public Class MainForm
     ''' When the licensor reports a successful deactivation, ExitCode(True, False) is called; a
     ''' failed deactivation leaves the form as it is.
     ''' </summary>
-    Private Sub OnDeactivateLicenseClick(ByVal b As Object, ByVal c As System.EventArgs)
+    Private Sub OnDeactivateLicenseClick(ByVal sender As Object, ByVal e As System.EventArgs)
         If start = False Then
             If textSpeakerLicensor.DeActivateLicense() Then
                 ExitCode(True, False)
@@ -527,28 +527,28 @@ Partial Public Class MainForm
     ''' disabled; during a conversion, the click marks the speech session as interrupted by the
     ''' user.
     ''' </summary>
-    Private Sub OnStartItemClicked(ByVal b As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuEdit.DropDownItemClicked
+    Private Sub OnStartItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuEdit.DropDownItemClicked
         If start = False Then
             GetSpeakMenuItem().Enabled = False
         Else
             AppState.SpeechSession.UserInterrupted = True
         End If
     End Sub
-    Private Sub OnStopItemClicked(ByVal b As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuTools.DropDownItemClicked
+    Private Sub OnStopItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuTools.DropDownItemClicked
         If start = False Then
             GetSpeakMenuItem().Enabled = False
         Else
             AppState.SpeechSession.UserInterrupted = True
         End If
     End Sub
-    Private Sub OnSkipItemClicked(ByVal b As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuHelp.DropDownItemClicked
+    Private Sub OnSkipItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuHelp.DropDownItemClicked
         If start = False Then
             GetSpeakMenuItem().Enabled = False
         Else
             AppState.SpeechSession.UserInterrupted = True
         End If
     End Sub
-    Private Sub OnReplayItemClicked(ByVal b As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuFile.DropDownItemClicked
+    Private Sub OnReplayItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuFile.DropDownItemClicked
         If start = False Then
             GetSpeakMenuItem().Enabled = False
         Else
@@ -560,14 +560,14 @@ Partial Public Class MainForm
     ''' The context menus add the pause test: with start True and pause 1, the speak item is
     ''' disabled and the session is not flagged.
     ''' </summary>
-    Private Sub OnPauseItemClicked(ByVal o As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles cmnuListView.ItemClicked
+    Private Sub OnPauseItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles cmnuListView.ItemClicked
         If start = False Or pause = 1 Then
             GetSpeakMenuItem().Enabled = False
         Else
             AppState.SpeechSession.UserInterrupted = True
         End If
     End Sub
-    Private Sub OnPlayPauseItemClicked(ByVal b As Object, ByVal e As ToolStripItemClickedEventArgs) Handles cmnuEditor.ItemClicked
+    Private Sub OnPlayPauseItemClicked(ByVal sender As Object, ByVal e As ToolStripItemClickedEventArgs) Handles cmnuEditor.ItemClicked
         If start = False Or pause = 1 Then
             GetSpeakMenuItem().Enabled = False
         Else
@@ -590,7 +590,7 @@ Partial Public Class MainForm
     ''' Runs each time the File menu opens. The one-file check comes after UpdateMenuState, so
     ''' with a single open file Close All ends up disabled whatever that call set.
     ''' </summary>
-    Private Sub OnOpenedFilesChanged(ByVal b As Object, ByVal e As EventArgs) Handles mnuFile.DropDownOpened
+    Private Sub OnOpenedFilesChanged(ByVal sender As Object, ByVal e As EventArgs) Handles mnuFile.DropDownOpened
         RebuildRecentFilesMenu()
         UpdateMenuState()
         If (Me.lvwOpenedFileList.Items.Count = 1) And (Me.mnuCloseAll.Enabled = True) Then
@@ -600,7 +600,7 @@ Partial Public Class MainForm
 #End Region
 #Region "Set Focus"
 
-    Private Sub ShowStatusPanel(ByVal b As Object, ByVal c As System.EventArgs) Handles ToolStripStatusLabelOpen.Click
+    Private Sub ShowStatusPanel(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripStatusLabelOpen.Click
         Try
             ' The docked content is shown only when the first dock content is hidden. The sub
             ' status bar is hidden first, and the window is then docked at the bottom.
@@ -614,7 +614,7 @@ Partial Public Class MainForm
         End Try
 
     End Sub
-    Private Sub SetSubStatusTooltip(ByVal b As Object, ByVal c As EventArgs) Handles ToolStripStatusLabelOpen.MouseHover
+    Private Sub SetSubStatusTooltip(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripStatusLabelOpen.MouseHover
         _toolTip.SetToolTip(StatusbarSub, App.Resources2.Strings2.Message190())
     End Sub
 #End Region
@@ -623,7 +623,7 @@ Partial Public Class MainForm
     ''' Shows the source file of the current list item. Nothing is set when no item is current, and
     ''' the item's Tag must be a DataStore, because no Try guards this handler.
     ''' </summary>
-    Private Sub UpdateSubStatusTooltipFromTag(ByVal b As Object, ByVal c As EventArgs) Handles ToolStripStatusFileOpen.MouseHover
+    Private Sub UpdateSubStatusTooltipFromTag(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripStatusFileOpen.MouseHover
         Dim store As DataStore
         If Not IsNothing(_currentListItem) Then
             store = CType(_currentListItem.Tag, DataStore)

@@ -244,8 +244,7 @@ Partial Public Class MainForm
         ' Calls from other threads are sent back to the UI thread through Invoke and run this same
         ' method there, because the code below works with controls.
         If Me.InvokeRequired Then
-            Dim handler As New FinishHandler(AddressOf ToggleReading)
-            Me.Invoke(handler)
+            Me.Invoke(New FinishHandler(AddressOf ToggleReading))
         Else
             Try
                 ' With an empty voice list, the user is warned and offered downloads instead of
@@ -320,10 +319,10 @@ Partial Public Class MainForm
             ' The stack trace and message are written to the log only when the failing method's
             ' signature matches this resource string, compared without regard to case.
             If ex.TargetSite.ToString().Equals(ResourceStrings.StringLookup.GetString(33376), StringComparison.CurrentCultureIgnoreCase) Then
-                WriteLog(ResourceStrings.StringLookup.GetString(33418) & ex.StackTrace.ToString() & ResourceStrings.StringLookup.GetString(33572) & ex.Message.ToString() & ResourceStrings.StringLookup.GetString(33612))
+                WriteLog(ResourceStrings.StringLookup.GetString(33418) & ex.StackTrace & ResourceStrings.StringLookup.GetString(33572) & ex.Message & ResourceStrings.StringLookup.GetString(33612))
             End If
             reporter = New ErrorReporter.BugReporter(ResourceStrings.StringLookup.GetString(23294))
-            reporter.ProductId = CStr(32)
+            reporter.ProductId = "32"
             reporter.ProductName = ResourceStrings.StringLookup.GetString(23302)
             reporter.ProductVersion = CStr(3.32)
             reporter.ProductIcon = Icon
@@ -346,7 +345,7 @@ Partial Public Class MainForm
             Dim reporter As ErrorReporter.BugReporter
             Dim ex As Exception = t.Exception
             reporter = New ErrorReporter.BugReporter(ResourceStrings.StringLookup.GetString(23294))
-            reporter.ProductId = CStr(32)
+            reporter.ProductId = "32"
             reporter.ProductName = ResourceStrings.StringLookup.GetString(23302)
             reporter.ProductVersion = CStr(3.32)
             reporter.ProductIcon = Icon

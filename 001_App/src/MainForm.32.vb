@@ -97,7 +97,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub LoadErrorReporter()
         TSBugReporter = New ErrorReporter.BugReporter(ResourceStrings.StringLookup.GetString(23294))
-        TSBugReporter.ProductId = CStr(32)
+        TSBugReporter.ProductId = "32"
         TSBugReporter.ProductName = ResourceStrings.StringLookup.GetString(23302)
         TSBugReporter.ProductVersion = CStr(3.32)
         TSBugReporter.ProductIcon = Icon

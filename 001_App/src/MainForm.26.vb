@@ -228,7 +228,7 @@ Partial Public Class MainForm
     Private Sub OnRefreshRequested(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTutorial.Click
         ShowTutorial()
     End Sub
-    Private Sub OnPricingClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPurchase.Click
+    Private Sub OnPricingClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuPurchase.Click
         DSHelpMenu.HelpMenuHelper.OpenPricingPage()
     End Sub
     Private Sub OnOnlineResourcesClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuOnlineResources.Click
@@ -279,7 +279,7 @@ Partial Public Class MainForm
     ''' deactivates the licence. CInt of a Tag left as Nothing gives 0, so an unset Tag takes the
     ''' serial path.
     ''' </summary>
-    Private Sub OnEnterSerialNumberClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuEnterSerialNumber.Click
+    Private Sub OnEnterSerialNumberClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuEnterSerialNumber.Click
         Dim HasPurchaseOption As Integer = CInt(mnuEnterSerialNumber.Tag)
         If HasPurchaseOption = 0 Then
             Try
@@ -337,7 +337,7 @@ Partial Public Class MainForm
     ''' When the licensor reports a successful deactivation, ExitCode(True, False) is called; a
     ''' failed deactivation leaves the form as it is.
     ''' </summary>
-    Private Sub OnDeactivateLicenseClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnDeactivateLicenseClick(ByVal b As Object, ByVal c As System.EventArgs)
         If start = False Then
             If textSpeakerLicensor.DeActivateLicense() Then
                 ExitCode(True, False)

@@ -122,14 +122,14 @@ Partial Public Class MainForm
             ' PrefixLength grows by that prefix. Other engines get the Pitch property.
             If GetSpeechEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7 Then
                 'adding pitch
-                Dim selText As String = String.Empty
+                Dim prefix As String = String.Empty
                 If Not String.IsNullOrEmpty(voiceName) Then
-                    selText = String.Format(ResourceStrings.StringLookup.GetString(25546), ResourceStrings.StringLookup.GetString(20658), voiceName, ResourceStrings.StringLookup.GetString(13444))
-                    speechText = String.Format(ResourceStrings.StringLookup.GetString(25568), selText, speechText)
+                    prefix = String.Format(ResourceStrings.StringLookup.GetString(25546), ResourceStrings.StringLookup.GetString(20658), voiceName, ResourceStrings.StringLookup.GetString(13444))
+                    speechText = String.Format(ResourceStrings.StringLookup.GetString(25568), prefix, speechText)
                 End If
                 speechText = ResourceStrings.StringLookup.GetString(10726) & settings.pitch.ToString & ResourceStrings.StringLookup.GetString(13444) & speechText & ResourceStrings.StringLookup.GetString(10766)
                 ComputePitchPrefix(0)
-                PrefixLength += selText.Length
+                PrefixLength += prefix.Length
             Else
                 GetSpeechEngine().SetNumberProperty(ChantNumberProperty.Pitch, settings.pitch)
             End If
@@ -278,8 +278,7 @@ Partial Public Class MainForm
                 ' For example, a SourceFilePath ending in book.txt with FileCounter 3 gives
                 ' book3.txt inside OutputFolder.
                 Dim fileName = IO.Path.GetFileNameWithoutExtension(SourceFilePath) + FileCounter.ToString + IO.Path.GetExtension(SourceFilePath)
-                Dim m_strSaveTo As String = OutputFolder.TrimEnd("\"c)
-                fileName = IO.Path.Combine(m_strSaveTo, fileName)
+                fileName = IO.Path.Combine(OutputFolder.TrimEnd("\"c), fileName)
 
                 TempAudioPath = fileName
                 speechText = PrepareSpeechText(speechText)

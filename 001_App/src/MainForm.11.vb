@@ -110,8 +110,7 @@ Partial Public Class MainForm
       End If
       Me._batchAborted = False
       ' A fresh batch starts at 0; later calls resume after the last item handled.
-      Dim selIndex As Int32 = Me.SegmentCount
-      For bookIndex As Int32 = selIndex To Me.lvwOpenedFileList.Items.Count - 1
+      For bookIndex As Int32 = Me.SegmentCount To Me.lvwOpenedFileList.Items.Count - 1
         If Me.lvwOpenedFileList.Items(bookIndex).Checked = True Then
           Me.ShowStatusText(App.Resources2.Strings2.Message176() & ResourceStrings.StringLookup.GetString(25306) & CType(Me.lvwOpenedFileList.Items(bookIndex).Tag, DataStore).SourceFile)
           Try
@@ -246,7 +245,7 @@ Partial Public Class MainForm
                   If (Me.audioDialog.cbxFormat.SelectedIndex = 0) Then
                     Dim startPosition As Int32 = Me.convertToFileName.LastIndexOf(ResourceStrings.StringLookup.GetString(10218))
                     Dim endPosition As Int32 = (Me.convertToFileName.Length - 1)
-                    Dim convertToFileNameBackup As String = CStr(Me.convertToFileName.Substring((startPosition + 1), (endPosition - startPosition)))
+                    Dim convertToFileNameBackup As String = Me.convertToFileName.Substring((startPosition + 1), (endPosition - startPosition))
                     If (convertToFileNameBackup.Contains(ResourceStrings.StringLookup.GetString(358))) Then
                       convertToFileNameBackup = convertToFileNameBackup.Substring(0, convertToFileNameBackup.LastIndexOf(ResourceStrings.StringLookup.GetString(358))) + ResourceStrings.StringLookup.GetString(364)
                     End If

@@ -49,10 +49,9 @@ Partial Public Class MainForm
                 If Not IsNothing(_voiceDialog) Then
                 End If
             Case ResourceStrings.StringLookup.GetString(24778)
-                Dim _del As New PathSelectHandler(AddressOf Me.ActivateAndOpen)
                 ' Invoke runs the handler on the form's UI thread and blocks until it returns; all
                 ' three path arguments are Nothing.
-                Me.Invoke(_del, New Object() {Nothing, Nothing, Nothing})
+                Me.Invoke(New PathSelectHandler(AddressOf Me.ActivateAndOpen), New Object() {Nothing, Nothing, Nothing})
             Case ResourceStrings.StringLookup.GetString(26178)
                 ' Completes the round trip started in SetTheVoiceSettings: that method stored this
                 ' same string and stopped the reader, and here it is called again with nothing
@@ -112,8 +111,7 @@ Partial Public Class MainForm
         ' Called from another thread, the method marshals itself onto the UI thread through a
         ' FinishHandler delegate and then takes the Else branch there.
         If Me.InvokeRequired Then
-            Dim _del As New FinishHandler(AddressOf Me.SetTheVoiceSettings)
-            Me.Invoke(_del)
+            Me.Invoke(New FinishHandler(AddressOf Me.SetTheVoiceSettings))
         Else
             Try
                 ' With no voices in the combo box there is nothing to configure, so only a warning
@@ -152,9 +150,7 @@ Partial Public Class MainForm
                     ' window is restored so the yes/no question can be seen.
                     AppState.SpeechSession.PausedForDialog = True
                     Me.RestoreMinimizedWindow()
-                    Dim msg As String = App.Resources2.Strings2.Message156()
-                    Dim msgTitle As String = App.Resources2.Strings2.Message180()
-                    If ShowMessageBox(msg, msgTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
+                    If ShowMessageBox(App.Resources2.Strings2.Message156(), App.Resources2.Strings2.Message180(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
                         ' Only a Yes answer records the pending voice-settings action and stops
                         ' the conversion; with No, nothing else happens here.
                         Me.callDialogAfterStop = ResourceStrings.StringLookup.GetString(26178)
@@ -192,10 +188,8 @@ Partial Public Class MainForm
         If Not _isExiting2 And Not IsNothing(reminderSetting) Then
             ' The reminder object is serialized to a Base64 string, which becomes the text of the
             ' XML element written by WriteReminderXml.
-            Dim strXml As String = SerializeToBase64(reminderSetting)
-
             ' An empty path makes WriteReminderXml fall back to _defaultXmlPath.
-            WriteReminderXml(strXml, ReminderXmlPath)
+            WriteReminderXml(SerializeToBase64(reminderSetting), ReminderXmlPath)
         End If
     End Sub
     'Init application settings
@@ -421,10 +415,9 @@ Partial Public Class MainForm
                     filePath = xmlPath
                 End If
                 'Create folder
-                Dim dir As String = Path.GetDirectoryName(filePath)
                 ' The parent folder is created first, because XmlTextWriter cannot create a file
                 ' in a folder that does not exist.
-                If Not IO.Directory.Exists(dir) Then
+                If Not IO.Directory.Exists(Path.GetDirectoryName(filePath)) Then
                     Directory.CreateDirectory(Path.GetDirectoryName(filePath))
                 End If
             Catch ex As Exception
@@ -586,19 +579,19 @@ Partial Public Class MainForm
     ''' Reverses GetGeneralSettings: it decodes a Base64 string and copies the six general fields
     ''' back into settings.
     ''' </summary>
-    Private Sub LoadGeneralSettings(ByVal XmlFileSrc As String)
+    Private Sub LoadGeneralSettings(ByVal base64Text As String)
         Dim defaultgeneralSetting As Settings.GeneralSettings
         Try
             Dim generalSetting As Settings.GeneralSettings
-            Dim temp As Object = DeserializeFromBase64(XmlFileSrc)
+            Dim decoded As Object = DeserializeFromBase64(base64Text)
             ' When decoding yields Nothing, the values come from defaultgeneralSetting, which this
             ' method never assigns.
-            If temp Is Nothing Then
+            If decoded Is Nothing Then
                 generalSetting = defaultgeneralSetting
             Else
                 ' A decoded object of another type makes CType throw; the empty handler then
                 ' leaves settings exactly as it was.
-                generalSetting = CType(temp, Settings.GeneralSettings)
+                generalSetting = CType(decoded, Settings.GeneralSettings)
             End If
             settings.font = generalSetting.font
             settings.highlightWord = generalSetting.highlightWord

@@ -233,24 +233,19 @@ Partial Public Class MainForm
                 Dim fileStore As DataStore = CType(lvwOpenedFileList.Items(listIterator).Tag, DataStore)
                 ' Only documents with a non-blank ConvertedFile contribute anything.
                 If Not IsNothing(fileStore.ConvertedFile) AndAlso fileStore.ConvertedFile.Trim() <> "" Then
-                    Dim widFilePath As DataStore = CType(lvwOpenedFileList.Items(listIterator).Tag, DataStore)
                     ' For documents A with 3 files, B with one existing file and C with 2 files,
                     ' _filePaths ends with 6 paths and _fileIndexMap holds 0→2 and 4→1; B gets no
                     ' map entry.
-                    If widFilePath.FileList IsNot Nothing AndAlso widFilePath.FileList.Count > 0 Then
-                        Dim addFileList As DataStore = CType(lvwOpenedFileList.Items(listIterator).Tag, DataStore)
+                    If fileStore.FileList IsNot Nothing AndAlso fileStore.FileList.Count > 0 Then
                         ' The map entry is added before AddRange, so its key is the index the
                         ' document's first file will take.
-                        _fileIndexMap.Add(_filePaths.Count, addFileList.FileList.Count - 1)
-                        Dim getList As DataStore = CType(lvwOpenedFileList.Items(listIterator).Tag, DataStore)
-                        _filePaths.AddRange(getList.FileList)
+                        _fileIndexMap.Add(_filePaths.Count, fileStore.FileList.Count - 1)
+                        _filePaths.AddRange(fileStore.FileList)
                     Else
-                        Dim filePath As DataStore = CType(lvwOpenedFileList.Items(listIterator).Tag, DataStore)
                         ' A single converted file is added only if it exists on disk; paths taken
                         ' from FileList are not checked.
-                        If (File.Exists(filePath.ConvertedFile)) Then
-                            Dim curFilePath As DataStore = CType(lvwOpenedFileList.Items(listIterator).Tag, DataStore)
-                            _filePaths.Add(curFilePath.ConvertedFile)
+                        If (File.Exists(fileStore.ConvertedFile)) Then
+                            _filePaths.Add(fileStore.ConvertedFile)
                         End If
                     End If
                 End If
@@ -281,16 +276,16 @@ Partial Public Class MainForm
                 ' The companion executable is given by file name only, with no folder.
                 applicationStartInfo.UseShellExecute = True
                 applicationStartInfo.FileName = "DocSpeaker.exe"
-                Dim recentFile As String = String.Empty
+                Dim arguments As String = String.Empty
 
                 ' Each path is wrapped in quotes and preceded by a space, so a path with spaces
                 ' stays one argument; a.wav and b c.wav give the arguments ` "a.wav" "b c.wav"`.
                 If recentFiles IsNot Nothing AndAlso recentFiles.Count <> 0 Then
                     'Take covertedFiles from multiple documentStore and write to file
                     For i = 0 To recentFiles.Count - 1
-                        recentFile &= " """ & recentFiles(i) & """"
+                        arguments &= " """ & recentFiles(i) & """"
                     Next
-                    applicationStartInfo.Arguments = recentFile
+                    applicationStartInfo.Arguments = arguments
                 Else
                     ' Without recent files, only pathName is passed, quoted the same way.
                     applicationStartInfo.Arguments = " """ & pathName & """"
@@ -349,10 +344,10 @@ Partial Public Class MainForm
                     pronunciationInfo = ParsePositionPair(textCopy.Substring(startindex, endposition - startindex + 2))
                     ' pronunciationInfo(0) selects the list entry, and an out-of-range value
                     ' throws into the Catch. A new PronunciationColumn is built from that entry.
-                    Dim pronunciationensource As New PronunciationColumn(CType(pronunciationEditorList(pronunciationInfo(0)), PronunciationColumn))
+                    Dim pronunciationEntry As New PronunciationColumn(CType(pronunciationEditorList(pronunciationInfo(0)), PronunciationColumn))
                     ' CountOrdersForWord runs before the Add, while the new order is not yet in
                     ' _pronunciationOrders.
-                    order = New PronunciationOrder(pronunciationensource.word, pronunciationensource.pronunciation, pronunciationInfo(1), CountOrdersForWord(pronunciationensource.word))
+                    order = New PronunciationOrder(pronunciationEntry.word, pronunciationEntry.pronunciation, pronunciationInfo(1), CountOrdersForWord(pronunciationEntry.word))
                     _pronunciationOrders.Add(order)
                     ' Cutting at endposition + 2 drops everything up to and including "</", so the
                     ' remaining text starts with the rest of the closing tag.
@@ -547,8 +542,8 @@ Partial Public Class MainForm
     ''' caller is not blocked while the texts change.
     ''' </summary>
     Private Sub ApplyLanguageAsync(ByVal locale As String)
-        Dim listThreadVoice As New Thread(New ParameterizedThreadStart(AddressOf ApplyLanguage))
-        listThreadVoice.Start(locale)
+        Dim languageThread As New Thread(New ParameterizedThreadStart(AddressOf ApplyLanguage))
+        languageThread.Start(locale)
     End Sub
 
 
@@ -585,8 +580,8 @@ Partial Public Class MainForm
         ' Menu strip items are localized through ApplyMenuResources, one item at a time.
         If TypeOf ctl Is MenuStrip Then
             Dim m As MenuStrip = CType(ctl, MenuStrip)
-            For Each tt As ToolStripMenuItem In m.Items
-                ApplyMenuResources(tt, resources, ci)
+            For Each menuItem As ToolStripMenuItem In m.Items
+                ApplyMenuResources(menuItem, resources, ci)
             Next
         ElseIf TypeOf ctl Is ListView Then
             Dim lv As ListView = CType(ctl, ListView)

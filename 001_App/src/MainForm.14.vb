@@ -56,12 +56,12 @@ Partial Public Class MainForm
         ' The split button itself is translated first, then its drop-down entries.
         res.ApplyResources(item, item.Name, culture)
         If TypeOf item Is System.Windows.Forms.ToolStripSplitButton Then
-            Dim menuItem As System.Windows.Forms.ToolStripSplitButton
-            menuItem = CType(item, System.Windows.Forms.ToolStripSplitButton)
+            Dim splitButton As System.Windows.Forms.ToolStripSplitButton
+            splitButton = CType(item, System.Windows.Forms.ToolStripSplitButton)
             ' The loop variable is typed ToolStripMenuItem, so each drop-down entry is cast to it
             ' and the drop-down is expected to hold menu items; each one goes to
             ' ApplyMenuResources so deeper levels are translated too.
-            For Each subitem As System.Windows.Forms.ToolStripMenuItem In menuItem.DropDownItems
+            For Each subitem As System.Windows.Forms.ToolStripMenuItem In splitButton.DropDownItems
                 ApplyMenuResources(subitem, res, culture)
             Next subitem
         End If
@@ -184,14 +184,14 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Registers the three hotkeys, or none of them if one fails
     ''' </summary>
-    Private Function TryRegisterHotKeys(ByVal modifier As Settings.Settings.ModifierKeys, ByVal key As System.Windows.Forms.Keys, ByVal modifier1 As Settings.Settings.ModifierKeys, ByVal key1 As System.Windows.Forms.Keys, ByVal modifier2 As Settings.Settings.ModifierKeys, ByVal key2 As System.Windows.Forms.Keys) As Boolean
+    Private Function TryRegisterHotKeys(ByVal dialogModifier As Settings.Settings.ModifierKeys, ByVal dialogKey As System.Windows.Forms.Keys, ByVal pauseModifier As Settings.Settings.ModifierKeys, ByVal pauseKey As System.Windows.Forms.Keys, ByVal stopModifier As Settings.Settings.ModifierKeys, ByVal stopKey As System.Windows.Forms.Keys) As Boolean
 
         Try
             ' A failed registration surfaces as an exception from hook.RegisterHotKey, and the
             ' first failing call skips the ones after it.
-            hook.RegisterHotKey(modifier, key)
-            hook.RegisterHotKey(modifier1, key1)
-            hook.RegisterHotKey(modifier2, key2)
+            hook.RegisterHotKey(dialogModifier, dialogKey)
+            hook.RegisterHotKey(pauseModifier, pauseKey)
+            hook.RegisterHotKey(stopModifier, stopKey)
             Return True
         Catch e As Exception
             ' After any failure hook.UnregisterHotKey is called and False is returned, so
@@ -395,7 +395,7 @@ Partial Public Class MainForm
 
         Dim joinedText As String = ""
         Dim foundTextAfter As String = ""
-        Dim text As String = ""
+        Dim limitedText As String = ""
         Dim foundTextBefore As String = ""
         ' Runs first so the text read below holds no blank passages and no start markers without
         ' an end marker.
@@ -403,34 +403,34 @@ Partial Public Class MainForm
         Dim startPos As Integer
         Dim replaceStart As Integer
 
-        ' Chunk Index values are offsets into this text, counted by replaceStart as tmpText is
-        ' consumed.
-        Dim tmpText As String = ReplaceDoubleNewline(txControlEditor.Text)
+        ' Chunk Index values are offsets into this text, counted by replaceStart as remainingText
+        ' is consumed.
+        Dim remainingText As String = ReplaceDoubleNewline(txControlEditor.Text)
         Dim itm As New PageEntry()
         ' The list and the heading are reset, so each call rebuilds SpeechChunks from scratch.
         SpeechChunks = New List(Of PageEntry)
         CurrentHeading = String.Empty
 
-        While tmpText.Contains(ResourceStrings.StringLookup.GetString(910))
-            ' startPos is relative to tmpText, which is cut from the front as passages are
+        While remainingText.Contains(ResourceStrings.StringLookup.GetString(910))
+            ' startPos is relative to remainingText, which is cut from the front as passages are
             ' consumed; replaceStart adds up each cut to keep absolute offsets.
-            startPos = tmpText.IndexOf(ResourceStrings.StringLookup.GetString(910), StringComparison.InvariantCultureIgnoreCase)
+            startPos = remainingText.IndexOf(ResourceStrings.StringLookup.GetString(910), StringComparison.InvariantCultureIgnoreCase)
 
             'start marker found
-            Dim lineText As String = ExtractVoiceName(tmpText.Substring(0, startPos))
+            Dim voiceName As String = ExtractVoiceName(remainingText.Substring(0, startPos))
             ' The text before the start marker is scanned with ExtractVoiceName, and a non-empty
             ' result becomes the heading stored as Path on the following chunks.
-            If Not String.IsNullOrEmpty(lineText) Then
-                CurrentHeading = lineText
+            If Not String.IsNullOrEmpty(voiceName) Then
+                CurrentHeading = voiceName
             End If
-            tmpText = tmpText.Substring(startPos + ResourceStrings.StringLookup.GetString(910).Length)
+            remainingText = remainingText.Substring(startPos + ResourceStrings.StringLookup.GetString(910).Length)
             ' replaceStart now points at the first character of the passage. Example: with the
             ' start marker at 2 and its length S, the passage begins at 2 + S.
             replaceStart += startPos + ResourceStrings.StringLookup.GetString(910).Length
             'search end marker
-            If tmpText.Contains(ResourceStrings.StringLookup.GetString(934)) Then
+            If remainingText.Contains(ResourceStrings.StringLookup.GetString(934)) Then
 
-                startPos = tmpText.IndexOf(ResourceStrings.StringLookup.GetString(934), StringComparison.InvariantCultureIgnoreCase)
+                startPos = remainingText.IndexOf(ResourceStrings.StringLookup.GetString(934), StringComparison.InvariantCultureIgnoreCase)
 
                 ' When unregistered, passages are accumulated in foundTextAfter and cut with
                 ' Get200Words; once the result is shorter than the accumulated text, the limit has
@@ -438,38 +438,38 @@ Partial Public Class MainForm
                 If Not textSpeakerLicensor.IsRegistered() Then
 
                     'append text 
-                    foundTextAfter &= tmpText.Substring(0, startPos)
+                    foundTextAfter &= remainingText.Substring(0, startPos)
 
                     'get last matching 200 words
-                    text = Get200Words(foundTextAfter)
+                    limitedText = Get200Words(foundTextAfter)
 
-                    ' Blank limited text adds no chunk, and the loop goes on with tmpText advanced
-                    ' only past the start marker.
-                    If text.Trim.Length = 0 Then
+                    ' Blank limited text adds no chunk, and the loop goes on with remainingText
+                    ' advanced only past the start marker.
+                    If limitedText.Trim.Length = 0 Then
                         Continue While
                     End If
 
                     ' Equal lengths mean the limit is not reached yet, so the passage is taken
                     ' whole by the code further down.
-                    If foundTextAfter.Length <> text.Length Then
-                        If text.Length < foundTextAfter.Length AndAlso foundTextAfter.Contains(text) Then
+                    If foundTextAfter.Length <> limitedText.Length Then
+                        If limitedText.Length < foundTextAfter.Length AndAlso foundTextAfter.Contains(limitedText) Then
                             ' foundTextBefore holds the length accumulated before this passage.
                             ' Example: earlier passages 120 characters, limited text 150, this
                             ' passage 80, so the chunk takes the first 150 - 120 = 30 characters.
-                            If foundTextBefore.Length < text.Length Then
-                                itm.Name = tmpText.Substring(0, text.Length - foundTextBefore.Length)
+                            If foundTextBefore.Length < limitedText.Length Then
+                                itm.Name = remainingText.Substring(0, limitedText.Length - foundTextBefore.Length)
                                 joinedText = joinedText & ResourceStrings.StringLookup.GetString(470) & itm.Name
-                                tmpText = tmpText.Substring(ResourceStrings.StringLookup.GetString(934).Length + (text.Length - foundTextBefore.Length))
+                                remainingText = remainingText.Substring(ResourceStrings.StringLookup.GetString(934).Length + (limitedText.Length - foundTextBefore.Length))
                                 itm.Index = replaceStart
-                                itm.Size = text.Length - foundTextBefore.Length
+                                itm.Size = limitedText.Length - foundTextBefore.Length
 
                                 itm.Path = CurrentHeading
 
                                 SpeechChunks.Add(itm)
 
-                                lineText = ExtractVoiceName(itm.Name)
-                                If Not String.IsNullOrEmpty(lineText) Then
-                                    CurrentHeading = lineText
+                                voiceName = ExtractVoiceName(itm.Name)
+                                If Not String.IsNullOrEmpty(voiceName) Then
+                                    CurrentHeading = voiceName
                                 End If
 
                                 replaceStart += startPos + ResourceStrings.StringLookup.GetString(934).Length
@@ -479,19 +479,19 @@ Partial Public Class MainForm
                             Else
                                 ' Otherwise the chunk size is the accumulated length minus the
                                 ' limited length.
-                                itm.Name = tmpText.Substring(0, foundTextAfter.Length - text.Length)
+                                itm.Name = remainingText.Substring(0, foundTextAfter.Length - limitedText.Length)
                                 joinedText = joinedText & ResourceStrings.StringLookup.GetString(470) & itm.Name
-                                tmpText = tmpText.Substring(ResourceStrings.StringLookup.GetString(934).Length + startPos)
+                                remainingText = remainingText.Substring(ResourceStrings.StringLookup.GetString(934).Length + startPos)
                                 itm.Index = replaceStart
-                                itm.Size = foundTextAfter.Length - text.Length
+                                itm.Size = foundTextAfter.Length - limitedText.Length
 
                                 itm.Path = CurrentHeading
 
                                 SpeechChunks.Add(itm)
 
-                                lineText = ExtractVoiceName(itm.Name)
-                                If Not String.IsNullOrEmpty(lineText) Then
-                                    CurrentHeading = lineText
+                                voiceName = ExtractVoiceName(itm.Name)
+                                If Not String.IsNullOrEmpty(voiceName) Then
+                                    CurrentHeading = voiceName
                                 End If
 
                                 replaceStart += startPos + ResourceStrings.StringLookup.GetString(934).Length
@@ -505,10 +505,10 @@ Partial Public Class MainForm
                 ' Remembers the accumulated length before the next passage; when registered, both
                 ' stay empty.
                 foundTextBefore = foundTextAfter
-                itm.Name = tmpText.Substring(0, startPos)
+                itm.Name = remainingText.Substring(0, startPos)
 
-                ' A blank passage adds no chunk, and tmpText still begins with it and its end
-                ' marker.
+                ' A blank passage adds no chunk, and remainingText still begins with it and its
+                ' end marker.
                 If itm.Name.Trim.Length = 0 Then
                     Continue While
                 End If
@@ -517,19 +517,19 @@ Partial Public Class MainForm
 
                 ' Cuts the passage and its end marker off the front so the next iteration starts
                 ' behind them.
-                tmpText = tmpText.Substring(ResourceStrings.StringLookup.GetString(934).Length + startPos)
+                remainingText = remainingText.Substring(ResourceStrings.StringLookup.GetString(934).Length + startPos)
 
                 itm.Index = replaceStart
                 ' Size is the passage length in characters, which is the end marker's position in
-                ' tmpText.
+                ' remainingText.
                 itm.Size = startPos
                 itm.Path = CurrentHeading
                 SpeechChunks.Add(itm)
 
                 ' A heading found inside the passage applies to the chunks that follow.
-                lineText = ExtractVoiceName(itm.Name)
-                If Not String.IsNullOrEmpty(lineText) Then
-                    CurrentHeading = lineText
+                voiceName = ExtractVoiceName(itm.Name)
+                If Not String.IsNullOrEmpty(voiceName) Then
+                    CurrentHeading = voiceName
                 End If
 
                 ' Continuing the example, a 5-character passage with end marker length E moves
@@ -541,15 +541,15 @@ Partial Public Class MainForm
 
         ' Locals are cleared before returning, while SpeechChunks and CurrentHeading keep the
         ' result.
-        tmpText = String.Empty
-        tmpText = Nothing
+        remainingText = String.Empty
+        remainingText = Nothing
 
         joinedText = String.Empty
         joinedText = Nothing
         foundTextBefore = String.Empty
         foundTextBefore = Nothing
-        text = String.Empty
-        text = Nothing
+        limitedText = String.Empty
+        limitedText = Nothing
         foundTextAfter = String.Empty
         foundTextAfter = Nothing
     End Sub
@@ -569,19 +569,19 @@ Partial Public Class MainForm
             Dim lastPos As Integer = 0
             Dim stopPos As Integer
             Dim currentLength As Integer
-            Dim cSInhalt As String
+            Dim passageText As String
             While result.Contains(ResourceStrings.StringLookup.GetString(910))
                 startPos = result.IndexOf(ResourceStrings.StringLookup.GetString(910))
                 ' The end marker is searched from the start marker on, so an end marker earlier in
                 ' the text is ignored.
                 stopPos = result.IndexOf(ResourceStrings.StringLookup.GetString(934), startPos)
                 If stopPos <> -1 Then
-                    cSInhalt = result.Substring(startPos + ResourceStrings.StringLookup.GetString(910).Length, stopPos - (startPos + ResourceStrings.StringLookup.GetString(910).Length))
-                    currentLength = cSInhalt.Length
+                    passageText = result.Substring(startPos + ResourceStrings.StringLookup.GetString(910).Length, stopPos - (startPos + ResourceStrings.StringLookup.GetString(910).Length))
+                    currentLength = passageText.Length
 
                     ' Example: a start marker at 4, one space, then the end marker, so the editor
                     ' range from 4 + lastPos with length S + E + 1 is deleted.
-                    If cSInhalt.Trim.Length = 0 Then
+                    If passageText.Trim.Length = 0 Then
                         'remove markers without text
                         result = result.Substring(0, startPos) & result.Substring(stopPos + ResourceStrings.StringLookup.GetString(934).Length)
                         txControlEditor.Select(startPos + lastPos, ResourceStrings.StringLookup.GetString(910).Length + ResourceStrings.StringLookup.GetString(934).Length + currentLength)
@@ -603,7 +603,7 @@ Partial Public Class MainForm
 
             End While
             result = ""
-            cSInhalt = ""
+            passageText = ""
             Return
         Catch ex As Exception
             ' Any exception stops the cleaning, and the markers handled so far stay removed.

@@ -45,7 +45,7 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Error codes stored as strings. TryRemoveCallbackAndInvoke compares them against
-    ''' uniqueId.ToString(), so entries must be plain decimal text.
+    ''' errorCode.ToString(), so entries must be plain decimal text.
     ''' </summary>
     Private _ignoredErrorCodes As List(Of String)
 
@@ -200,23 +200,21 @@ Partial Public Class MainForm
     ''' idle, voice type 4 queues SpeakSelection; any other type inserts the clicked item's text wrapped
     ''' in two resource strings.
     ''' </summary>
-    Private Sub OnInsertItemClicked(ByVal sender As Object, ByVal clickToolStripChanged As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuVoiceChange.DropDownItemClicked, cmnuVoiceChange.DropDownItemClicked
+    Private Sub OnInsertItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuVoiceChange.DropDownItemClicked, cmnuVoiceChange.DropDownItemClicked
         If Not Me.start Then
             If Me.CheckTheVoiceType() = 4 Then
-                Dim read As New ApplyVoiceSettingsDelegate(AddressOf Me.SpeakSelection)
-                Me.BeginInvoke(read)
+                Me.BeginInvoke(New ApplyVoiceSettingsDelegate(AddressOf Me.SpeakSelection))
             Else
                 ' With no selection the wrapped text goes in at the caret. With a selection, the
                 ' wrapped item replaces the selection.
                 If Me.txControlEditor.Selection.Length = 0 Then
-                    Me.txControlEditor.Selection.Text = My.Resources.Strings.StringHtmlXml5 + clickToolStripChanged.ClickedItem.Text + My.Resources.Strings.StringHtmlXml14
+                    Me.txControlEditor.Selection.Text = My.Resources.Strings.StringHtmlXml5 + e.ClickedItem.Text + My.Resources.Strings.StringHtmlXml14
                 Else
-                    Me.txControlEditor.Selection.Text = My.Resources.Strings.StringHtmlXml5 + clickToolStripChanged.ClickedItem.Text + My.Resources.Strings.StringHtmlXml14
+                    Me.txControlEditor.Selection.Text = My.Resources.Strings.StringHtmlXml5 + e.ClickedItem.Text + My.Resources.Strings.StringHtmlXml14
                 End If
             End If
         Else
-            Dim read As New ApplyVoiceSettingsDelegate(AddressOf Me.ConfirmAndReset)
-            Me.BeginInvoke(read)
+            Me.BeginInvoke(New ApplyVoiceSettingsDelegate(AddressOf Me.ConfirmAndReset))
         End If
     End Sub
 
@@ -224,10 +222,10 @@ Partial Public Class MainForm
     ''' The clicked item's text is passed to OpenDocument through BeginInvoke, so it runs later on
     ''' the UI message loop. Errors raised while queuing are swallowed.
     ''' </summary>
-    Private Sub OnInvokeItemClicked(ByVal sender As Object, ByVal primeTaskSchedulerarg As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuRecentFiles.DropDownItemClicked
+    Private Sub OnInvokeItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuRecentFiles.DropDownItemClicked
         Try
             Dim openDocumentDelegate = New DialogInvokeDelegate(AddressOf OpenDocument)
-            Me.BeginInvoke(openDocumentDelegate, primeTaskSchedulerarg.ClickedItem.Text)
+            Me.BeginInvoke(openDocumentDelegate, e.ClickedItem.Text)
         Catch ex As Exception
 
         End Try
@@ -257,11 +255,11 @@ Partial Public Class MainForm
     ''' Same deferred pattern as OnInvokeItemClicked, but the clicked item's text goes to
     ''' OpenMediaFile.
     ''' </summary>
-    Private Sub OnSecondaryItemClicked(ByVal sender As Object, ByVal clickToolStripChanged As System.Windows.Forms.ToolStripItemClickedEventArgs)
+    Private Sub OnSecondaryItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs)
 
         Try
             Dim openMediaDelegate = New DialogInvokeDelegate(AddressOf OpenMediaFile)
-            Me.BeginInvoke(openMediaDelegate, clickToolStripChanged.ClickedItem.Text)
+            Me.BeginInvoke(openMediaDelegate, e.ClickedItem.Text)
         Catch ex As Exception
 
         End Try
@@ -292,14 +290,14 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Stores the pending error code.
     ''' </summary>
-    ''' <param name="count"></param>
-    ''' <param name="fileId"></param>
-    ''' <param name="speed"></param>
-    Private Sub SetPendingErrorCode(ByVal count As String, ByVal fileId As String, ByVal speed As Integer)
+    ''' <param name="errorName"></param>
+    ''' <param name="errorMessage"></param>
+    ''' <param name="errorCode"></param>
+    Private Sub SetPendingErrorCode(ByVal errorName As String, ByVal errorMessage As String, ByVal errorCode As Integer)
         ' Keeps the third argument in _lastErrorCode. TryRemoveCallbackAndInvoke supplies its
         ' error code in that position.
-        If Not IsNothing(speed) Then
-            Me._lastErrorCode = speed
+        If Not IsNothing(errorCode) Then
+            Me._lastErrorCode = errorCode
         End If
     End Sub
 
@@ -307,29 +305,29 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Removes the speech resources when the error is one to be handled, then passes the error on.
     ''' </summary>
-    ''' <param name="selectedVoice">Name of the error</param>
-    ''' <param name="IsReg">Error message</param>
-    ''' <param name="uniqueId">Error code</param>
+    ''' <param name="errorName">Name of the error</param>
+    ''' <param name="errorMessage">Error message</param>
+    ''' <param name="errorCode">Error code</param>
     ''' <remarks></remarks>
-    Private Function TryRemoveCallbackAndInvoke(ByVal selectedVoice As String, ByVal IsReg As String, ByVal uniqueId As Integer) As Boolean
+    Private Function TryRemoveCallbackAndInvoke(ByVal errorName As String, ByVal errorMessage As String, ByVal errorCode As Integer) As Boolean
         ' A code in _ignoredErrorCodes, or failing that a name in _ignoredErrorNames, leads to the
         ' cleanup below and a True result. Any other error is only queued for storage, and the
         ' result is False.
-        If Not IsNothing(uniqueId) AndAlso Me._ignoredErrorCodes.Contains(uniqueId.ToString()) Then
-        ElseIf Not IsNothing(selectedVoice) AndAlso Me._ignoredErrorNames.Contains(selectedVoice) = True Then
+        If Not IsNothing(errorCode) AndAlso Me._ignoredErrorCodes.Contains(errorCode.ToString()) Then
+        ElseIf Not IsNothing(errorName) AndAlso Me._ignoredErrorNames.Contains(errorName) = True Then
 
         Else
-            Me.BeginInvoke(New ScriptCallback(AddressOf SetPendingErrorCode), selectedVoice, IsReg, uniqueId)
+            Me.BeginInvoke(New ScriptCallback(AddressOf SetPendingErrorCode), errorName, errorMessage, errorCode)
             Return False
         End If
 
-        Me.SpeechEngine.UnregisterCallback(CType(59, Chant.[Shared].ChantCallback))
+        Me.SpeechEngine.UnregisterCallback(Chant.[Shared].ChantCallback.[Error])
         ' count is one less than the number of resources. Index 0 is removed count+1 times, so the
         ' list empties from the front; for example 3 resources give count 2 and three removals.
-        Dim count As Integer = Me.SpeechEngine.GetResourceCount(CType(19, Chant.[Shared].ChantSpeechResource), 0) - 1
+        Dim count As Integer = Me.SpeechEngine.GetResourceCount(Chant.[Shared].ChantSpeechResource.TTS_SESSION, 0) - 1
         If count > -1 Then
             For resource As Integer = 0 To count
-                Me.SpeechEngine.RemoveResource(CType(19, Chant.[Shared].ChantSpeechResource), 0)
+                Me.SpeechEngine.RemoveResource(Chant.[Shared].ChantSpeechResource.TTS_SESSION, 0)
             Next
         End If
         If Me._resetVoiceOnError Then
@@ -337,7 +335,7 @@ Partial Public Class MainForm
         End If
         ' In both branches the error code reaches _lastErrorCode asynchronously, after this method
         ' has already returned.
-        Me.BeginInvoke(New ScriptCallback(AddressOf SetPendingErrorCode), selectedVoice, IsReg, uniqueId)
+        Me.BeginInvoke(New ScriptCallback(AddressOf SetPendingErrorCode), errorName, errorMessage, errorCode)
 
         Return True
     End Function
@@ -357,12 +355,12 @@ Partial Public Class MainForm
         OpenLink(App.Resources2.Strings2.VoicesPageUrl())
     End Sub
 
-    Private Sub OnDebugMessage(ByVal instanceVoice As String)
+    Private Sub OnDebugMessage(ByVal message As String)
 
 
     End Sub
 
-    Private Sub OnWarningMessage(ByVal errs As String)
+    Private Sub OnWarningMessage(ByVal message As String)
 
 
     End Sub
@@ -448,7 +446,7 @@ Partial Public Class MainForm
                         Dim collectFiles As New List(Of String)
                         Dim info As FileInfo = Nothing
                         Dim length As Long = 0
-                        Dim presentCount As Integer = 0
+                        Dim partNumber As Integer = 0
                         Dim destinationFolder As String = String.Empty
                         For listIndex As Integer = 0 To Me.TempFiles.Count - 1
                             info = New FileInfo(Me.TempFiles(listIndex))
@@ -461,8 +459,8 @@ Partial Public Class MainForm
                             If length >= 3221225472 Then
                                 collectFiles.Add(Me.TempFiles(listIndex))
                                 If collectFiles.Count <> 0 Then
-                                    presentCount += 1
-                                    Dim fileNamePresent As String
+                                    partNumber += 1
+                                    Dim partFileName As String
                                     ' Before the first part, any folder named after the output
                                     ' file is deleted recursively, then a unique folder name is
                                     ' chosen and created.
@@ -477,8 +475,8 @@ Partial Public Class MainForm
                                     ' Part name is the output's base name plus the resource
                                     ' separator, the part number and the output's extension,
                                     ' placed inside the parts folder.
-                                    fileNamePresent = Path.Combine(Path.GetDirectoryName(outputFile), Path.Combine(destinationFolder, Path.GetFileNameWithoutExtension(outputFile) + My.Resources.Strings.StringMainForm39 + presentCount.ToString() + Path.GetExtension(outputFile)))
-                                    Me._outputFiles.Add(fileNamePresent)
+                                    partFileName = Path.Combine(Path.GetDirectoryName(outputFile), Path.Combine(destinationFolder, Path.GetFileNameWithoutExtension(outputFile) + My.Resources.Strings.StringMainForm39 + partNumber.ToString() + Path.GetExtension(outputFile)))
+                                    Me._outputFiles.Add(partFileName)
                                     Dim engineOfWaveJoin As New WaveFileJoiner.Engine
                                     ' The shared Engine.GlobalDataLength is set to 0 before every
                                     ' Merge call, on both merge paths.
@@ -486,12 +484,12 @@ Partial Public Class MainForm
                                     Try
                                         ' Any existing file at the part path is removed first. A
                                         ' failed delete is ignored and Merge still runs.
-                                        If File.Exists(fileNamePresent) Then
-                                            File.Delete(fileNamePresent)
+                                        If File.Exists(partFileName) Then
+                                            File.Delete(partFileName)
                                         End If
                                     Catch ex As Exception
                                     End Try
-                                    engineOfWaveJoin.Merge(collectFiles.ToArray(), fileNamePresent)
+                                    engineOfWaveJoin.Merge(collectFiles.ToArray(), partFileName)
                                     collectFiles.Clear()
                                     length = 0
                                 End If
@@ -503,17 +501,17 @@ Partial Public Class MainForm
                         ' Otherwise they become the output file itself, so a small job yields one
                         ' file and no folder.
                         If collectFiles.Count > 0 Then
-                            presentCount += 1
-                            Dim nameOfMp3 As String
+                            partNumber += 1
+                            Dim leftoverFileName As String
                             If destinationFolderCreationStatus Then
-                                nameOfMp3 = Path.Combine(Path.GetDirectoryName(outputFile), Path.Combine(destinationFolder, Path.GetFileNameWithoutExtension(outputFile) + My.Resources.Strings.StringMainForm39 + presentCount.ToString() + Path.GetExtension(outputFile)))
+                                leftoverFileName = Path.Combine(Path.GetDirectoryName(outputFile), Path.Combine(destinationFolder, Path.GetFileNameWithoutExtension(outputFile) + My.Resources.Strings.StringMainForm39 + partNumber.ToString() + Path.GetExtension(outputFile)))
                             Else
-                                nameOfMp3 = outputFile
+                                leftoverFileName = outputFile
                             End If
-                            Me._outputFiles.Add(nameOfMp3)
+                            Me._outputFiles.Add(leftoverFileName)
                             Try
-                                If File.Exists(nameOfMp3) Then
-                                    File.Delete(nameOfMp3)
+                                If File.Exists(leftoverFileName) Then
+                                    File.Delete(leftoverFileName)
                                 End If
                             Catch ex As Exception
                             End Try
@@ -521,11 +519,11 @@ Partial Public Class MainForm
                             ' longer exists at its temp path afterwards.
                             If collectFiles.Count = 1 Then
 
-                                My.Computer.FileSystem.MoveFile(collectFiles(0), nameOfMp3)
+                                My.Computer.FileSystem.MoveFile(collectFiles(0), leftoverFileName)
                             Else
                                 Dim joiner As New Engine
                                 WaveFileJoiner.Engine.GlobalDataLength = 0
-                                joiner.Merge(collectFiles.ToArray(), nameOfMp3)
+                                joiner.Merge(collectFiles.ToArray(), leftoverFileName)
                             End If
                             collectFiles.Clear()
                         End If

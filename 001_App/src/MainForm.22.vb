@@ -42,10 +42,10 @@ Partial Public Class MainForm
             ' Each removal takes index 0, so the remaining entries shift down and removing index 0
             ' resourceCount times empties the list. For example, a count of 3 gives three removals
             ' at index 0. A count of 0 removes nothing.
-            Dim resourceCount As Integer = GetSpeechEngine().GetResourceCount(CType(19, ChantSpeechResource), 0)
+            Dim resourceCount As Integer = GetSpeechEngine().GetResourceCount(ChantSpeechResource.TTS_SESSION, 0)
             If resourceCount > 0 Then
                 For i As Integer = 0 To (resourceCount - 1)
-                    GetSpeechEngine().RemoveResource(CType(19, ChantSpeechResource), 0)
+                    GetSpeechEngine().RemoveResource(ChantSpeechResource.TTS_SESSION, 0)
                 Next
             End If
             If _resetVoiceOnError = True Then
@@ -54,18 +54,18 @@ Partial Public Class MainForm
             Me.Cursor = Cursors.Default
             ' Starts False and is set once below. It then drives both the _aborted copy and the
             ' cleanup-or-continue choice for conversions.
-            Dim mp3conversionCompleted As Boolean = False
+            Dim cancelled As Boolean = False
 
             txControlEditor.EditMode = TXTextControl.EditMode.ReadAndSelect
 
-            Me.GetSpeechEngine().RegisterCallback(CType(24, ChantCallback))
+            Me.GetSpeechEngine().RegisterCallback(ChantCallback.AudioStart)
 
             If Not testSpeak Then
                 OnDebugMessage(ResourceStrings.StringLookup.GetString(32182))
                 ' Not binds to start alone, so the flag is True only when start is False and
                 ' IsLicenseBlocked was False. For example, start False with IsLicenseBlocked True
                 ' gives False. IsLicenseBlocked is then cleared, so it affects only this one pass.
-                If Not start And IsLicenseBlocked = False Then mp3conversionCompleted = True Else mp3conversionCompleted = False
+                If Not start And IsLicenseBlocked = False Then cancelled = True Else cancelled = False
 
                 IsLicenseBlocked = False
 
@@ -76,7 +76,7 @@ Partial Public Class MainForm
                 End If
 
                 If speak = True Then
-                    _aborted = mp3conversionCompleted
+                    _aborted = cancelled
 
                     ' For an unregistered start, ScheduleFinish runs on a background STA thread
                     ' and the after-stop dialog thread is started right here. Otherwise
@@ -136,10 +136,10 @@ Partial Public Class MainForm
                             OnDebugMessage(ResourceStrings.StringLookup.GetString(32284))
                             mP3conversionComplete = False
                             ' More chunks remain only while IsLastChunk is False and the
-                            ' completion flag is False. BeginInvoke queues SpeakChunkSafely with
+                            ' cancel flag is False. BeginInvoke queues SpeakChunkSafely with
                             ' TextUpToSelection to run after this handler returns, rather than
                             ' nesting inside it.
-                            If IsLastChunk = False And mp3conversionCompleted = False Then
+                            If IsLastChunk = False And cancelled = False Then
                                 If speak = False Then
                                     _isIdle = True
                                     start = False
@@ -149,7 +149,7 @@ Partial Public Class MainForm
                             Else
                                 ' Final chunk: the run is marked done and the temporary audio
                                 ' path, when set, is recorded in TempFiles before FinishConversion
-                                ' receives the completion flag.
+                                ' receives the cancel flag.
                                 _isSpeaking = False
                                 _speakThread = Nothing
 
@@ -165,13 +165,13 @@ Partial Public Class MainForm
                                     TempFiles.Add(TempAudioPath)
                                 End If
 
-                                FinishConversion(mp3conversionCompleted)
+                                FinishConversion(cancelled)
 
-                                ' When the completion flag is set, voices are reloaded and the
+                                ' When the cancel flag is set, voices are reloaded and the
                                 ' output file, source file and output folder are deleted. Each
                                 ' deletion sits in its own Try, so a failure in one does not skip
                                 ' the others. The folder is deleted recursively.
-                                If mp3conversionCompleted = True Then
+                                If cancelled = True Then
                                     InitializeVoices()
                                     Try
                                         If System.IO.File.Exists(convertToFileName) Then
@@ -297,11 +297,11 @@ Partial Public Class MainForm
     ''' external process is started hidden. Its arguments are built from the path and a fresh temp
     ''' file name. The loop waits for that process, then deletes the temp file before the next pass.
     ''' </summary>
-    Private Sub DeleteFileWithRetry(b As String)
+    Private Sub DeleteFileWithRetry(filePath As String)
         For i As Integer = 0 To 10 Step 1
             Try
-                If File.Exists(b) Then
-                    File.Delete(b)
+                If File.Exists(filePath) Then
+                    File.Delete(filePath)
                 Else
                     Exit For
                 End If
@@ -311,8 +311,8 @@ Partial Public Class MainForm
                     Dim move As New System.Diagnostics.Process
                     Dim psi As New System.Diagnostics.ProcessStartInfo
                     psi.FileName = ResourceStrings.StringLookup.GetString(32446)
-                    Dim tempPdf As String = Path.GetTempFileName
-                    psi.Arguments = ResourceStrings.StringLookup.GetString(10760) & b & ResourceStrings.StringLookup.GetString(30668) & tempPdf & ResourceStrings.StringLookup.GetString(10760)
+                    Dim tempFile As String = Path.GetTempFileName
+                    psi.Arguments = ResourceStrings.StringLookup.GetString(10760) & filePath & ResourceStrings.StringLookup.GetString(30668) & tempFile & ResourceStrings.StringLookup.GetString(10760)
                     psi.UseShellExecute = False
                     psi.WindowStyle = ProcessWindowStyle.Hidden
                     psi.CreateNoWindow = True
@@ -322,8 +322,8 @@ Partial Public Class MainForm
                     move.WaitForExit()
 
                     Try
-                        If File.Exists(tempPdf) Then
-                            File.Delete(tempPdf)
+                        If File.Exists(tempFile) Then
+                            File.Delete(tempFile)
                         End If
                     Catch ex6 As Exception
 
@@ -339,7 +339,7 @@ Partial Public Class MainForm
     ''' Updates the label only while no run is active. It shows the current page number and the
     ''' total page count of the editor. Any exception leaves the previous label text as it was.
     ''' </summary>
-    Private Sub UpdatePageStatus(b As Object, c As System.EventArgs)
+    Private Sub UpdatePageStatus(sender As Object, e As System.EventArgs)
         Try
             If Me.start = False Then
                 Dim tXTextControlPageCollection As TXTextControl.PageCollection = txControlEditor.GetPages()
@@ -355,7 +355,7 @@ Partial Public Class MainForm
     ''' no voices, a True result from StopSpeakHotKey, the text limit, output settings, and
     ''' selection mode 2. The feature check comes last. Only then is selected text converted.
     ''' </summary>
-    Private Sub OnSpeakClick(b As Object, c As System.EventArgs) Handles cmnuConvertHighlightedTxt.Click
+    Private Sub OnSpeakClick(sender As Object, e As System.EventArgs) Handles cmnuConvertHighlightedTxt.Click
         If _isLoaded = False Then
             Return
         End If
@@ -378,8 +378,7 @@ Partial Public Class MainForm
                 Exit Sub
             End If
             _speakRequested = True
-            Dim moreThanOne As Integer = GetSelectionMode()
-            If moreThanOne = 2 Then
+            If GetSelectionMode() = DialogResult.Cancel Then
                 Exit Sub
             End If
             ' _speakRequested was set just above, so CanUseFeature is consulted on every click
@@ -400,7 +399,7 @@ Partial Public Class MainForm
     ''' While idle, a non-empty selection is highlighted and an empty one is ignored. During a run,
     ''' the user is asked to stop it instead, and No leaves the run going.
     ''' </summary>
-    Private Sub OnHighlightAreaClick(b As Object, c As System.EventArgs) Handles cmnuHighlightArea.Click
+    Private Sub OnHighlightAreaClick(sender As Object, e As System.EventArgs) Handles cmnuHighlightArea.Click
         If Me.start = False Then
             If txControlEditor.Selection.Length > 0 Then
                 HighlightSelection()
@@ -418,14 +417,13 @@ Partial Public Class MainForm
     ''' Builds the chunk list and starts speaking from chunk 0 with the heading and page index
     ''' reset. If BuildSpeechChunks yields no chunks, nothing is spoken.
     ''' </summary>
-    Private Sub OnRestartClick(b As Object, c As System.EventArgs) Handles cmnuSpeakHighlightedTxt.Click
+    Private Sub OnRestartClick(sender As Object, e As System.EventArgs) Handles cmnuSpeakHighlightedTxt.Click
         If cboSpeakingVoice.Items.Count = 0 Then
             ShowNoVoicesWarning()
             Exit Sub
         End If
         BuildSpeechChunks()
 
-        Dim pageAreaText As String = ""
         CurrentHeading = String.Empty
         If SpeechChunks.Count > 0 Then
             SelectedChunkIndex = 0
@@ -439,21 +437,21 @@ Partial Public Class MainForm
     ''' <summary>
     ''' The toolbar button forwards to OnToggleReadingClick with no sender or arguments.
     ''' </summary>
-    Private Sub OnPageSpeakClick(b As Object, c As System.EventArgs) Handles tstrpbReminders.Click
+    Private Sub OnPageSpeakClick(sender As Object, e As System.EventArgs) Handles tstrpbReminders.Click
         OnToggleReadingClick(Nothing, Nothing)
     End Sub
 
     ''' <summary>
     ''' The toolbar button toggles full-screen mode.
     ''' </summary>
-    Private Sub OnStopClick2(b As Object, c As System.EventArgs) Handles tstrpbFullScreen.Click
+    Private Sub OnStopClick2(sender As Object, e As System.EventArgs) Handles tstrpbFullScreen.Click
         ToggleFullScreen()
     End Sub
 
     ''' <summary>
     ''' The menu item shares the context-menu handler for speaking the selected text.
     ''' </summary>
-    Private Sub OnSpeakHighlightedTextMenuClick(b As Object, c As System.EventArgs) Handles mnuSpeakHighlightedText.Click
+    Private Sub OnSpeakHighlightedTextMenuClick(sender As Object, e As System.EventArgs) Handles mnuSpeakHighlightedText.Click
         OnRestartClick(Nothing, Nothing)
     End Sub
 
@@ -461,7 +459,7 @@ Partial Public Class MainForm
     ''' The menu item shares the context-menu handler for converting the selected text, including
     ''' all of its guards.
     ''' </summary>
-    Private Sub OnSpeakMenuClick(b As Object, c As System.EventArgs) Handles mnuConvertHighlightedText.Click
+    Private Sub OnSpeakMenuClick(sender As Object, e As System.EventArgs) Handles mnuConvertHighlightedText.Click
         OnSpeakClick(Nothing, Nothing)
     End Sub
 
@@ -470,7 +468,7 @@ Partial Public Class MainForm
     ''' The menu item shares the context-menu highlight handler, including the stop prompt during a
     ''' run.
     ''' </summary>
-    Private Sub OnSpeakSelectionMenuClick(b As Object, c As System.EventArgs) Handles mnuHighlightArea.Click
+    Private Sub OnSpeakSelectionMenuClick(sender As Object, e As System.EventArgs) Handles mnuHighlightArea.Click
         OnHighlightAreaClick(Nothing, Nothing)
     End Sub
 
@@ -478,10 +476,9 @@ Partial Public Class MainForm
     ''' Each time the menu opens, both selected-text items are enabled only when HasSsmlMarkup
     ''' returns True. During a run, their previous enabled state is left as it was.
     ''' </summary>
-    Private Sub UpdateHighlightMenuState(b As Object, c As System.EventArgs) Handles mnuSpeak.DropDownOpening
+    Private Sub UpdateHighlightMenuState(sender As Object, e As System.EventArgs) Handles mnuSpeak.DropDownOpening
         If Me.start = False Then
-            Dim IsHighlighted As Boolean = HasSsmlMarkup()
-            If IsHighlighted = True Then
+            If HasSsmlMarkup() = True Then
                 Me.mnuSpeakHighlightedText.Enabled = True
                 Me.mnuConvertHighlightedText.Enabled = True
             Else
@@ -496,7 +493,7 @@ Partial Public Class MainForm
     ''' the placeholder at the caret is selected instead. During a run, the same stop prompt as the
     ''' highlight handler is shown.
     ''' </summary>
-    Private Sub OnSpeakOrConvertSelection(b As Object, c As System.EventArgs) Handles cmnuRemoveHighlightArea.Click
+    Private Sub OnSpeakOrConvertSelection(sender As Object, e As System.EventArgs) Handles cmnuRemoveHighlightArea.Click
         If Me.start = False Then
             If txControlEditor.Selection.Length > 0 Then
                 RemoveHighlight(False)
@@ -515,7 +512,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' The main menu item reuses the context-menu handler with no sender or arguments.
     ''' </summary>
-    Private Sub OnSpeakOrConvertMenuClick(b As Object, c As System.EventArgs) Handles mnuRemoveHighlightArea.Click
+    Private Sub OnSpeakOrConvertMenuClick(sender As Object, e As System.EventArgs) Handles mnuRemoveHighlightArea.Click
         OnSpeakOrConvertSelection(Nothing, Nothing)
     End Sub
 
@@ -523,7 +520,7 @@ Partial Public Class MainForm
     ''' Only the items at positions 0, 2 and 4 get their text reset each time the tray menu opens.
     ''' The others are left untouched, so the menu must keep that order.
     ''' </summary>
-    Private Sub OnSystemTrayOpening(b As Object, c As System.ComponentModel.CancelEventArgs) Handles cmnuSystemTray.Opening
+    Private Sub OnSystemTrayOpening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles cmnuSystemTray.Opening
         cmnuSystemTray.Items.Item(0).Text = App.Resources2.Strings2.Message215()
         cmnuSystemTray.Items.Item(2).Text = App.Resources2.Strings2.Message217()
         cmnuSystemTray.Items.Item(4).Text = App.Resources2.Strings2.Message216()
@@ -535,7 +532,7 @@ Partial Public Class MainForm
     ''' OnItemChecked keeps that image in sync. Any other column sorts the list and moves the header
     ''' sort icon.
     ''' </summary>
-    Private Sub OnColumnClick(b As Object, c As System.Windows.Forms.ColumnClickEventArgs) Handles lvwOpenedFileList.ColumnClick
+    Private Sub OnColumnClick(sender As Object, e As System.Windows.Forms.ColumnClickEventArgs) Handles lvwOpenedFileList.ColumnClick
         If start = False Then
             GetCurrentToolButton().Enabled = False
 
@@ -545,7 +542,7 @@ Partial Public Class MainForm
             Exit Sub
         End If
 
-        If c.Column = 0 Then
+        If e.Column = 0 Then
             ' Image 0 means all items are checked. A click then unchecks every item and shows
             ' image 1. Otherwise every item is checked and image 0 is shown.
             If lvwOpenedFileList.Columns.Item(0).ImageIndex = 0 Then
@@ -565,7 +562,7 @@ Partial Public Class MainForm
                     Exit Sub
                 End If
 
-                _clickedColumn = lvwOpenedFileList.Columns.Item(c.Column)
+                _clickedColumn = lvwOpenedFileList.Columns.Item(e.Column)
 
                 ' With no previous sort column, the direction is ascending. Clicking the same
                 ' column again flips the direction, and a different column starts ascending. For
@@ -593,22 +590,22 @@ Partial Public Class MainForm
                 _sortColumn = _clickedColumn
 
                 If _sortDirection = SortOrder.Ascending Then
-                    If Not c.Column = 0 Then
+                    If Not e.Column = 0 Then
                         _sortColumnInfo = AssignSortIcon(2, 0)
-                        Win32Items.SendMessage(lvwOpenedFileList.Handle.ToInt32, 4122, c.Column, _sortColumnInfo)
+                        Win32Items.SendMessage(lvwOpenedFileList.Handle.ToInt32, 4122, e.Column, _sortColumnInfo)
                     End If
                     _sortDescending = False
                 Else
                     _sortDescending = True
-                    If Not c.Column = 0 Then
+                    If Not e.Column = 0 Then
                         _sortColumnInfo = AssignSortIcon(3, 0)
-                        Win32Items.SendMessage(lvwOpenedFileList.Handle.ToInt32, 4122, c.Column, _sortColumnInfo)
+                        Win32Items.SendMessage(lvwOpenedFileList.Handle.ToInt32, 4122, e.Column, _sortColumnInfo)
                     End If
                 End If
 
                 ' A new comparer carries the column and direction, and assigning it before Sort
                 ' determines the order used.
-                lvwOpenedFileList.ListViewItemSorter = New ListViewItemComparer(c.Column, _sortDirection)
+                lvwOpenedFileList.ListViewItemSorter = New ListViewItemComparer(e.Column, _sortDirection)
 
                 lvwOpenedFileList.Sort()
                 lvwOpenedFileList.Refresh()
@@ -624,7 +621,7 @@ Partial Public Class MainForm
     ''' of 0) also shows image 0. The selected-files menu items are enabled whenever at least one
     ''' item is checked.
     ''' </summary>
-    Private Sub OnItemChecked(b As Object, c As System.Windows.Forms.ItemCheckedEventArgs) Handles lvwOpenedFileList.ItemChecked
+    Private Sub OnItemChecked(sender As Object, e As System.Windows.Forms.ItemCheckedEventArgs) Handles lvwOpenedFileList.ItemChecked
         If start = True Then Exit Sub
         If lvwOpenedFileList.CheckedItems.Count = lvwOpenedFileList.Items.Count Then
             lvwOpenedFileList.Columns.Item(0).ImageIndex = 0
@@ -646,7 +643,7 @@ Partial Public Class MainForm
     ''' doNotAskStopProcess is set, in which case actionStopProcess decides. A paused run asks
     ''' again, and any run not marked stopped by the end keeps the old check state.
     ''' </summary>
-    Private Sub OnItemCheck(b As Object, c As System.Windows.Forms.ItemCheckEventArgs) Handles lvwOpenedFileList.ItemCheck
+    Private Sub OnItemCheck(sender As Object, e As System.Windows.Forms.ItemCheckEventArgs) Handles lvwOpenedFileList.ItemCheck
         Try
             If start = True Then
                 If start = True Or pause = 1 Then
@@ -666,13 +663,13 @@ Partial Public Class MainForm
                                 ' thread. SelectItemAt then marshals back with Invoke, so the
                                 ' selection runs on the UI thread once it is free. An index of -1
                                 ' skips this.
-                                Dim allocateS As Integer = GetSelectedItemIndex()
-                                If allocateS <> -1 Then
-                                    Dim allocateT As New Thread(AddressOf SelectItemAt)
-                                    allocateT.IsBackground = True
-                                    allocateT.Start(allocateS)
+                                Dim selectedIndex As Integer = GetSelectedItemIndex()
+                                If selectedIndex <> -1 Then
+                                    Dim selectThread As New Thread(AddressOf SelectItemAt)
+                                    selectThread.IsBackground = True
+                                    selectThread.Start(selectedIndex)
                                 End If
-                                c.NewValue = c.CurrentValue
+                                e.NewValue = e.CurrentValue
                                 Exit Sub
                             End If
                             Me.SetFileDialogOpacity(1)
@@ -680,7 +677,7 @@ Partial Public Class MainForm
                             If settings.actionStopProcess = True Then
                                 StopConversion(False)
                             Else
-                                c.NewValue = c.CurrentValue
+                                e.NewValue = e.CurrentValue
                                 Exit Sub
                             End If
                         End If
@@ -691,7 +688,7 @@ Partial Public Class MainForm
                     RestoreMinimizedWindow()
                     If (ShowMessageBox(App.Resources2.Strings2.Message107(), App.Resources2.Strings2.Message182(), MessageBoxButtons.YesNo, System.Windows.Forms.MessageBoxIcon.Question, System.Windows.Forms.MessageBoxDefaultButton.Button1) = System.Windows.Forms.DialogResult.No) Then
                         FocusEditorAtStart()
-                        c.NewValue = c.CurrentValue
+                        e.NewValue = e.CurrentValue
                         Exit Sub
                     Else
                         StopConversion(False)
@@ -703,7 +700,7 @@ Partial Public Class MainForm
                 ' after the prompts above.
                 If start = True Then
                     If stopped = False Then
-                        c.NewValue = c.CurrentValue
+                        e.NewValue = e.CurrentValue
                         Exit Sub
                     End If
                 End If
@@ -715,8 +712,8 @@ Partial Public Class MainForm
     ''' <summary>
     ''' The Delete key closes the current document.
     ''' </summary>
-    Private Sub OnFileListKeyDown(b As Object, c As System.Windows.Forms.KeyEventArgs) Handles lvwOpenedFileList.KeyDown
-        If c.KeyCode = System.Windows.Forms.Keys.Delete Then
+    Private Sub OnFileListKeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles lvwOpenedFileList.KeyDown
+        If e.KeyCode = System.Windows.Forms.Keys.Delete Then
             CloseDocument()
         End If
     End Sub
@@ -726,28 +723,28 @@ Partial Public Class MainForm
     ''' under the pointer. The file is then opened from an Application.Idle callback rather than
     ''' inside this mouse event.
     ''' </summary>
-    Private Sub OnFileListMouseUp(b As Object, c As System.Windows.Forms.MouseEventArgs) Handles lvwOpenedFileList.MouseUp
-        If c.Button = System.Windows.Forms.MouseButtons.Right Then Exit Sub
+    Private Sub OnFileListMouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles lvwOpenedFileList.MouseUp
+        If e.Button = System.Windows.Forms.MouseButtons.Right Then Exit Sub
         If start = True Or pause = 1 Then Exit Sub
         If lvwOpenedFileList.Items.Count > 0 And lvwOpenedFileList.SelectedItems.Count > 0 Then
-            Dim p As Point = lvwOpenedFileList.PointToClient(New Point(c.X, c.Y))
-            Dim itx As ListViewItem = lvwOpenedFileList.GetItemAt(c.X, c.Y)
-            If Not IsNothing(itx) Then
+            Dim p As Point = lvwOpenedFileList.PointToClient(New Point(e.X, e.Y))
+            Dim clickedItem As ListViewItem = lvwOpenedFileList.GetItemAt(e.X, e.Y)
+            If Not IsNothing(clickedItem) Then
                 QueueIdleHandler(Me.lvwOpenedFileList, Nothing)
             End If
         End If
     End Sub
 
     ''' <summary>
-    ''' Marshals to the UI thread when needed. b must be an index that converts to Integer and lies
+    ''' Marshals to the UI thread when needed. index must be a value that converts to Integer and lies
     ''' within the list. _selectionLocked is True only while the selection is set.
     ''' </summary>
-    Private Sub SelectItemAt(b As Object)
+    Private Sub SelectItemAt(index As Object)
         If Me.InvokeRequired Then
-            Me.Invoke(New LanguageChangedHandler(AddressOf SelectItemAt), New Object() {b})
+            Me.Invoke(New LanguageChangedHandler(AddressOf SelectItemAt), New Object() {index})
         Else
             _selectionLocked = True
-            lvwOpenedFileList.Items.Item(CInt(b)).Selected = True
+            lvwOpenedFileList.Items.Item(CInt(index)).Selected = True
             _selectionLocked = False
         End If
     End Sub
@@ -756,7 +753,7 @@ Partial Public Class MainForm
     ''' The flag stops duplicate subscriptions, so several mouse-ups before the next idle still open
     ''' the file only once.
     ''' </summary>
-    Private Sub QueueIdleHandler(b As Object, c As System.EventArgs) Handles lvwOpenedFileList.SelectedIndexChanged
+    Private Sub QueueIdleHandler(sender As Object, e As System.EventArgs) Handles lvwOpenedFileList.SelectedIndexChanged
         If _idleHandlerRegistered = False Then
             _idleHandlerRegistered = True
             AddHandler Application.Idle, AddressOf OnApplicationIdle
@@ -767,7 +764,7 @@ Partial Public Class MainForm
     ''' The handler unsubscribes itself and clears the flag before opening the file, so each queued
     ''' request fires exactly once and a later click can queue again.
     ''' </summary>
-    Private Sub OnApplicationIdle(b As Object, c As System.EventArgs)
+    Private Sub OnApplicationIdle(sender As Object, e As System.EventArgs)
         _idleHandlerRegistered = False
         RemoveHandler Application.Idle, AddressOf OnApplicationIdle
         OpenSelectedFile()

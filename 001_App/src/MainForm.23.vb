@@ -36,15 +36,14 @@ Partial Public Class MainForm
                     Exit Sub
                 End If
             End If
-            Dim formerError As Boolean = False
-            Dim x = CType(lvwOpenedFileList.SelectedItems(0).Tag, DataStore)
-            Dim sourceFile As String = x.SourceFile
-            Dim tmpFile As String = ""
-            ' OpenedFileName is updated before any prompt. The previous name is kept in tmpFile so
+            Dim loadFailed As Boolean = False
+            Dim sourceFile As String = CType(lvwOpenedFileList.SelectedItems(0).Tag, DataStore).SourceFile
+            Dim previousFile As String = ""
+            ' OpenedFileName is updated before any prompt. The previous name is kept in previousFile so
             ' the cancel branches can restore it.
-            tmpFile = AppState.SpeechSession.OpenedFileName
+            previousFile = AppState.SpeechSession.OpenedFileName
             AppState.SpeechSession.OpenedFileName = sourceFile
-            Dim keepInBackground As Boolean = False
+            Dim stopConfirmed As Boolean = False
             ' Or evaluates both operands. With confirmation enabled and speaking (start) or pause
             ' = 1, one of three things happens: a dialog asks, the file is stopped automatically,
             ' or the switch is refused silently.
@@ -58,21 +57,21 @@ Partial Public Class MainForm
                         StopConversion(False)
                         ' Marks that the switch followed a confirmed stop. At the end
                         ' SelectOpenedFile is used instead of HighlightOpenedFile.
-                        keepInBackground = True
+                        stopConfirmed = True
                     Else
                         SetFileDialogOpacity(1)
                         FocusEditorAtStart()
-                        Dim tmp As Integer
+                        Dim shownIndex As Integer
                         ' On decline, SelectItemAt runs on a background thread with the index from
                         ' GetNewFileIndex. OpenedFileName is restored only when that index is not
                         ' -1.
-                        tmp = GetNewFileIndex()
-                        If tmp <> -1 Then
-                            Dim t As Thread
-                            t = New Thread(AddressOf SelectItemAt)
-                            t.IsBackground = True
-                            t.Start(tmp)
-                            AppState.SpeechSession.OpenedFileName = tmpFile
+                        shownIndex = GetNewFileIndex()
+                        If shownIndex <> -1 Then
+                            Dim selectThread As Thread
+                            selectThread = New Thread(AddressOf SelectItemAt)
+                            selectThread.IsBackground = True
+                            selectThread.Start(shownIndex)
+                            AppState.SpeechSession.OpenedFileName = previousFile
                         End If
                         Exit Sub
                     End If
@@ -81,7 +80,7 @@ Partial Public Class MainForm
                     StopConversion(False)
 
                 Else
-                    AppState.SpeechSession.OpenedFileName = tmpFile
+                    AppState.SpeechSession.OpenedFileName = previousFile
                     Exit Sub
                 End If
             End If
@@ -94,7 +93,7 @@ Partial Public Class MainForm
 
                 If ShowMessageBox(Strings2.Message107(), Strings2.Message182(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = DialogResult.No Then
                     FocusEditorAtStart()
-                    AppState.SpeechSession.OpenedFileName = tmpFile
+                    AppState.SpeechSession.OpenedFileName = previousFile
                     Exit Sub
                 Else
                     StopConversion(False)
@@ -105,7 +104,7 @@ Partial Public Class MainForm
 
             ' The switch is refused while processing is still running and not marked stopped.
             If start AndAlso stopped = False Then
-                AppState.SpeechSession.OpenedFileName = tmpFile
+                AppState.SpeechSession.OpenedFileName = previousFile
                 Exit Sub
             End If
 
@@ -114,14 +113,14 @@ Partial Public Class MainForm
             If lvwOpenedFileList.Items.Count <> 0 And _convertPending = False Then
                 If GetReaderPlayingOrPausedOrStopped() = 2 Then
                     FocusEditorAtStart()
-                    Dim tmp As Integer
-                    tmp = GetNewFileIndex()
-                    If tmp <> -1 Then
-                        Dim t As Thread
-                        t = New Thread(AddressOf SelectItemAt)
-                        t.IsBackground = True
-                        t.Start(tmp)
-                        AppState.SpeechSession.OpenedFileName = tmpFile
+                    Dim shownIndex As Integer
+                    shownIndex = GetNewFileIndex()
+                    If shownIndex <> -1 Then
+                        Dim selectThread As Thread
+                        selectThread = New Thread(AddressOf SelectItemAt)
+                        selectThread.IsBackground = True
+                        selectThread.Start(shownIndex)
+                        AppState.SpeechSession.OpenedFileName = previousFile
                     End If
                     Exit Sub
                 End If
@@ -142,22 +141,16 @@ Partial Public Class MainForm
                     End Try
                 End If
                 If File.Exists(sourceFile) = True Then
-                    ' The new instance is replaced at once. data ends up as the selected item's
-                    ' tag, and its password is used for PDFs.
-                    Dim data As New DataStore
-                    Dim element As DataStore
-                    With lvwOpenedFileList.SelectedItems(0)
-                        element = CType(.Tag, DataStore)
-                    End With
-                    data = element
+                    ' data is the selected item's tag, and its password is used for PDFs.
+                    Dim data As DataStore = CType(lvwOpenedFileList.SelectedItems(0).Tag, DataStore)
 
 
                     ShowStatusText(Strings2.Message176() & " " & sourceFile)
                     Me.Refresh()
 
-                    ' tmpFile is reused here. From this point it holds the previous editor path,
+                    ' previousFile is reused here. From this point it holds the previous editor path,
                     ' not the previous OpenedFileName.
-                    tmpFile = _currentFilePath
+                    previousFile = _currentFilePath
                     _currentFilePath = sourceFile
 
                     ' Undo is cleared, and the settings font and black colour are applied, both
@@ -171,26 +164,26 @@ Partial Public Class MainForm
                     txControlEditor.ClearUndo()
                     Console.WriteLine(sourceFile)
                     ' GetMIMEType is called again for each branch, and every comparison ignores
-                    ' case. A plain-text read failure sets formerError instead of raising.
+                    ' case. A plain-text read failure sets loadFailed instead of raising.
                     If GetMIMEType(sourceFile).Equals("text/plain", StringComparison.CurrentCultureIgnoreCase) Then
                         Try
                             txControlEditor.Text = File.ReadAllText(sourceFile)
                         Catch ex As Exception
-                            formerError = True
+                            loadFailed = True
                         End Try
                     ElseIf GetMIMEType(sourceFile).Equals("application/msword", StringComparison.CurrentCultureIgnoreCase) Then
                         Try
-                            ' A false result from LoadDocument, or an exception, sets formerError.
+                            ' A false result from LoadDocument, or an exception, sets loadFailed.
                             If LoadDocument(sourceFile, "application/msword") = False Then
-                                formerError = True
+                                loadFailed = True
                             End If
                         Catch ex As Exception
-                            formerError = True
+                            loadFailed = True
 
                         End Try
 
                     ElseIf GetMIMEType(sourceFile).Equals("application/vnd.openxmlformats-officedocument.wordprocessingml.template", StringComparison.CurrentCultureIgnoreCase) Or GetMIMEType(sourceFile).Equals("application/vnd.openxmlformats-officedocument.wordprocessingml.document", StringComparison.CurrentCultureIgnoreCase) Then
-                        If LoadDocument(sourceFile, GetMIMEType(sourceFile)) = False Then formerError = True
+                        If LoadDocument(sourceFile, GetMIMEType(sourceFile)) = False Then loadFailed = True
                     ElseIf GetMIMEType(sourceFile).Equals("application/xml", StringComparison.CurrentCultureIgnoreCase) Then
                         LoadWebPageText(sourceFile)
                     Else
@@ -202,14 +195,14 @@ Partial Public Class MainForm
                             If LoadFile(sourceFile, "RichTextFormat", Nothing) Then
 
                             Else
-                                formerError = True
+                                loadFailed = True
                                 Exit Try
                             End If
                         ElseIf GetMIMEType(sourceFile).Equals("text/html", StringComparison.CurrentCultureIgnoreCase) Then
                             If LoadFile(sourceFile, "HTMLFormat", Nothing) Then
 
                             Else
-                                formerError = True
+                                loadFailed = True
                                 Exit Try
                             End If
                         ElseIf GetMIMEType(sourceFile).Equals("application/pdf", StringComparison.CurrentCultureIgnoreCase) Then
@@ -218,13 +211,13 @@ Partial Public Class MainForm
                             ' Nothing. Otherwise the PDF is converted without one.
                             If data.password IsNot Nothing Then
                                 If ConvertPdfToText(sourceFile, True, data.password) = False Then
-                                    formerError = True
+                                    loadFailed = True
                                     Me.Cursor = Cursors.Default
                                     Exit Try
                                 End If
                             Else
                                 If ConvertPdfToText(sourceFile, False, Nothing) = False Then
-                                    formerError = True
+                                    loadFailed = True
                                     Me.Cursor = Cursors.Default
                                     Exit Try
                                 End If
@@ -279,11 +272,11 @@ Partial Public Class MainForm
             If _confirmStopOnCheck Then ShowStatusText(Strings2.Message178())
             ' After a confirmed stop, SelectOpenedFile receives both the previous and new paths,
             ' and the suppression flag is cleared afterwards.
-            If keepInBackground Then
-                SelectOpenedFile(tmpFile, _currentFilePath)
+            If stopConfirmed Then
+                SelectOpenedFile(previousFile, _currentFilePath)
                 _isSelectionChanging = False
             Else
-                HighlightOpenedFile(tmpFile)
+                HighlightOpenedFile(previousFile)
             End If
             RemoveInactivePlaceholder()
 
@@ -296,7 +289,7 @@ Partial Public Class MainForm
     ''' Any column resize snaps column 0 back to exactly 40 pixels. The condition is simply width
     ''' not equal to 40.
     ''' </summary>
-    Private Sub OnColumnWidthChanged(ByVal b As System.Object, ByVal c As System.Windows.Forms.ColumnWidthChangedEventArgs) Handles lvwOpenedFileList.ColumnWidthChanged
+    Private Sub OnColumnWidthChanged(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnWidthChangedEventArgs) Handles lvwOpenedFileList.ColumnWidthChanged
         Try
             If lvwOpenedFileList.Columns(0).Width > 40 Or lvwOpenedFileList.Columns(0).Width < 40 Then
                 lvwOpenedFileList.Columns(0).Width = 40
@@ -309,7 +302,7 @@ Partial Public Class MainForm
     ''' On OS major version 6 or later the list gets the Explorer visual theme and an extra window
     ''' message. Older systems are left as they are, and failures are ignored.
     ''' </summary>
-    Private Sub ApplyListViewTheme(ByVal b As System.Object, ByVal c As System.EventArgs) Handles lvwOpenedFileList.HandleCreated
+    Private Sub ApplyListViewTheme(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvwOpenedFileList.HandleCreated
         Try
             If Environment.OSVersion.Version.Major >= 6 Then
                 NativeMethods.Win32.SetWindowTheme(lvwOpenedFileList.Handle, "Explorer", Nothing)
@@ -324,9 +317,9 @@ Partial Public Class MainForm
     ''' runs on the UI thread after the drop event returns. A drop without file data throws inside
     ''' the Try and is ignored.
     ''' </summary>
-    Private Sub OnFileDragDrop(ByVal b As System.Object, ByVal c As System.Windows.Forms.DragEventArgs) Handles lvwOpenedFileList.DragDrop
+    Private Sub OnFileDragDrop(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lvwOpenedFileList.DragDrop
         Try
-            Dim AllFiles As String() = CType(c.Data.GetData(DataFormats.FileDrop), String())
+            Dim AllFiles As String() = CType(e.Data.GetData(DataFormats.FileDrop), String())
             Dim listOfFiles As New List(Of String)()
             listOfFiles.AddRange(AllFiles)
             _openingDroppedFiles = True
@@ -336,28 +329,28 @@ Partial Public Class MainForm
 
         End Try
     End Sub
-    Private Sub OnFileDragEnter(ByVal b As System.Object, ByVal c As System.Windows.Forms.DragEventArgs) Handles lvwOpenedFileList.DragEnter
+    Private Sub OnFileDragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lvwOpenedFileList.DragEnter
         Try
             ' Only file drops get the Move effect. Other data leaves the effect as it was.
-            If (c.Data.GetDataPresent(DataFormats.FileDrop)) Then
-                c.Effect = DragDropEffects.Move
+            If (e.Data.GetDataPresent(DataFormats.FileDrop)) Then
+                e.Effect = DragDropEffects.Move
             End If
         Catch ex As Exception
 
         End Try
     End Sub
-    Private Sub OnHelpLinkClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles tstrpbUpgrade.Click
+    Private Sub OnHelpLinkClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tstrpbUpgrade.Click
         Try
             OpenLink(Strings2.Message227())
         Catch ex As Exception
 
         End Try
     End Sub
-    Private Sub OnCloseClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles tstrpbActivate.Click
+    Private Sub OnCloseClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tstrpbActivate.Click
         ' Forwards to OnEnterSerialNumberClick with no sender or arguments.
         OnEnterSerialNumberClick(Nothing, Nothing)
     End Sub
-    Private Sub OnExitClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles mnuExit.Click
+    Private Sub OnExitClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExit.Click
         TimerCheckClipboard.Enabled = False
         ' Management tasks are checked only when idle. If they return False, the exit is
         ' cancelled. While speaking or pause = 1, the app exits directly.
@@ -367,11 +360,11 @@ Partial Public Class MainForm
         End If
         ExitCode(False, True)
     End Sub
-    Private Sub OnNewClick(ByVal b As System.Object, ByVal c As System.EventArgs)
+    Private Sub OnNewClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If _isLoaded = False Then Exit Sub
         OpenDocumentTab(False, Nothing)
     End Sub
-    Private Sub OnOpenClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles tstrpbOpen.Click
+    Private Sub OnOpenClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tstrpbOpen.Click
         If _isLoaded = False Then Exit Sub
         ' When idle, clipboard polling stops. While running, the session is told not to check for
         ' changes instead.
@@ -382,26 +375,26 @@ Partial Public Class MainForm
         End If
         OpenFile()
     End Sub
-    Private Sub OnSaveClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles tstrpbSave.Click
+    Private Sub OnSaveClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tstrpbSave.Click
         If _isLoaded = False Then Exit Sub
         ' Despite the handler name, this calls HandleStartStop.
         HandleStartStop()
     End Sub
-    Private Sub OnCutClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles cmnuCut.Click
+    Private Sub OnCutClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuCut.Click
         Try
             txControlEditor.Cut()
         Catch ex As Exception
 
         End Try
     End Sub
-    Private Sub OnCopyClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles cmnuCopy.Click
+    Private Sub OnCopyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuCopy.Click
         Try
             txControlEditor.Copy()
         Catch ex As Exception
 
         End Try
     End Sub
-    Private Sub OnPasteClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles cmnuPaste.Click
+    Private Sub OnPasteClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuPaste.Click
         ' Focus is forced onto the editor first so the paste goes there. An image on the clipboard
         ' takes the PasteImage path.
         If Not txControlEditor.Focused Then txControlEditor.Focus()
@@ -418,12 +411,12 @@ Partial Public Class MainForm
             If Clipboard.ContainsText Then txControlEditor.Selection.Text = Clipboard.GetText
         End Try
     End Sub
-    Private Sub OnPrintClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles cmnuDelete.Click
+    Private Sub OnPrintClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuDelete.Click
         ' Clears the editor via ClearEditor. The context-menu version has no _isLoaded guard,
         ' unlike the main-menu one.
         ClearEditor()
     End Sub
-    Private Sub OnCutEnabledClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles mnuCut.Click
+    Private Sub OnCutEnabledClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCut.Click
         Try
             ' The main-menu edit commands check _isLoaded; their context-menu counterparts above
             ' do not.
@@ -433,7 +426,7 @@ Partial Public Class MainForm
 
         End Try
     End Sub
-    Private Sub OnCopyEnabledClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles mnuCopy.Click
+    Private Sub OnCopyEnabledClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCopy.Click
         Try
             If _isLoaded = False Then Exit Sub
             txControlEditor.Copy()
@@ -441,7 +434,7 @@ Partial Public Class MainForm
 
         End Try
     End Sub
-    Private Sub OnPasteEnabledClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles mnuPaste.Click
+    Private Sub OnPasteEnabledClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPaste.Click
         If _isLoaded = False Then Exit Sub
         If Not txControlEditor.Focused Then txControlEditor.Focus()
         Try
@@ -455,19 +448,19 @@ Partial Public Class MainForm
             If Clipboard.ContainsText Then txControlEditor.Selection.Text = Clipboard.GetText
         End Try
     End Sub
-    Private Sub OnPrintPreviewClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles mnuDelete.Click
+    Private Sub OnPrintPreviewClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDelete.Click
         ClearEditor()
     End Sub
-    Private Sub OnSelectAllClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles mnuSelectAll.Click
+    Private Sub OnSelectAllClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSelectAll.Click
         If _isLoaded = False Then Exit Sub
         If txControlEditor.Focused = False Then txControlEditor.Focus()
         txControlEditor.SelectAll()
     End Sub
-    Private Sub OnSelectAllEditorClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles cmnuSelectAll.Click
+    Private Sub OnSelectAllEditorClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuSelectAll.Click
         If txControlEditor.Focused = False Then txControlEditor.Focus()
         txControlEditor.SelectAll()
     End Sub
-    Private Sub OnFindClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles mnuSearch.Click
+    Private Sub OnFindClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSearch.Click
         Try
             If _isLoaded = False Then Exit Sub
             ' When idle, a non-modal FindReplace in mode 0 opens unless HasBlockingDialogOpen
@@ -489,7 +482,7 @@ Partial Public Class MainForm
 
         End Try
     End Sub
-    Private Sub OnReplaceClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles mnuReplace.Click
+    Private Sub OnReplaceClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuReplace.Click
         Try
             If _isLoaded = False Then Exit Sub
             If start = False Then
@@ -509,39 +502,39 @@ Partial Public Class MainForm
 
         End Try
     End Sub
-    Private Sub OnCloseFileClick(ByVal b As System.Object, ByVal c As System.EventArgs)
+    Private Sub OnCloseFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' Routes to SaveDocumentAs.
         SaveDocumentAs()
     End Sub
-    Private Sub OnSettingsClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles tstrpPause.Click
+    Private Sub OnSettingsClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tstrpPause.Click
         If _isLoaded = False Then Exit Sub
         ' The toolbar pause button toggles the pause state through TogglePause.
         TogglePause()
     End Sub
-    Private Sub OnStartClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles tstrpbStop.Click
+    Private Sub OnStartClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tstrpbStop.Click
         If _isLoaded = False Then Exit Sub
 
         ' The stop button calls StopConversion with True. The file-switch paths above pass False.
         StopConversion(True)
     End Sub
-    Private Sub OnStopClick3(ByVal b As System.Object, ByVal c As System.EventArgs) Handles tstrpbConvertToAudio.Click
+    Private Sub OnStopClick3(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tstrpbConvertToAudio.Click
         If _isLoaded = False Then Exit Sub
         ' The abort flag is reset before each new page conversion so an earlier abort does not
         ' carry over.
         _batchAborted = False
         SpeakPageText()
     End Sub
-    Private Sub OnPauseClick(ByVal b As System.Object, ByVal c As System.EventArgs)
+    Private Sub OnPauseClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If _isLoaded = False Then Exit Sub
         ' Starts speech through BeginSpeaking, guarded by _isLoaded.
         BeginSpeaking()
     End Sub
-    Private Sub OnRefreshClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles mnuSpeakFromCursor.Click
+    Private Sub OnRefreshClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSpeakFromCursor.Click
         ' The menu and context-menu "speak from cursor" entries both call SpeakCurrentPosition, and neither
         ' checks _isLoaded.
         SpeakCurrentPosition()
     End Sub
-    Private Sub OnRefreshTick3(ByVal b As System.Object, ByVal c As System.EventArgs) Handles cmnuSpeakCursor.Click
+    Private Sub OnRefreshTick3(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuSpeakCursor.Click
         SpeakCurrentPosition()
     End Sub
 End Class

@@ -44,7 +44,6 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub SpeakFromStart(ByVal sender As Object, ByVal e As EventArgs) Handles mnuConvertCurrentFile.Click
         If _isLoaded = False Then Return
-        Dim saveResult As Integer
         If InvokeRequired Then
             Invoke(New ClickHandler(AddressOf SpeakFromStart), New Object() {Nothing, Nothing})
             Return
@@ -63,8 +62,7 @@ Partial Public Class MainForm
 
         _speakRequested = True
         ' A result of 2 cancels. Any other value lets the conversion continue.
-        saveResult = CheckSaveFormat()
-        If saveResult = 2 Then Return
+        If CheckSaveFormat() = DialogResult.Cancel Then Return
         If _speakRequested AndAlso Not CanUseFeature() Then Return
         ' Both flags are cleared so ConvertText starts a fresh run rather than inheriting an
         ' earlier abort or resume state.
@@ -138,7 +136,7 @@ Partial Public Class MainForm
 
                     ' Example: for the name Intro, the marker is the first lookup string + "Intro"
                     ' + the second. GoToBookmark later searches for that exact concatenation.
-                    If GetFileFormatSettings().GetNumberProperty(CType(12, ChantNumberProperty)) = 7 Then
+                    If GetFileFormatSettings().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7 Then
 
                         ' When text is selected, the marker is written through the control's
                         ' default property with an empty key. Otherwise it is assigned to
@@ -198,7 +196,7 @@ Partial Public Class MainForm
             If bookmarkList.Count = 0 Then
                 ' With an empty list, a False result from HasBokmark ends the command silently.
                 ' Otherwise the user is offered to add a bookmark.
-                If HasBokmark(txControlEditor.Text, GetFileFormatSettings().GetNumberProperty(CType(12, ChantNumberProperty))) = False Then Return
+                If HasBokmark(txControlEditor.Text, GetFileFormatSettings().GetNumberProperty(ChantNumberProperty.EngineInUse)) = False Then Return
                 If ShowMessageBox(Strings2.Message134(), Strings2.Message104(), MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1) = DialogResult.Yes Then
                     AddBookmark(Nothing, Nothing)
                 End If
@@ -215,7 +213,7 @@ Partial Public Class MainForm
                     'Bug 4727 - bookmark should contains <<My bookmark 2>> bookmark text if there is a bookmark with longer name existed in the same document. [START]
                     If String.IsNullOrEmpty(goto_bookmark) = False And CheckBookMarkAvailable(goto_bookmark) Then
 
-                        If GetFileFormatSettings().GetNumberProperty(CType(12, ChantNumberProperty)) = 7 Then
+                        If GetFileFormatSettings().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7 Then
                             ' The position is found in the text after ReplaceDoubleNewline and
                             ' passed straight to Select. Example: if "Hello " precedes the marker,
                             ' index 6 is selected for the marker's full length.
@@ -280,7 +278,7 @@ Partial Public Class MainForm
 
         If Not start Then
             _speakRequested = True
-            If CheckSaveFormat() = 2 Then Return
+            If CheckSaveFormat() = DialogResult.Cancel Then Return
             If _speakRequested AndAlso Not CanUseFeature() Then Return
             RemovePlaceholderAndSelectFirst()
             SegmentCount = 0
@@ -322,7 +320,7 @@ Partial Public Class MainForm
 
             If Not start Then
                 _speakRequested = True
-                If CheckSaveFormat() = 2 Then Return
+                If CheckSaveFormat() = DialogResult.Cancel Then Return
                 If _speakRequested AndAlso Not CanUseFeature() Then Return
                 RemovePlaceholderAndSelectFirst()
                 SegmentCount = 0
@@ -479,15 +477,15 @@ Partial Public Class MainForm
         Try
             Dim files() As String = CType(e.Data.GetData(DataFormats.FileDrop), String())
 
-            Dim Filepath As New List(Of String)
+            Dim filePaths As New List(Of String)
 
-            Filepath.AddRange(files)
+            filePaths.AddRange(files)
 
             _openingDroppedFiles = True
 
             Dim openHandler As New OpenFileDelegate(AddressOf OpenFile)
 
-            Me.BeginInvoke(openHandler, New Object() {Filepath})
+            Me.BeginInvoke(openHandler, New Object() {filePaths})
         Catch ex As Exception
 
         End Try
@@ -658,31 +656,30 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Converts seconds to milliseconds and inserts prefix + value + suffix. The prefix/suffix pair
-    ''' depends on property 12 equaling 7. Example: 0.75 gives 750 and 1 gives 1000. The parameter
-    ''' hides the pause field inside this method.
+    ''' depends on property 12 equaling 7. Example: 0.75 gives 750 and 1 gives 1000.
     ''' </summary>
-    Private Sub InsertPause(ByVal pause As Double)
+    Private Sub InsertPause(ByVal seconds As Double)
 
         If start = False Then
 
-            Dim tmpInsert As Boolean
-            Dim Sectr As String
+            Dim atCaret As Boolean
+            Dim pauseMarker As String
 
             ' With nothing selected, the marker is inserted at the caret. Otherwise it is written
             ' through the control's default property.
-            If txControlEditor.Selection.Length = 0 Then tmpInsert = True
+            If txControlEditor.Selection.Length = 0 Then atCaret = True
 
-            If GetFileFormatSettings().GetNumberProperty(CType(12, ChantNumberProperty)) = 7 Then
-                Sectr = ResourceStrings.StringLookup.GetString(25390) + CStr(pause * 1000) + ResourceStrings.StringLookup.GetString(25424)
+            If GetFileFormatSettings().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7 Then
+                pauseMarker = ResourceStrings.StringLookup.GetString(25390) + CStr(seconds * 1000) + ResourceStrings.StringLookup.GetString(25424)
             Else
-                Sectr = ResourceStrings.StringLookup.GetString(25434) + CStr(pause * 1000) + ResourceStrings.StringLookup.GetString(10218)
+                pauseMarker = ResourceStrings.StringLookup.GetString(25434) + CStr(seconds * 1000) + ResourceStrings.StringLookup.GetString(10218)
 
             End If
 
-            If (tmpInsert) Then
-                txControlEditor.Selection.Text = Sectr
+            If (atCaret) Then
+                txControlEditor.Selection.Text = pauseMarker
             Else
-                txControlEditor("") = Sectr
+                txControlEditor("") = pauseMarker
             End If
         Else
 

@@ -15,9 +15,6 @@ Partial Public Class MainForm
     ''' </summary>
     Dim _pitchDialog As Dialogs.InsertPitchDialog
     Dim _isExiting As Boolean
-    '@ The variable pause is used to check whether the speak/convert is paused
-    '@ using the hot key-play/pause.
-    '@ To check the dialog IDs of the result dialog- whether to cancel or continue.
     ''' <summary>
     ''' Set to True only around a handler's recursive call after StopConversion, so the second pass
     ''' takes the convert branch even if start is still True. It is reset to False as soon as that
@@ -27,19 +24,19 @@ Partial Public Class MainForm
 
 #Region "Menu Strip"
 #Region "Edit Menu Items"
-    Private Sub OnPreset2Click(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuInsertPause2Sec.Click, cmnuInsertPause2Sec.Click
+    Private Sub OnPreset2Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInsertPause2Sec.Click, cmnuInsertPause2Sec.Click
         InsertPause(2)
     End Sub
-    Private Sub OnPreset3Click(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuInsertPause3Sec.Click, cmnuInsertPause3Sec.Click
+    Private Sub OnPreset3Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInsertPause3Sec.Click, cmnuInsertPause3Sec.Click
         InsertPause(3)
     End Sub
-    Private Sub OnPreset4Click(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuInsertPause4Sec.Click, cmnuInsertPause4Sec.Click
+    Private Sub OnPreset4Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInsertPause4Sec.Click, cmnuInsertPause4Sec.Click
         InsertPause(4)
     End Sub
-    Private Sub OnPreset5Click(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuInsertPause5Sec.Click, cmnuInsertPause5Sec.Click
+    Private Sub OnPreset5Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInsertPause5Sec.Click, cmnuInsertPause5Sec.Click
         InsertPause(5)
     End Sub
-    Private Sub OnResetClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuInsertPauseUserDSec.Click, cmnuInsertPauseUsrDfnSec.Click
+    Private Sub OnResetClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInsertPauseUserDSec.Click, cmnuInsertPauseUsrDfnSec.Click
         InsertUserDefinedPause()
     End Sub
     Private Sub OnInsertPitchClick(sender As Object, e As System.EventArgs) Handles mnuInsertPitch.Click
@@ -64,7 +61,7 @@ Partial Public Class MainForm
             If Not CBool(txControlEditor.Selection.Length) = False Then txControlEditor.Item(DefaultValue) = PitchValue
         End If
     End Sub
-    Private Sub OnSpeakToggleClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuSpell.Click
+    Private Sub OnSpeakToggleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSpell.Click
         If _isLoaded = False Then Exit Sub
         If start = False Then
             '@ Return the focus if lost
@@ -106,7 +103,7 @@ Partial Public Class MainForm
 #End Region
 
 #Region "Tools Menu Items"
-    Private Sub OnPlayPrimaryClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuConvertToMp3.Click
+    Private Sub OnPlayPrimaryClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuConvertToMp3.Click
         '@If no voice is installed , 
         If cboSpeakingVoice.Items.Count = 0 Then
             ShowNoVoicesWarning()
@@ -131,7 +128,7 @@ Partial Public Class MainForm
             _bypassConfirm = False
         End If
     End Sub
-    Private Sub OnPlaySecondaryClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuConvertToWav.Click
+    Private Sub OnPlaySecondaryClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuConvertToWav.Click
         '@If no voice is installed , 
         If cboSpeakingVoice.Items.Count = 0 Then
             ShowNoVoicesWarning()
@@ -151,7 +148,7 @@ Partial Public Class MainForm
             _bypassConfirm = False
         End If
     End Sub
-    Private Sub OnStartSpeakingClick(ByVal b As Object, ByVal c As System.EventArgs) Handles cmnuConvertAllToMp3.Click
+    Private Sub OnStartSpeakingClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuConvertAllToMp3.Click
         ' The handler can be reached from a non-UI thread (for example through a hot key). It then
         ' marshals itself onto the form's thread with Nothing arguments, and all later work runs
         ' on the UI thread.
@@ -214,7 +211,7 @@ Partial Public Class MainForm
             End If
         End If
     End Sub
-    Private Sub OnStartSpeakingAltClick(ByVal b As Object, ByVal c As System.EventArgs) Handles cmnuConvertAllToWav.Click
+    Private Sub OnStartSpeakingAltClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuConvertAllToWav.Click
         If InvokeRequired = True Then
             Invoke(New ClickHandler(AddressOf OnStartSpeakingAltClick), Nothing, Nothing)
         Else
@@ -266,11 +263,11 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Repaints the form, then applies the voice settings through SetTheVoiceSettings.
     ''' </summary>
-    Private Sub OnVoiceSettingsChanged(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuVoice.Click
+    Private Sub OnVoiceSettingsChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuVoice.Click
         Me.Refresh()
         SetTheVoiceSettings()
     End Sub
-    Private Sub OnEditorSettingsChanged(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuPronunciation.Click
+    Private Sub OnEditorSettingsChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPronunciation.Click
         Me.Refresh()
         ShowPronunciationDialog() 'pronounce(phoneme) dialog
     End Sub
@@ -281,7 +278,7 @@ Partial Public Class MainForm
     ''' The settings toolbar button and the Settings menu both call ChangeApplicationSettings with
     ''' -1.
     ''' </summary>
-    Private Sub OnSettingsStepDownClick(ByVal b As Object, ByVal c As System.EventArgs) Handles tstrpbSetting.Click
+    Private Sub OnSettingsStepDownClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tstrpbSetting.Click
         ChangeApplicationSettings(-1)
     End Sub
 #End Region
@@ -293,13 +290,13 @@ Partial Public Class MainForm
     ''' <summary>
     ''' The Save menu item runs HandleStartStop and nothing else.
     ''' </summary>
-    Private Sub OnSettingsDialogClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuSave.Click
+    Private Sub OnSettingsDialogClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSave.Click
         HandleStartStop()
     End Sub
 #End Region
 
 #Region "Save As"
-    Private Sub OnNewProjectClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuSaveAs.Click
+    Private Sub OnNewProjectClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSaveAs.Click
         '@ Check if that event is allowed on that selected control
         If _isLoaded = False Then Exit Sub
         ' When idle, Save As runs and the document view is refreshed. When busy, the session is
@@ -323,14 +320,14 @@ Partial Public Class MainForm
     ''' The menu Close calls CloseDocument(False) without the _isLoaded guard that the toolbar Close
     ''' button applies.
     ''' </summary>
-    Private Sub OnDisablePlaybackClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuClose.Click
+    Private Sub OnDisablePlaybackClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuClose.Click
         CloseDocument(False)
     End Sub
-    Private Sub OnEnablePlaybackChanged(ByVal b As Object, ByVal c As System.EventArgs) Handles tstrpbClose.Click
+    Private Sub OnEnablePlaybackChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tstrpbClose.Click
         '@ Check if that event is allowed on that selected control
         If _isLoaded = True Then CloseDocument(False)
     End Sub
-    Private Sub OnResetDocumentClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuCloseAll.Click
+    Private Sub OnResetDocumentClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCloseAll.Click
         ' Closing all is allowed only when idle. The speaking timer is stopped first, and
         ' ExpirePlayFunction returning 2 ends the click there.
         If start = False Then
@@ -361,13 +358,13 @@ Partial Public Class MainForm
 
 #End Region
 
-    Private Sub OnRefreshAndShrinkClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuSettings.Click
+    Private Sub OnRefreshAndShrinkClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettings.Click
         Me.Refresh()
         ChangeApplicationSettings(-1)
     End Sub
 
 #End Region
-    Private Sub OnExitCleanup(ByVal b As Object, ByVal c As System.EventArgs) Handles ExitToolStripMenuItem.Click
+    Private Sub OnExitCleanup(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
         ' Works as a re-entrancy guard. While ExitCode runs, _isExiting is False, so any nested
         ' Exit click does nothing. The flag is set back to True once ExitCode returns.
         If _isExiting = True Then
@@ -381,7 +378,7 @@ Partial Public Class MainForm
 #Region "Near Taskbar Clock in the Task Bar"
     '@ Provide chance to select the desired choice. close or exit
     '@ On Right clicking in the Tray Icon Menu Strip should appear for the below given choice.
-    Private Sub OnRestoreFromTray(ByVal b As Object, ByVal c As System.EventArgs) Handles OpenToolStripMenuItem.Click
+    Private Sub OnRestoreFromTray(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpenToolStripMenuItem.Click
         ' Runs only when the form is hidden in the tray. It is first shown maximized, then set to
         ' Normal if the stored LastWindowState was Normal. For example, a last state of Normal
         ' gives Maximized, then visible, then Normal. A missing or maximized last state leaves it
@@ -398,7 +395,7 @@ Partial Public Class MainForm
             If restoreNormal = True Then Me.WindowState = FormWindowState.Normal
         End If
     End Sub
-    Private Sub OnTrayMenuOpening(ByVal b As Object, ByVal c As System.Windows.Forms.MouseEventArgs) Handles NotifyIconMain.MouseClick
+    Private Sub OnTrayMenuOpening(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NotifyIconMain.MouseClick
         ' Tray menu item 2 is enabled only while the window is minimized and hidden. Otherwise it
         ' is disabled, so the restore choice is offered only when there is something to restore.
         If Me.WindowState = FormWindowState.Minimized And Me.Visible = False Then
@@ -407,7 +404,7 @@ Partial Public Class MainForm
             cmnuSystemTray.Items(2).Enabled = False
         End If
     End Sub
-    Private Sub OnTrayIconMouseClick(ByVal b As Object, ByVal c As System.Windows.Forms.MouseEventArgs) Handles NotifyIconMain.MouseDoubleClick
+    Private Sub OnTrayIconMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NotifyIconMain.MouseDoubleClick
         ' Double-clicking the tray icon restores the window only when it is hidden and minimized.
         ' Otherwise the click has no effect.
         If Me.WindowState = FormWindowState.Minimized And Me.Visible = False Then
@@ -421,12 +418,12 @@ Partial Public Class MainForm
     ''' <summary>
     ''' The Help menu item only calls OpenHelpLink.
     ''' </summary>
-    Private Sub OnStatusRefreshTick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuHelpTS.Click
+    Private Sub OnStatusRefreshTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuHelpTS.Click
         OpenHelpLink()
     End Sub
 #End Region
 
-    Private Sub OnProgressTimerTick(ByVal b As Object, ByVal c As System.EventArgs)
+    Private Sub OnProgressTimerTick(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             Dim duration As Double = 0.0
             Dim position As Double = 0.0
@@ -457,13 +454,13 @@ Partial Public Class MainForm
         End Try
     End Sub
 #Region "Listview  & other components  Mouse Events"
-    Private Sub OnListViewMouseDown(ByVal b As Object, ByVal c As System.Windows.Forms.MouseEventArgs) Handles lvwOpenedFileList.MouseDown
+    Private Sub OnListViewMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvwOpenedFileList.MouseDown
         Try
             ' The context menu is built only when idle. A right-click on a non-empty list with a
             ' selection enables the menu, makes items 4 to 8 and 13 visible, and attaches it. Any
             ' other click detaches the menu, so no menu pops up.
             If start = False Then
-                If lvwOpenedFileList.Items.Count > 0 And c.Button = Windows.Forms.MouseButtons.Right And lvwOpenedFileList.SelectedItems.Count > 0 Then
+                If lvwOpenedFileList.Items.Count > 0 And e.Button = Windows.Forms.MouseButtons.Right And lvwOpenedFileList.SelectedItems.Count > 0 Then
                     EnableListViewMenu(True)
                     cmnuListView.Items(4).Visible = True
                     cmnuListView.Items(5).Visible = True
@@ -488,7 +485,7 @@ Partial Public Class MainForm
 
 
 #Region "Close An Opened Item in ListView"
-    Private Sub OnAutoRefreshTick(ByVal b As Object, ByVal c As System.EventArgs) Handles cmnuClose.Click
+    Private Sub OnAutoRefreshTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuClose.Click
         Try
             ' Every list-item command shares this guard. The list must be non-empty, the selected
             ' item's second column must match lblTitle (the item shown in the editor), no session
@@ -516,7 +513,7 @@ Partial Public Class MainForm
     ''' Close All from the list's context menu reuses the menu's close-all logic, with errors sent
     ''' to ShowErrorReporter.
     ''' </summary>
-    Private Sub OnNewDocumentSafeClick(ByVal b As Object, ByVal c As System.EventArgs) Handles cmnuCloseAll.Click
+    Private Sub OnNewDocumentSafeClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuCloseAll.Click
         Try
             OnResetDocumentClick(Nothing, Nothing)
         Catch ex As Exception
@@ -526,7 +523,7 @@ Partial Public Class MainForm
 #End Region
 
 #Region "Speak An opened file in ListView"
-    Private Sub OnPlaybackPollTick(ByVal b As Object, ByVal c As System.EventArgs) Handles cmnuSpeak.Click
+    Private Sub OnPlaybackPollTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuSpeak.Click
         Try
             If lvwOpenedFileList.Items.Count = 0 Then Exit Sub
             If lblTitle.Text.Equals(lvwOpenedFileList.SelectedItems(0).SubItems(1).Text) = True Then
@@ -543,7 +540,7 @@ Partial Public Class MainForm
 #End Region
 
 #Region "Convert To Audio"
-    Private Sub OnPreviewTick(ByVal b As Object, ByVal c As System.EventArgs) Handles cmnuConvertToAudio.Click
+    Private Sub OnPreviewTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuConvertToAudio.Click
         Try
             If lvwOpenedFileList.Items.Count = 0 Then Exit Sub
             If lblTitle.Text.Equals(lvwOpenedFileList.SelectedItems(0).SubItems(1).Text) = True Then
@@ -560,7 +557,7 @@ Partial Public Class MainForm
 #End Region
 
 #Region "Play"
-    Private Sub OnPlayConvertedFileClick(ByVal b As Object, ByVal c As System.EventArgs) Handles cmnuPlayTool.Click
+    Private Sub OnPlayConvertedFileClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuPlayTool.Click
         Try
             If lvwOpenedFileList.Items.Count = 0 Then Exit Sub
             If lblTitle.Text.Equals(lvwOpenedFileList.SelectedItems(0).SubItems(1).Text) = True Then
@@ -571,8 +568,7 @@ Partial Public Class MainForm
                         ' The item's Tag holds its DataStore. If the converted file still exists,
                         ' it opens in a modal Media_Player owned by this form.
                         If IO.File.Exists(item.ConvertedFile) = True Then
-                            Dim playItem As DataStore = CType(lvwOpenedFileList.SelectedItems(0).Tag, DataStore)
-                            Dim player As New Media_Player(playItem.ConvertedFile)
+                            Dim player As New Media_Player(item.ConvertedFile)
                             player.ShowDialog(Me)
                             player.Dispose()
                         Else
@@ -598,7 +594,7 @@ Partial Public Class MainForm
 #End Region
 
 #Region "Open Destination"
-    Private Sub OnOpenOutputClick(ByVal b As Object, ByVal c As System.EventArgs) Handles cmnuOpenDest.Click
+    Private Sub OnOpenOutputClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuOpenDest.Click
         Try
             If lvwOpenedFileList.Items.Count = 0 Then Exit Sub
             If lblTitle.Text.Equals(lvwOpenedFileList.SelectedItems(0).SubItems(1).Text) = True Then
@@ -636,7 +632,7 @@ Partial Public Class MainForm
 
 #Region "Open Source"
 
-    Private Sub OnOpenSourceFileClick(ByVal b As Object, ByVal c As System.EventArgs) Handles cmnuOpenSrct.Click
+    Private Sub OnOpenSourceFileClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuOpenSrct.Click
         Try
             If lvwOpenedFileList.Items.Count = 0 Then Exit Sub
             If lblTitle.Text.Equals(lvwOpenedFileList.SelectedItems(0).SubItems(1).Text) = True Then

@@ -36,7 +36,7 @@ Partial Public Class MainForm
       Dim textString As String
       Dim position As Integer
       ' This branch ends with Exit Sub, so the song scan below never runs for this engine type.
-      If Me.GetSpeechEngine().GetNumberProperty(Chant.Shared.ChantNumberProperty.EngineType) = 4 Then
+      If Me.GetSpeechEngine().GetNumberProperty(Chant.Shared.ChantNumberProperty.EngineInUse) = 4 Then
         While allText.Contains(ResourceStrings.StringLookup.GetString(10218))
           position = 0
 

@@ -140,9 +140,9 @@ Partial Public Class MainForm
                         ' On OK, the controller gets the voice, volume and rate held in settings,
                         ' not values read back from the dialog, and LoadVoiceSettings runs
                         ' afterwards.
-                        Me.SpeechController().SetStringProperty(ChantStringProperty.StringPropertyCurrentVoice, settings.voice)
-                        Me.SpeechController().SetNumberProperty(ChantNumberProperty.NumberPropertyVolume, settings.volume)
-                        Me.SpeechController().SetNumberProperty(ChantNumberProperty.NumberPropertyRate, settings.speed)
+                        Me.SpeechController().SetStringProperty(ChantStringProperty.Voice, settings.voice)
+                        Me.SpeechController().SetNumberProperty(ChantNumberProperty.Volume, settings.volume)
+                        Me.SpeechController().SetNumberProperty(ChantNumberProperty.Speed, settings.speed)
                         Me.LoadVoiceSettings()
                     End If
                 Else
@@ -203,21 +203,21 @@ Partial Public Class MainForm
             If IsNothing(settings.defaultVoice) Then
                 ' Missing voice values come from the speech controller's current state, so the
                 ' result depends on which voice the controller has active at this moment.
-                settings.defaultVoice = Me.SpeechController().GetStringProperty(ChantStringProperty.StringPropertyCurrentVoice)
+                settings.defaultVoice = Me.SpeechController().GetStringProperty(ChantStringProperty.Voice)
             End If
             If IsNothing(settings.destDir) Then
                 settings.destDir = System.Environment.GetFolderPath(Environment.SpecialFolder.Personal)
             End If
             If IsNothing(settings.volume) Then
-                settings.volume = Me.SpeechController().GetNumberProperty(ChantNumberProperty.NumberPropertyVolume)
+                settings.volume = Me.SpeechController().GetNumberProperty(ChantNumberProperty.Volume)
             End If
             If IsNothing(settings.speed) Then
-                settings.speed = Me.SpeechController().GetNumberProperty(ChantNumberProperty.NumberPropertyRate)
+                settings.speed = Me.SpeechController().GetNumberProperty(ChantNumberProperty.Speed)
             End If
             ' Example: a file with a volume but no voice keeps its volume, takes the controller's
             ' current voice, and only then reloads pronunciationEditorList for that voice.
             If IsNothing(settings.voice) Then
-                settings.voice = Me.SpeechController().GetStringProperty(ChantStringProperty.StringPropertyCurrentVoice)
+                settings.voice = Me.SpeechController().GetStringProperty(ChantStringProperty.Voice)
 
                 'pronunciation editor value
                 Me.pronunciationEditorList = Me.GetCurrentVoicePronunciationList()
@@ -372,8 +372,8 @@ Partial Public Class MainForm
             ' controller or editor is not available yet; all the settings assigned above stay in
             ' place.
             Try
-                settings.defaultVoice = Me.SpeechController().GetStringProperty(ChantStringProperty.StringPropertyCurrentVoice)
-                settings.voice = Me.SpeechController().GetStringProperty(ChantStringProperty.StringPropertyCurrentVoice)
+                settings.defaultVoice = Me.SpeechController().GetStringProperty(ChantStringProperty.Voice)
+                settings.voice = Me.SpeechController().GetStringProperty(ChantStringProperty.Voice)
                 txControlEditor.Font = _appdefaultfont
                 txControlEditor.ForeColor = Color.Black
             Catch ex As NullReferenceException

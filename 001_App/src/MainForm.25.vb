@@ -69,10 +69,10 @@ Partial Public Class MainForm
             ' The tag depends on the Chant engine version. Version 4 goes through ScanFields.
             ' Version 7 or higher uses a spell tag. Every other version, such as 5 or 6, uses the
             ' phoneme alphabet "simbol" tag.
-            If GetChantObject.GetNumberProperty(Chant.Shared.ChantNumberProperty.Version) = 4 Then
+            If GetChantObject.GetNumberProperty(Chant.Shared.ChantNumberProperty.EngineInUse) = 4 Then
                 ScanFields()
             Else
-                If GetChantObject.GetNumberProperty(Chant.Shared.ChantNumberProperty.Version) >= 7 Then
+                If GetChantObject.GetNumberProperty(Chant.Shared.ChantNumberProperty.EngineInUse) >= 7 Then
                     ' With a selection, the tag is applied to the selected text through Item.
                     ' Without one, the literal opening tag is typed at the caret, replacing the
                     ' empty selection.

@@ -418,7 +418,7 @@ Partial Public Class MainForm
             IsPlaybackStopped = False
 
             ' Parse the SSML tags and remove the special tags
-            strText = InputModifiedText(strText, GetEngine().GetNumberProperty(ChantNumberProperty.ConversionMode) = 7)
+            strText = InputModifiedText(strText, GetEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7)
             strText = RemoveZeroSilence(strText)
             strText = RemoveSmartQuotes(strText)
 
@@ -476,7 +476,7 @@ Partial Public Class MainForm
             ' In mode 7 the pitch is written into the text as a rate element. With pitch 5 the
             ' text becomes <rate speed="5">…</rate>. Other modes set the engine's Pitch property
             ' instead.
-            If GetEngine().GetNumberProperty(ChantNumberProperty.ConversionMode) = 7 Then
+            If GetEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7 Then
 
                 strText = "<rate speed=""" + settings.pitch.ToString + """>" + strText + "</rate>"
 
@@ -489,7 +489,7 @@ Partial Public Class MainForm
 
             ' One second of silence is appended so the file does not end abruptly. Mode 7 uses a
             ' silence element; other modes use a break element closed by resource string 10218.
-            If GetEngine().GetNumberProperty(ChantNumberProperty.ConversionMode) = 7 Then
+            If GetEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7 Then
                 strText = strText + "<silence msec=""" & 1000 & """/>"
             Else
                 strText = strText + "<break time=""" & 1000 & ResourceStrings.StringLookup.GetString(10218)
@@ -520,7 +520,7 @@ Partial Public Class MainForm
             Me.Cursor = Cursors.WaitCursor
 
             ' TestNewAudioEngine transforms the text in every mode except 4.
-            If GetEngine().GetNumberProperty(ChantNumberProperty.ConversionMode) <> 4 Then
+            If GetEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) <> 4 Then
                 strText = TestNewAudioEngine(strText)
             End If
 

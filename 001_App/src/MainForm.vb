@@ -387,14 +387,14 @@ Partial Public Class MainForm
                 engine = ChantSpeechKit.GetChantTTSEngine(_initStep)
 
                 'Set Voice Properties
-                ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.VOICE, engine.Engine)
+                ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.Voice, engine.Engine)
                 settings.voice = engine.Engine
                 pronunciationEditorList = GetCurrentVoicePronunciationList()
 
                 'Define current Pitch of selected voice
                 Dim DefaultSettings(3 - 1) As Integer
-                DefaultSettings(0) = ChantSpeechKit.GetNumberProperty(Chant.Shared.ChantNumberProperty.PITCH)
-                DefaultSettings(1) = ChantSpeechKit.GetNumberProperty(Chant.Shared.ChantNumberProperty.SPEED)
+                DefaultSettings(0) = ChantSpeechKit.GetNumberProperty(Chant.Shared.ChantNumberProperty.Pitch)
+                DefaultSettings(1) = ChantSpeechKit.GetNumberProperty(Chant.Shared.ChantNumberProperty.Speed)
                 DefaultSettings(2) = ChantSpeechKit.GetNumberProperty(Chant.Shared.ChantNumberProperty.EngineInUse)
 
                 settings.pitch = DefaultSettings(0)
@@ -584,9 +584,9 @@ Partial Public Class MainForm
     Private Sub ApplyVoiceSettings()
         Try
             'Set everything back to normal
-            ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.VOICE, settings.voice)
-            ChantSpeechKit.SetNumberProperty(Chant.Shared.ChantNumberProperty.VOLUME, settings.volume)
-            ChantSpeechKit.SetNumberProperty(Chant.Shared.ChantNumberProperty.SPEED, settings.speed)
+            ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.Voice, settings.voice)
+            ChantSpeechKit.SetNumberProperty(Chant.Shared.ChantNumberProperty.Volume, settings.volume)
+            ChantSpeechKit.SetNumberProperty(Chant.Shared.ChantNumberProperty.Speed, settings.speed)
         Catch ex As Exception
 
         End Try
@@ -618,7 +618,7 @@ Partial Public Class MainForm
                         'Set Voice Properties
                         testStart = False
                         processInitiated = ProcessInit.Test
-                        ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.VOICE, settings.voice)
+                        ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.Voice, settings.voice)
                         errorVoice = settings.voice
                         PlaybackIndex += 1
 
@@ -682,10 +682,10 @@ Partial Public Class MainForm
                             End If
                         Next
                         If fullVoiceName = "" Then
-                            ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.VOICE, _voicesToTest(PlaybackIndex))
+                            ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.Voice, _voicesToTest(PlaybackIndex))
                             errorVoice = testedVoice
                         Else
-                            ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.VOICE, fullVoiceName)
+                            ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.Voice, fullVoiceName)
                             errorVoice = testedVoice
                         End If
                         ' The index moves forward before playback, so a failing voice is not

@@ -22,25 +22,19 @@ Namespace Chant.[Shared]
     End Enum
 
     ''' <summary>
-    ''' Number properties of the engine. Names that the callers use for the same setting share a
-    ''' value.
+    ''' Number properties of the engine.
     ''' </summary>
     Public Enum ChantNumberProperty
         ''' <summary>Longest phrase, in characters, that the engine handles at once.</summary>
         MaxPhraseLength = 5
         ''' <summary>The engine interface in use (read only), as property number 12.</summary>
         EngineInUse = 12
-        EngineType = 12
-        ConversionMode = 12
-        Version = 12
         ''' <summary>Voice pitch, 56 to 225.</summary>
         Pitch = 14
         ''' <summary>Speaking rate, -10 to 10 (0 is the voice's normal rate).</summary>
         Speed = 15
-        NumberPropertyRate = 15
         ''' <summary>Volume, 0 to 100.</summary>
         Volume = 16
-        NumberPropertyVolume = 16
     End Enum
 
     ''' <summary>
@@ -49,7 +43,6 @@ Namespace Chant.[Shared]
     Public Enum ChantStringProperty
         ''' <summary>Name of the current voice, as GetChantTTSEngine(i).Engine gives it.</summary>
         Voice = 1
-        StringPropertyCurrentVoice = 1
         ''' <summary>Markup that begins a paragraph.</summary>
         XmlTagBeginParagraph = 2
         ''' <summary>Markup that ends a paragraph.</summary>

@@ -96,8 +96,8 @@ Partial Public Class MainForm
         End If
 
         ChunkIndex += 1
-        ' cursorPosition restarts at 0 for every chunk.
-        cursorPosition = 0
+        ' pronunciationShift restarts at 0 for every chunk.
+        pronunciationShift = 0
 
         ' ReplaceParagraph is told whether engine 7 is in use before pronunciations are added.
         speechText = AddPronunciation(ReplaceParagraph(speechText, GetSpeechEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7))
@@ -314,7 +314,7 @@ Partial Public Class MainForm
     ''' Writes speechText to streamFile synchronously in audioFormat. It runs the same last-error
     ''' check as the other playback paths.
     ''' </summary>
-    Private Sub PlayAudioFile(ByVal speechText As String, ByVal streamFile As String)
+    Private Sub WriteSpeechToFile(ByVal speechText As String, ByVal streamFile As String)
         Try
             GetSpeechEngine().StartPlayback(speechText, ChantPlaybackObject.LocalFile, streamFile, ChantPlaybackResult.Wait, audioFormat, ChantPlaybackStyle.Synchronous)
 
@@ -399,7 +399,7 @@ Partial Public Class MainForm
         CurrentHeading = String.Empty
         IsResumed = False
         IsSpeakingSelection = False
-        ResumeFromStart = False
+        IsNextSelectionChunk = False
         CurrentHeading = String.Empty
         selText = txControlEditor.Selection.Text
         selLength = txControlEditor.Selection.Length
@@ -431,13 +431,13 @@ Partial Public Class MainForm
         textToSpeak = Get200Words(textToSpeak)
         textToSpeak = ReplaceDoubleNewline(textToSpeak)
         textToSpeak = ReplaceParagraph(textToSpeak, GetSpeechEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7)
-        IsSentenceStart = False
-        cursorPosition = 0
-        ' The text is dispatched before the license check. When IsLicenseBlocked is set
+        IsBatchConversion = False
+        pronunciationShift = 0
+        ' The text is dispatched before the syntax check. When HasSyntaxError is set
         ' afterwards, only a status message is shown and nothing more is played.
         DispatchSpeech(textToSpeak)
         textToSpeak = AddPronunciation(textToSpeak)
-        If IsLicenseBlocked Then
+        If HasSyntaxError Then
             ShowStatusText(Strings2.Message178())
             Return
         End If
@@ -549,11 +549,11 @@ Partial Public Class MainForm
         textToSpeak = Get200Words(textToSpeak)
         textToSpeak = ReplaceDoubleNewline(textToSpeak)
         textToSpeak = ReplaceParagraph(textToSpeak, GetSpeechEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7)
-        IsSentenceStart = False
-        cursorPosition = 0
+        IsBatchConversion = False
+        pronunciationShift = 0
         DispatchSpeech(textToSpeak)
         textToSpeak = AddPronunciation(textToSpeak)
-        If IsLicenseBlocked Then
+        If HasSyntaxError Then
             ShowStatusText(Strings2.Message178())
             Return
         End If

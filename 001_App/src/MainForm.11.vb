@@ -7,7 +7,7 @@ Partial Public Class MainForm
 
   Private _pronunciationEditor As PronunciationEditor
   ''' <summary>
-  ''' Names collected by RemoveBookmarkList; it is cleared at the start of every scan.
+  ''' Names collected by CollectBookmarkNames; it is cleared at the start of every scan.
   ''' </summary>
   Public bookmarkList As List(Of String)
   Public dresult As ResultDialog
@@ -26,7 +26,7 @@ Partial Public Class MainForm
   ''' markers, otherwise between song markers, and only the first branch that applies runs. Any
   ''' exception ends the scan silently, keeping the names found so far.
   ''' </summary>
-  Private Sub RemoveBookmarkList(ByVal allText As String)
+  Private Sub CollectBookmarkNames(ByVal allText As String)
     Try
       Try
         Me.bookmarkList.Clear()
@@ -95,20 +95,20 @@ Partial Public Class MainForm
   ''' </summary>
   Private Sub StartProcessing(Optional ByVal conversionIndex As Integer = -1)
     Dim dataStorageObject As DataStore
-    ' If ProcessFormatList fails, both modes are switched off and no item is touched.
-    If (Not (ProcessFormatList(Nothing))) Then
+    ' If HasCheckedFileLeft fails, both modes are switched off and no item is touched.
+    If (Not (HasCheckedFileLeft(Nothing))) Then
       Me._autoSpeak = False
       Me._audioConvertMode = False
       Me._audioDialogShown = False
     Else
       Me.RemoveInactivePlaceholder()
-      If (Not (SetConvertedFormatList())) Then
+      If (Not (PrepareBatchConversion())) Then
         Me._autoSpeak = False
         Me._audioConvertMode = False
         Me._audioDialogShown = False
         Exit Sub
       End If
-      Me._batchAborted = False
+      Me._useFormattedText = False
       ' A fresh batch starts at 0; later calls resume after the last item handled.
       For bookIndex As Int32 = Me.SegmentCount To Me.lvwOpenedFileList.Items.Count - 1
         If Me.lvwOpenedFileList.Items(bookIndex).Checked = True Then
@@ -286,8 +286,8 @@ Partial Public Class MainForm
             End If
             Me.SegmentCount = (bookIndex + 1)
             ' The loop exits after one item unless audio conversion is running with
-            ' IsLicenseBlocked set.
-            If (((Me._audioConvertMode = True) And (Me.IsLicenseBlocked = True)) = False) Then
+            ' HasSyntaxError set.
+            If (((Me._audioConvertMode = True) And (Me.HasSyntaxError = True)) = False) Then
               Exit For
             End If
           Catch ex As Exception

@@ -81,12 +81,12 @@ Partial Public Class MainForm
         ' While the form is hidden nothing is shown, and a request made from the menu is dropped
         ' as well.
         If Me.Visible Then
-            showSplashScreen(isCallFromMenu)
+            ShowQuickStart(isCallFromMenu)
         End If
     End Sub 'ShowQuickStartWhenVisible
 
     ''' <summary>
-    ''' Method : ShowSplashScreen
+    ''' Method : ShowQuickStart
     ''' </summary>
     ''' <param name="isCallFromMenu">isCallFromMenu</param>
     ''' Comments : Shows help screen if help menu item is clicked or at the time of initial startup
@@ -94,7 +94,7 @@ Partial Public Class MainForm
     ''' Created	:				  <Comment Date="5/9/2006" />
     ''' Modified	:				  <Comment Date="11/14/2007" />
     ''' Modified	:				  <Comment Date="3/15/2011" />
-    Private Sub showSplashScreen(Optional ByVal isCallFromMenu As Boolean = False)
+    Private Sub ShowQuickStart(Optional ByVal isCallFromMenu As Boolean = False)
         ' The screen appears when the quickStart setting is on or when the user asked for it from
         ' the menu; otherwise the method does nothing.
         If (settings.quickStart OrElse isCallFromMenu) Then
@@ -165,7 +165,7 @@ Partial Public Class MainForm
                 settings.quickStart = quickResult.ShowAtStartup
             End If
         End If
-    End Sub 'ShowSplashScreen
+    End Sub 'ShowQuickStart
 
 
 
@@ -526,7 +526,7 @@ Partial Public Class MainForm
                         End Try
                         ' Outside the inner Try, so the read-only attribute is applied even when
                         ' deleting or copying failed.
-                        setReadOnly(Path.Combine(_appDataFolder.TrimEnd("\"c), "tsbaseText.txt") & "bak", FileAttributes.ReadOnly)
+                        AddFileAttribute(Path.Combine(_appDataFolder.TrimEnd("\"c), "tsbaseText.txt") & "bak", FileAttributes.ReadOnly)
                     End If
                 End If
             Catch

@@ -624,17 +624,17 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Runs the speak action on the UI thread
+    ''' Runs the convert-highlighted-text action on the UI thread
     ''' </summary>
-    Private Sub RefreshOnUiThread()
+    Private Sub ConvertHighlightedTextOnUiThread()
 
         ' When called from another thread, the method queues itself on the UI thread through
         ' Invoke and blocks until it has run.
         If InvokeRequired Then
-            Invoke(New NoArgHandler(AddressOf RefreshOnUiThread))
+            Invoke(New NoArgHandler(AddressOf ConvertHighlightedTextOnUiThread))
         Else
-            ' OnSpeakClick receives Nothing for both the sender and the event arguments.
-            OnSpeakClick(Nothing, Nothing)
+            ' OnConvertHighlightedTextClick receives Nothing for both the sender and the event arguments.
+            OnConvertHighlightedTextClick(Nothing, Nothing)
         End If
 
     End Sub

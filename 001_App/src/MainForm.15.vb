@@ -12,7 +12,7 @@ Partial Public Class MainForm
     ''' pattern that matches sets the selection, calls SelectWholeSentence(False) and exits. If
     ''' nothing matches, or any step throws, the selection is left unchanged.
     ''' </summary>
-    Private Sub SelectPlaceholderAtCaret()
+    Private Sub SelectMarkedPassageAtCaret()
         ' Declared outside the Try block so the Finally block can reach them on every exit path.
         Dim tx As String, txBeforeCursor As String, txAfterCursor As String
         Try

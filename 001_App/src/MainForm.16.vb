@@ -223,11 +223,11 @@ Partial Public Class MainForm
                 If filePath.Equals(store.SourceFile, StringComparison.CurrentCultureIgnoreCase) Then
                     If start = False Then
                         lvwOpenedFileList.Focus()
-                        _convertPending = True
+                        _skipPausedSwitchCheck = True
                         lvwOpenedFileList.Items(i).Selected = True
-                        _convertPending = True
+                        _skipPausedSwitchCheck = True
                         lvwOpenedFileList.EnsureVisible(i)
-                        _convertPending = False
+                        _skipPausedSwitchCheck = False
                     End If
                     Return False
                 End If

@@ -346,7 +346,7 @@ skip:
     ''' The result is True only when the file exists and the user answers No. Answering Yes, or a
     ''' file that does not exist, gives False.
     ''' </summary>
-    Private Function ConfirmOverwrite(fFileName As String) As Boolean
+    Private Function IsOverwriteDeclined(fFileName As String) As Boolean
 
         If IO.File.Exists(fFileName) = True Then
             RestoreMinimizedWindow()

@@ -16,11 +16,11 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Number of "[a]" tags opened and not yet closed during the current scan.
     ''' </summary>
-    Private _firstPairDepth As Integer
+    Private _aTagDepth As Integer
     ''' <summary>
     ''' Number of accent class tags opened and not yet closed during the current scan.
     ''' </summary>
-    Private _secondPairDepth As Integer
+    Private _accentTagDepth As Integer
 
     ''' <summary>
     ''' Scans the text from left to right, jumping from one "[" to the next. It classifies each tag
@@ -37,9 +37,9 @@ Partial Public Class MainForm
             ' "[\a]" is found at 107, its true editor position.
             Dim accum As Integer = ChunkStart
 
-            Me.IsLicenseBlocked = False
-            Me._firstPairDepth = 0
-            Me._secondPairDepth = 0
+            Me.HasSyntaxError = False
+            Me._aTagDepth = 0
+            Me._accentTagDepth = 0
             ' The loop ends when text is empty or holds no further "[".
             While Not String.IsNullOrEmpty(text)
                 If Not text.Contains("[") Then
@@ -49,7 +49,7 @@ Partial Public Class MainForm
                 accum += bindex
                 ' The pair tags are compared ordinally, so case matters; a tag may end the text.
                 If text.Length >= bindex + "[a]".Length AndAlso text.Substring(bindex, "[a]".Length).Equals("[a]") Then
-                    Me._firstPairDepth += 1
+                    Me._aTagDepth += 1
                     ' Text and accum advance past the whole tag so that the invariant on accum
                     ' holds.
                     text = text.Substring(bindex + "[a]".Length)
@@ -57,8 +57,8 @@ Partial Public Class MainForm
                 ElseIf text.Length >= bindex + "[\a]".Length AndAlso text.Substring(bindex, "[\a]".Length).Equals("[\a]") Then
                     ' A closing tag with no open "[a]" is rejected, e.g. "x[\a]" when the counter
                     ' is 0.
-                    If Me._firstPairDepth > 0 Then
-                        Me._firstPairDepth -= 1
+                    If Me._aTagDepth > 0 Then
+                        Me._aTagDepth -= 1
                         text = text.Substring(bindex + "[\a]".Length)
                         accum += "[\a]".Length
                     Else
@@ -71,19 +71,19 @@ Partial Public Class MainForm
                             RestoreMinimizedWindow()
                             ShowMessageBox(Strings2.Message055(), Strings2.Message143(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                         End If
-                        Me.IsLicenseBlocked = True
+                        Me.HasSyntaxError = True
                         Return False
                     End If
                 ElseIf text.Length >= bindex + "[class=""accent""]".Length AndAlso
                   text.Substring(bindex, "[class=""accent""]".Length).Equals("[class=""accent""]") Then
-                    Me._secondPairDepth += 1
+                    Me._accentTagDepth += 1
                     text = text.Substring(bindex + "[class=""accent""]".Length)
                     accum += "[class=""accent""]".Length
                 ElseIf text.Length >= bindex + "[\class=""accent""]".Length AndAlso
                   text.Substring(bindex, "[\class=""accent""]".Length).Equals("[\class=""accent""]") Then
                     ' Same rule as for "[\a]": a closing accent tag needs a positive counter.
-                    If Me._secondPairDepth > 0 Then
-                        Me._secondPairDepth -= 1
+                    If Me._accentTagDepth > 0 Then
+                        Me._accentTagDepth -= 1
                         text = text.Substring(bindex + "[\class=""accent""]".Length)
                         accum += "[\class=""accent""]".Length
                     Else
@@ -92,7 +92,7 @@ Partial Public Class MainForm
                             RestoreMinimizedWindow()
                             ShowMessageBox(Strings2.Message050(), Strings2.Message142(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                         End If
-                        Me.IsLicenseBlocked = True
+                        Me.HasSyntaxError = True
                         Return False
                     End If
                 ElseIf text.Length > bindex + "[p".Length AndAlso text.Substring(bindex, "[p".Length).Equals("[p", StringComparison.CurrentCultureIgnoreCase) Then
@@ -102,7 +102,7 @@ Partial Public Class MainForm
                             RestoreMinimizedWindow()
                             ShowMessageBox(Strings2.Message053(), Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                         End If
-                        Me.IsLicenseBlocked = True
+                        Me.HasSyntaxError = True
                         Return False
                     Else
                         ' The character right after "[pause]" must be "=", as in "[pause]=500]".
@@ -135,7 +135,7 @@ Partial Public Class MainForm
                                         RestoreMinimizedWindow()
                                         ShowMessageBox(Strings2.Message054(), Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                                     End If
-                                    Me.IsLicenseBlocked = True
+                                    Me.HasSyntaxError = True
                                     Return False
                                 End Try
                             Else
@@ -145,7 +145,7 @@ Partial Public Class MainForm
                                     RestoreMinimizedWindow()
                                     ShowMessageBox(Strings2.Message051(), Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                                 End If
-                                Me.IsLicenseBlocked = True
+                                Me.HasSyntaxError = True
                                 Return False
                             End If
                         Else
@@ -154,7 +154,7 @@ Partial Public Class MainForm
                                 RestoreMinimizedWindow()
                                 ShowMessageBox(Strings2.Message052(), Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                             End If
-                            Me.IsLicenseBlocked = True
+                            Me.HasSyntaxError = True
                             Return False
                         End If
                     End If
@@ -165,7 +165,7 @@ Partial Public Class MainForm
                             RestoreMinimizedWindow()
                             ShowMessageBox(Strings2.Message049(), Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                         End If
-                        Me.IsLicenseBlocked = True
+                        Me.HasSyntaxError = True
                         Return False
                     Else
                         If text.Length > bindex + "[tag]".Length AndAlso text.Substring(bindex + "[tag]".Length, 1).Equals("=") Then
@@ -182,7 +182,7 @@ Partial Public Class MainForm
                                     RestoreMinimizedWindow()
                                     ShowMessageBox(Strings2.Message047(), Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                                 End If
-                                Me.IsLicenseBlocked = True
+                                Me.HasSyntaxError = True
                                 Return False
                             End If
                         Else
@@ -191,7 +191,7 @@ Partial Public Class MainForm
                                 RestoreMinimizedWindow()
                                 ShowMessageBox(Strings2.Message048(), Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                             End If
-                            Me.IsLicenseBlocked = True
+                            Me.HasSyntaxError = True
                             Return False
                         End If
                     End If
@@ -205,7 +205,7 @@ Partial Public Class MainForm
                             RestoreMinimizedWindow()
                             ShowMessageBox(Strings2.Message060(), Strings2.Message144(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                         End If
-                        Me.IsLicenseBlocked = True
+                        Me.HasSyntaxError = True
                         Return False
                     Else
                         ' Looks for a "]" after the "[voice " prefix. The name and attribute checks
@@ -252,7 +252,7 @@ Partial Public Class MainForm
                                                 RestoreMinimizedWindow()
                                                 ShowMessageBox(Strings2.Message056(), Strings2.Message144(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                                             End If
-                                            Me.IsLicenseBlocked = True
+                                            Me.HasSyntaxError = True
                                             Return False
                                         Else
                                             If Not SetFileStatus(_currentFilePath, Strings2.Message071()) Then
@@ -264,8 +264,8 @@ Partial Public Class MainForm
                                         End If
                                     End If
                                     ' Every unmatched-name case ends here, including the empty
-                                    ' name, so IsLicenseBlocked is set for each of them.
-                                    Me.IsLicenseBlocked = True
+                                    ' name, so HasSyntaxError is set for each of them.
+                                    Me.HasSyntaxError = True
                                     Return False
                                 End If
                             Else
@@ -274,7 +274,7 @@ Partial Public Class MainForm
                                     RestoreMinimizedWindow()
                                     ShowMessageBox(Strings2.Message056(), Strings2.Message144(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                                 End If
-                                Me.IsLicenseBlocked = True
+                                Me.HasSyntaxError = True
                                 Return False
                             End If
                         Else
@@ -283,7 +283,7 @@ Partial Public Class MainForm
                                 RestoreMinimizedWindow()
                                 ShowMessageBox(Strings2.Message058(), Strings2.Message144(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                             End If
-                            Me.IsLicenseBlocked = True
+                            Me.HasSyntaxError = True
                             Return False
                         End If
                     End If
@@ -295,7 +295,7 @@ Partial Public Class MainForm
                         RestoreMinimizedWindow()
                         ShowMessageBox(Strings2.Message059(), Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                     End If
-                    Me.IsLicenseBlocked = True
+                    Me.HasSyntaxError = True
                     Return False
                 Else
                     ' An unrecognised "[" is skipped one character at a time. For "[x]", the next
@@ -307,27 +307,27 @@ Partial Public Class MainForm
 
             ' Only one counter is reported, the first pair taking precedence over the accent pair.
             ' Unlike the in-loop errors, no text is selected here and the window is not restored.
-            If Me._firstPairDepth > 0 Then
-                Me.IsLicenseBlocked = True
+            If Me._aTagDepth > 0 Then
+                Me.HasSyntaxError = True
                 If Not SetFileStatus(_currentFilePath, Strings2.Message069()) Then
                     ShowMessageBox(Strings2.Message055(), Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                 End If
-            ElseIf Me._secondPairDepth > 0 Then
-                Me.IsLicenseBlocked = True
+            ElseIf Me._accentTagDepth > 0 Then
+                Me.HasSyntaxError = True
                 If Not SetFileStatus(_currentFilePath, Strings2.Message064()) Then
                     ShowMessageBox(Strings2.Message050(), Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                 End If
             End If
             ' Reset the marks
-            Me._firstPairDepth = 0
-            Me._secondPairDepth = 0
+            Me._aTagDepth = 0
+            Me._accentTagDepth = 0
 
         Catch exc As Exception
-            Me.IsLicenseBlocked = True
+            Me.HasSyntaxError = True
             ShowErrorReporter(exc, Me.Name)
         End Try
         ' Every path ends with False, here or at an earlier Return, including an exception, which
-        ' is reported and blocks the text; callers read IsLicenseBlocked to learn whether a tag
+        ' is reported and blocks the text; callers read HasSyntaxError to learn whether a tag
         ' was rejected.
         Return False
     End Function

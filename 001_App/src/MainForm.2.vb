@@ -85,7 +85,7 @@ Partial Public Class MainForm
     ''' Advanced by the Size of the chunk just spoken whenever selection reading moves on to the
     ''' next entry of SpeechChunks.
     ''' </summary>
-    Private _currentPageIndex As Integer
+    Private _selectionChunkOffset As Integer
 
     ''' <summary>
     ''' Holds current opened file item
@@ -127,7 +127,7 @@ Partial Public Class MainForm
     ''' Set True while successive selection chunks are spoken, and reset to False when selection
     ''' reading ends.
     ''' </summary>
-    Private ResumeFromStart As Boolean
+    Private IsNextSelectionChunk As Boolean
 
     ''' <summary>
     ''' When True at the end of the last chunk, OnSpeechFinished keeps advancing SelectedChunkIndex
@@ -144,7 +144,7 @@ Partial Public Class MainForm
     ''' Set immediately before RemovePlaceholderAndSelectFirst selects item 0, so the flag is
     ''' already in place when the selection changes.
     ''' </summary>
-    Private _convertPending As Boolean
+    Private _skipPausedSwitchCheck As Boolean
 
 #End Region
 
@@ -492,7 +492,7 @@ Partial Public Class MainForm
         ' then hands the selection to the first remaining item.
         If (Me.lvwOpenedFileList.Items.ContainsKey(ResourceStrings.StringLookup.EGVhfeBke9(22474)) And Me.lvwOpenedFileList.Items.Count > 1) Then
             Me.lvwOpenedFileList.Items.RemoveByKey(ResourceStrings.StringLookup.EGVhfeBke9(22474))
-            Me._convertPending = True
+            Me._skipPausedSwitchCheck = True
             Me.lvwOpenedFileList.Items(0).Selected = True
         End If
     End Sub
@@ -596,7 +596,7 @@ Partial Public Class MainForm
             End If
         Else
             If (Me.IsSpeakingSelection AndAlso Not Me.stopped AndAlso Not Me._aborted) Then
-                Me.ResumeFromStart = True
+                Me.IsNextSelectionChunk = True
                 Me._isIdle = True
                 Me.start = False
                 ' If _ReadFromPrevious returns True, selection reading stops here with its flags
@@ -607,19 +607,19 @@ Partial Public Class MainForm
                     End If
                 End If
                 ' Worked example: with three chunks and SelectedChunkIndex at 0, the index becomes
-                ' 1. Since 3 > 1, _currentPageIndex grows by the Size of chunk 0 and chunk 1 is
+                ' 1. Since 3 > 1, _selectionChunkOffset grows by the Size of chunk 0 and chunk 1 is
                 ' spoken. After chunk 2 the index becomes 3, which is not below the count, so the
                 ' code falls through to cleanup.
                 Me.SelectedChunkIndex = Me.SelectedChunkIndex + 1
                 If (Me.SpeechChunks.Count > Me.SelectedChunkIndex) Then
-                    Me._currentPageIndex = Me._currentPageIndex + Me.SpeechChunks(Me.SelectedChunkIndex - 1).Size
+                    Me._selectionChunkOffset = Me._selectionChunkOffset + Me.SpeechChunks(Me.SelectedChunkIndex - 1).Size
                     Me.SpeakChunk()
                     Return
                 End If
             End If
 
             Me.IsSpeakingSelection = False
-            Me.ResumeFromStart = False
+            Me.IsNextSelectionChunk = False
 
             ' The flag is cleared before the thread starts, so a later finish does not start it a
             ' second time. The thread is STA and a background thread, so it does not keep the

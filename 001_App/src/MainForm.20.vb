@@ -47,7 +47,7 @@ Partial Public Class MainForm
                             Case "DictionaryData"
                                 xtr.Read()
                                 If xtr.NodeType = XmlNodeType.Text Then
-                                    CheckPronunciationValue(xtr.Value)
+                                    LoadPronunciationTable(xtr.Value)
                                 End If
 
                             Case "Reminder"
@@ -214,7 +214,7 @@ Partial Public Class MainForm
             Return True
         End If
     End Function
-    Private Function IsBlockedWindowOpen(ByVal filePath As String) As Boolean
+    Private Function IsOpenInMediaPlayer(ByVal filePath As String) As Boolean
         Try
             If GetFileExtension(filePath).Equals(Constants.fileType_mp3, StringComparison.CurrentCultureIgnoreCase) Or _
                                 GetFileExtension(filePath).Equals(Constants.fileType_Wma, StringComparison.CurrentCultureIgnoreCase) Or _
@@ -385,7 +385,7 @@ Partial Public Class MainForm
         End Try
         Return False
     End Function
-    Private Function IsSelectionWrapped() As Boolean
+    Private Function CanHighlightSelection() As Boolean
         Dim str As String
         Try
             If txControlEditor.Selection.Length = 0 Then

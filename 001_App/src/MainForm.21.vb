@@ -30,7 +30,7 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Result of AddNotPresentVoiceOfIvonaToList on the unregistered start. When True,
-    ''' MP3ToolClickSub is skipped.
+    ''' RefreshPlayAudioMenu is skipped.
     ''' </summary>
     Private _hasMissingVoices As Boolean
 
@@ -106,11 +106,11 @@ Partial Public Class MainForm
                 Me.ShowMainWindow()
 
                 ' A third command-line argument makes the loaded file convert straight away.
-                ' Otherwise only MP3ToolClickSub runs.
+                ' Otherwise only RefreshPlayAudioMenu runs.
                 If Environment.GetCommandLineArgs.Length > 2 Then
                     Me.ConvertText()
                 Else
-                    Me.MP3ToolClickSub()
+                    Me.RefreshPlayAudioMenu()
                 End If
             Else
 
@@ -124,7 +124,7 @@ Partial Public Class MainForm
                     Me._isInitializing = True
                     Me._hasMissingVoices = Me.AddNotPresentVoiceOfIvonaToList()
                     If Not Me._hasMissingVoices Then
-                        Me.MP3ToolClickSub()
+                        Me.RefreshPlayAudioMenu()
                     End If
                 Else
 
@@ -137,10 +137,10 @@ Partial Public Class MainForm
                         Me.lblPageNo.Visible = True
                         AddHandler Me.txControlEditor.PageChanged, AddressOf Me.UpdatePageStatus
                         Me._ivonaPromptPending = Me.AddNotPresentVoiceOfIvonaToList()
-                        ' With quickStart on, startPause(False) is called as soon as the new
+                        ' With quickStart on, StartQuickStartDelay(False) is called as soon as the new
                         ' document exists.
                         If Me.settings.quickStart = True Then
-                            Me.startPause(False)
+                            Me.StartQuickStartDelay(False)
                         End If
                     End If
 
@@ -200,7 +200,7 @@ Partial Public Class MainForm
     ''' idle, voice type 4 queues SpeakSelection; any other type inserts the clicked item's text wrapped
     ''' in two resource strings.
     ''' </summary>
-    Private Sub OnInsertItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuVoiceChange.DropDownItemClicked, cmnuVoiceChange.DropDownItemClicked
+    Private Sub OnVoiceChangeItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuVoiceChange.DropDownItemClicked, cmnuVoiceChange.DropDownItemClicked
         If Not Me.start Then
             If Me.CheckTheVoiceType() = 4 Then
                 Me.BeginInvoke(New ApplyVoiceSettingsDelegate(AddressOf Me.SpeakSelection))
@@ -222,7 +222,7 @@ Partial Public Class MainForm
     ''' The clicked item's text is passed to OpenDocument through BeginInvoke, so it runs later on
     ''' the UI message loop. Errors raised while queuing are swallowed.
     ''' </summary>
-    Private Sub OnInvokeItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuRecentFiles.DropDownItemClicked
+    Private Sub OnRecentFileItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuRecentFiles.DropDownItemClicked
         Try
             Dim openDocumentDelegate = New DialogInvokeDelegate(AddressOf OpenDocument)
             Me.BeginInvoke(openDocumentDelegate, e.ClickedItem.Text)
@@ -252,10 +252,10 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Same deferred pattern as OnInvokeItemClicked, but the clicked item's text goes to
+    ''' Same deferred pattern as OnRecentFileItemClicked, but the clicked item's text goes to
     ''' OpenMediaFile.
     ''' </summary>
-    Private Sub OnSecondaryItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs)
+    Private Sub OnAudioFileItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs)
 
         Try
             Dim openMediaDelegate = New DialogInvokeDelegate(AddressOf OpenMediaFile)
@@ -274,7 +274,7 @@ Partial Public Class MainForm
         If Me.WindowState <> FormWindowState.Minimized Then
             AppState.SpeechSession.prevFormState = Me.WindowState
         End If
-        If Not Me._autoSpeakEnabled Then
+        If Not Me._isFullScreen Then
             Me.CloseSplashScreen()
         End If
     End Sub

@@ -23,10 +23,10 @@ Partial Public Class MainForm
     ''' either queues the next chunk, finishes and cleans up, or deletes its partial output if it
     ''' was stopped. Afterwards a pending _keepState can start a worker thread.
     ''' </summary>
-    Private Sub ProcessSpeechRequest()
+    Private Sub OnSpeechProcessEnded()
 
         If Me.InvokeRequired Then
-            Me.Invoke(New ExitHandler(AddressOf ProcessSpeechRequest))
+            Me.Invoke(New ExitHandler(AddressOf OnSpeechProcessEnded))
             Return
         End If
 
@@ -36,7 +36,7 @@ Partial Public Class MainForm
 
             OnDebugMessage(ResourceStrings.StringLookup.GetString(32156))
             Cursor.Current = Cursors.WaitCursor
-            ' OnSpeakClick ignores clicks while _isLoaded is False. The Finally block sets it back
+            ' OnConvertHighlightedTextClick ignores clicks while _isLoaded is False. The Finally block sets it back
             ' to True on every path through the Try.
             _isLoaded = False
             ' Each removal takes index 0, so the remaining entries shift down and removing index 0
@@ -63,11 +63,11 @@ Partial Public Class MainForm
             If Not testSpeak Then
                 OnDebugMessage(ResourceStrings.StringLookup.GetString(32182))
                 ' Not binds to start alone, so the flag is True only when start is False and
-                ' IsLicenseBlocked was False. For example, start False with IsLicenseBlocked True
-                ' gives False. IsLicenseBlocked is then cleared, so it affects only this one pass.
-                If Not start And IsLicenseBlocked = False Then cancelled = True Else cancelled = False
+                ' HasSyntaxError was False. For example, start False with HasSyntaxError True
+                ' gives False. HasSyntaxError is then cleared, so it affects only this one pass.
+                If Not start And HasSyntaxError = False Then cancelled = True Else cancelled = False
 
-                IsLicenseBlocked = False
+                HasSyntaxError = False
 
                 ' A stopped run counts as finished, so the RebuildFileIndex check further down
                 ' fires for it.
@@ -263,12 +263,12 @@ Partial Public Class MainForm
             End If
 
             ' Only a conversion that was not stopped honours _keepState. It is cleared first so it
-            ' fires once. _batchAborted chooses the worker: OnSpeakClick sets it True, which
+            ' fires once. _useFormattedText chooses the worker: OnConvertHighlightedTextClick sets it True, which
             ' routes selected-text conversions to CleanupAndReconvert.
             If _keepState = True And speak = False And stopped = False Then
                 _keepState = False
 
-                If _batchAborted = True Then
+                If _useFormattedText = True Then
                     _workerThread = New Thread(AddressOf CleanupAndReconvert)
                     _workerThread.IsBackground = True
                     _workerThread.SetApartmentState(ApartmentState.STA)
@@ -355,14 +355,14 @@ Partial Public Class MainForm
     ''' no voices, a True result from StopSpeakHotKey, the text limit, output settings, and
     ''' selection mode 2. The feature check comes last. Only then is selected text converted.
     ''' </summary>
-    Private Sub OnSpeakClick(sender As Object, e As System.EventArgs) Handles cmnuConvertHighlightedTxt.Click
+    Private Sub OnConvertHighlightedTextClick(sender As Object, e As System.EventArgs) Handles cmnuConvertHighlightedTxt.Click
         If _isLoaded = False Then
             Return
         End If
         If Me.InvokeRequired Then
             ' Re-enters on the UI thread with Nothing arguments, which the handler body never
             ' reads.
-            Me.Invoke(New ClickHandler(AddressOf OnSpeakClick), Nothing, Nothing)
+            Me.Invoke(New ClickHandler(AddressOf OnConvertHighlightedTextClick), Nothing, Nothing)
         Else
             If cboSpeakingVoice.Items.Count = 0 Then
                 ShowNoVoicesWarning()
@@ -387,10 +387,10 @@ Partial Public Class MainForm
                 If CanUseFeature() = False Then Exit Sub
             End If
             'Convert Selected Text To Speech
-            _batchAborted = True
-            ' _batchAborted True makes ProcessSpeechRequest pick CleanupAndReconvert if _keepState
-            ' is set. ResumeFromStart False is set before ConvertText starts.
-            ResumeFromStart = False
+            _useFormattedText = True
+            ' _useFormattedText True makes OnSpeechProcessEnded pick CleanupAndReconvert if _keepState
+            ' is set. IsNextSelectionChunk False is set before ConvertText starts.
+            IsNextSelectionChunk = False
             ConvertText()
         End If
     End Sub
@@ -417,7 +417,7 @@ Partial Public Class MainForm
     ''' Builds the chunk list and starts speaking from chunk 0 with the heading and page index
     ''' reset. If BuildSpeechChunks yields no chunks, nothing is spoken.
     ''' </summary>
-    Private Sub OnRestartClick(sender As Object, e As System.EventArgs) Handles cmnuSpeakHighlightedTxt.Click
+    Private Sub OnSpeakHighlightedTextClick(sender As Object, e As System.EventArgs) Handles cmnuSpeakHighlightedTxt.Click
         If cboSpeakingVoice.Items.Count = 0 Then
             ShowNoVoicesWarning()
             Exit Sub
@@ -428,23 +428,23 @@ Partial Public Class MainForm
         If SpeechChunks.Count > 0 Then
             SelectedChunkIndex = 0
             IsSpeakingSelection = True
-            _currentPageIndex = 0
-            ResumeFromStart = False
+            _selectionChunkOffset = 0
+            IsNextSelectionChunk = False
             SpeakChunk()
         End If
     End Sub
 
     ''' <summary>
-    ''' The toolbar button forwards to OnToggleReadingClick with no sender or arguments.
+    ''' The toolbar button forwards to OnReminderClick with no sender or arguments.
     ''' </summary>
-    Private Sub OnPageSpeakClick(sender As Object, e As System.EventArgs) Handles tstrpbReminders.Click
-        OnToggleReadingClick(Nothing, Nothing)
+    Private Sub OnRemindersToolClick(sender As Object, e As System.EventArgs) Handles tstrpbReminders.Click
+        OnReminderClick(Nothing, Nothing)
     End Sub
 
     ''' <summary>
     ''' The toolbar button toggles full-screen mode.
     ''' </summary>
-    Private Sub OnStopClick2(sender As Object, e As System.EventArgs) Handles tstrpbFullScreen.Click
+    Private Sub OnFullScreenToolClick(sender As Object, e As System.EventArgs) Handles tstrpbFullScreen.Click
         ToggleFullScreen()
     End Sub
 
@@ -452,15 +452,15 @@ Partial Public Class MainForm
     ''' The menu item shares the context-menu handler for speaking the selected text.
     ''' </summary>
     Private Sub OnSpeakHighlightedTextMenuClick(sender As Object, e As System.EventArgs) Handles mnuSpeakHighlightedText.Click
-        OnRestartClick(Nothing, Nothing)
+        OnSpeakHighlightedTextClick(Nothing, Nothing)
     End Sub
 
     ''' <summary>
     ''' The menu item shares the context-menu handler for converting the selected text, including
     ''' all of its guards.
     ''' </summary>
-    Private Sub OnSpeakMenuClick(sender As Object, e As System.EventArgs) Handles mnuConvertHighlightedText.Click
-        OnSpeakClick(Nothing, Nothing)
+    Private Sub OnConvertHighlightedTextMenuClick(sender As Object, e As System.EventArgs) Handles mnuConvertHighlightedText.Click
+        OnConvertHighlightedTextClick(Nothing, Nothing)
     End Sub
 
 
@@ -468,7 +468,7 @@ Partial Public Class MainForm
     ''' The menu item shares the context-menu highlight handler, including the stop prompt during a
     ''' run.
     ''' </summary>
-    Private Sub OnSpeakSelectionMenuClick(sender As Object, e As System.EventArgs) Handles mnuHighlightArea.Click
+    Private Sub OnHighlightAreaMenuClick(sender As Object, e As System.EventArgs) Handles mnuHighlightArea.Click
         OnHighlightAreaClick(Nothing, Nothing)
     End Sub
 
@@ -493,12 +493,12 @@ Partial Public Class MainForm
     ''' the placeholder at the caret is selected instead. During a run, the same stop prompt as the
     ''' highlight handler is shown.
     ''' </summary>
-    Private Sub OnSpeakOrConvertSelection(sender As Object, e As System.EventArgs) Handles cmnuRemoveHighlightArea.Click
+    Private Sub OnRemoveHighlightAreaClick(sender As Object, e As System.EventArgs) Handles cmnuRemoveHighlightArea.Click
         If Me.start = False Then
             If txControlEditor.Selection.Length > 0 Then
                 RemoveHighlight(False)
             Else
-                SelectPlaceholderAtCaret()
+                SelectMarkedPassageAtCaret()
             End If
         Else
             RestoreMinimizedWindow()
@@ -512,8 +512,8 @@ Partial Public Class MainForm
     ''' <summary>
     ''' The main menu item reuses the context-menu handler with no sender or arguments.
     ''' </summary>
-    Private Sub OnSpeakOrConvertMenuClick(sender As Object, e As System.EventArgs) Handles mnuRemoveHighlightArea.Click
-        OnSpeakOrConvertSelection(Nothing, Nothing)
+    Private Sub OnRemoveHighlightAreaMenuClick(sender As Object, e As System.EventArgs) Handles mnuRemoveHighlightArea.Click
+        OnRemoveHighlightAreaClick(Nothing, Nothing)
     End Sub
 
     ''' <summary>

@@ -110,7 +110,7 @@ Partial Public Class MainForm
 
             ' And evaluates both sides. A result of 2 from GetReaderPlayingOrPausedOrStopped
             ' cancels the switch in the same way as declining the stop dialog.
-            If lvwOpenedFileList.Items.Count <> 0 And _convertPending = False Then
+            If lvwOpenedFileList.Items.Count <> 0 And _skipPausedSwitchCheck = False Then
                 If GetReaderPlayingOrPausedOrStopped() = 2 Then
                     FocusEditorAtStart()
                     Dim shownIndex As Integer
@@ -125,7 +125,7 @@ Partial Public Class MainForm
                     Exit Sub
                 End If
             End If
-            _convertPending = False
+            _skipPausedSwitchCheck = False
             Try
 
                 ' For the stored file, the existing copy is deleted, then recreated from docPath
@@ -242,8 +242,8 @@ Partial Public Class MainForm
                 Else
                     ' The closed-file placeholder is not treated as an error. The editor and
                     ' current path are cleared quietly.
-                    If sourceFile.Equals(msgTextFileAppClosed) Then
-                        lblTitle.Text = msgTextFileAppClosed
+                    If sourceFile.Equals(_untitledSourceName) Then
+                        lblTitle.Text = _untitledSourceName
                         _currentFilePath = ""
                         txControlEditor.ResetContents()
                         Exit Try
@@ -257,7 +257,7 @@ Partial Public Class MainForm
                     ShowMessageBox(Strings2.Message131() & vbNewLine & sourceFile & vbNewLine & Strings2.Message128(), Strings2.Message104(), MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                     SetFileDialogOpacity(1)
                     txControlEditor.Text = String.Empty
-                    lblTitle.Text = msgTextFileAppClosed
+                    lblTitle.Text = _untitledSourceName
                     RemoveSelectedFile()
                 End If
 
@@ -411,12 +411,12 @@ Partial Public Class MainForm
             If Clipboard.ContainsText Then txControlEditor.Selection.Text = Clipboard.GetText
         End Try
     End Sub
-    Private Sub OnPrintClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuDelete.Click
+    Private Sub OnDeleteClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuDelete.Click
         ' Clears the editor via ClearEditor. The context-menu version has no _isLoaded guard,
         ' unlike the main-menu one.
         ClearEditor()
     End Sub
-    Private Sub OnCutEnabledClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCut.Click
+    Private Sub OnCutMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCut.Click
         Try
             ' The main-menu edit commands check _isLoaded; their context-menu counterparts above
             ' do not.
@@ -426,7 +426,7 @@ Partial Public Class MainForm
 
         End Try
     End Sub
-    Private Sub OnCopyEnabledClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCopy.Click
+    Private Sub OnCopyMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCopy.Click
         Try
             If _isLoaded = False Then Exit Sub
             txControlEditor.Copy()
@@ -434,7 +434,7 @@ Partial Public Class MainForm
 
         End Try
     End Sub
-    Private Sub OnPasteEnabledClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPaste.Click
+    Private Sub OnPasteMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPaste.Click
         If _isLoaded = False Then Exit Sub
         If Not txControlEditor.Focused Then txControlEditor.Focus()
         Try
@@ -448,7 +448,7 @@ Partial Public Class MainForm
             If Clipboard.ContainsText Then txControlEditor.Selection.Text = Clipboard.GetText
         End Try
     End Sub
-    Private Sub OnPrintPreviewClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDelete.Click
+    Private Sub OnDeleteMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDelete.Click
         ClearEditor()
     End Sub
     Private Sub OnSelectAllClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSelectAll.Click
@@ -502,39 +502,39 @@ Partial Public Class MainForm
 
         End Try
     End Sub
-    Private Sub OnCloseFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnSaveAsClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' Routes to SaveDocumentAs.
         SaveDocumentAs()
     End Sub
-    Private Sub OnSettingsClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tstrpPause.Click
+    Private Sub OnPauseToolClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tstrpPause.Click
         If _isLoaded = False Then Exit Sub
         ' The toolbar pause button toggles the pause state through TogglePause.
         TogglePause()
     End Sub
-    Private Sub OnStartClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tstrpbStop.Click
+    Private Sub OnStopToolClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tstrpbStop.Click
         If _isLoaded = False Then Exit Sub
 
         ' The stop button calls StopConversion with True. The file-switch paths above pass False.
         StopConversion(True)
     End Sub
-    Private Sub OnStopClick3(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tstrpbConvertToAudio.Click
+    Private Sub OnConvertToAudioToolClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tstrpbConvertToAudio.Click
         If _isLoaded = False Then Exit Sub
         ' The abort flag is reset before each new page conversion so an earlier abort does not
         ' carry over.
-        _batchAborted = False
+        _useFormattedText = False
         SpeakPageText()
     End Sub
-    Private Sub OnPauseClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnBeginSpeakingClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If _isLoaded = False Then Exit Sub
         ' Starts speech through BeginSpeaking, guarded by _isLoaded.
         BeginSpeaking()
     End Sub
-    Private Sub OnRefreshClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSpeakFromCursor.Click
+    Private Sub OnSpeakFromCursorClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSpeakFromCursor.Click
         ' The menu and context-menu "speak from cursor" entries both call SpeakCurrentPosition, and neither
         ' checks _isLoaded.
         SpeakCurrentPosition()
     End Sub
-    Private Sub OnRefreshTick3(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuSpeakCursor.Click
+    Private Sub OnSpeakFromCursorContextClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuSpeakCursor.Click
         SpeakCurrentPosition()
     End Sub
 End Class

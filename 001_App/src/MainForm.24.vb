@@ -39,13 +39,13 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Converts the current document. It uses the same gates as SpeakEditorText plus UpdatathreadOB
+    ''' Converts the current document. It uses the same gates as SpeakEditorText plus NoOutputPending
     ''' and the save-format check, then clears the batch flags and calls ConvertText.
     ''' </summary>
-    Private Sub SpeakFromStart(ByVal sender As Object, ByVal e As EventArgs) Handles mnuConvertCurrentFile.Click
+    Private Sub ConvertCurrentFileClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuConvertCurrentFile.Click
         If _isLoaded = False Then Return
         If InvokeRequired Then
-            Invoke(New ClickHandler(AddressOf SpeakFromStart), New Object() {Nothing, Nothing})
+            Invoke(New ClickHandler(AddressOf ConvertCurrentFileClick), New Object() {Nothing, Nothing})
             Return
         End If
         If Not cboSpeakingVoice.Items.Count > 0 Then
@@ -57,8 +57,8 @@ Partial Public Class MainForm
 
         If IsTextValid(txControlEditor.Text, ResourceStrings.StringLookup.GetString(22364)) = False Then Return
 
-        ' A False result from UpdatathreadOB cancels the conversion before any state is changed.
-        If UpdatathreadOB(Nothing) = False Then Return
+        ' A False result from NoOutputPending cancels the conversion before any state is changed.
+        If NoOutputPending(Nothing) = False Then Return
 
         _speakRequested = True
         ' A result of 2 cancels. Any other value lets the conversion continue.
@@ -66,22 +66,22 @@ Partial Public Class MainForm
         If _speakRequested AndAlso Not CanUseFeature() Then Return
         ' Both flags are cleared so ConvertText starts a fresh run rather than inheriting an
         ' earlier abort or resume state.
-        _batchAborted = False
-        ResumeFromStart = False
+        _useFormattedText = False
+        IsNextSelectionChunk = False
         ConvertText()
     End Sub
 
-    Private Sub RefreshToolbarState(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSpeakSelectedText.Click
+    Private Sub SpeakSelectedTextClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSpeakSelectedText.Click
         ' Despite its name, this handler only forwards the main-menu click to SpeakSelection.
         SpeakSelection()
     End Sub
 
-    Private Sub RefreshEditMenuState(ByVal sender As Object, ByVal e As EventArgs) Handles cmnuSpeakSelectedTxt.Click
+    Private Sub SpeakSelectedTextContextClick(ByVal sender As Object, ByVal e As EventArgs) Handles cmnuSpeakSelectedTxt.Click
         ' Forwards the context-menu click to the same SpeakSelection used by the main menu.
         SpeakSelection()
     End Sub
 
-    Private Sub UpdateSpeechControls(ByVal sender As Object, ByVal e As EventArgs) Handles mnuPause.Click
+    Private Sub PauseMenuClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuPause.Click
         TogglePause()
     End Sub
 
@@ -253,7 +253,7 @@ Partial Public Class MainForm
         OpenFile()
     End Sub
 
-    Private Sub ClearDocumentClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuNew.Click
+    Private Sub NewDocumentClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuNew.Click
         ' Opens a new document tab. It is called with False and no document.
         OpenDocumentTab(False, Nothing)
     End Sub
@@ -262,10 +262,10 @@ Partial Public Class MainForm
     ''' Speaks the selected files one after another. Running state is reset before StartProcessing(-1)
     ''' is called with speak and _autoSpeak on and audio mode off.
     ''' </summary>
-    Private Sub ToggleSpeaking(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSpeakSelectedFiles.Click
+    Private Sub SpeakSelectedFilesClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSpeakSelectedFiles.Click
         If _isLoaded = False Then Return
         If InvokeRequired Then
-            Invoke(New ClickHandler(AddressOf ToggleSpeaking), New Object() {Nothing, Nothing})
+            Invoke(New ClickHandler(AddressOf SpeakSelectedFilesClick), New Object() {Nothing, Nothing})
             Return
         End If
 
@@ -286,7 +286,7 @@ Partial Public Class MainForm
             _autoSpeak = True
             _audioConvertMode = False
             ' -1 is passed as the starting argument for a new batch. The same value is used by
-            ' SpeakAndRenameFile.
+            ' ConvertSelectedFilesClick.
             StartProcessing(-1)
         Else
             RestoreMinimizedWindow()
@@ -295,20 +295,20 @@ Partial Public Class MainForm
             ' After stopping, the handler calls itself to start the new batch. That call only
             ' proceeds past the prompt if start is False after StopConversion(False); otherwise
             ' the user is asked again.
-            ToggleSpeaking(Nothing, Nothing)
+            SpeakSelectedFilesClick(Nothing, Nothing)
         End If
     End Sub
 
     ''' <summary>
-    ''' The audio-file counterpart of ToggleSpeaking. It sets speak off and audio mode on, resets
+    ''' The audio-file counterpart of SpeakSelectedFilesClick. It sets speak off and audio mode on, resets
     ''' the dialog flag, marks the sentence start and uses the Rename result. Any exception in the
     ''' whole body is routed to ShowErrorReporter with the form name.
     ''' </summary>
-    Private Sub SpeakAndRenameFile(ByVal sender As Object, ByVal e As EventArgs) Handles mnuConvertSelectedFiles.Click
+    Private Sub ConvertSelectedFilesClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuConvertSelectedFiles.Click
         Try
             If _isLoaded = False Then Return
             If InvokeRequired Then
-                Invoke(New ClickHandler(AddressOf SpeakAndRenameFile), New Object() {Nothing, Nothing})
+                Invoke(New ClickHandler(AddressOf ConvertSelectedFilesClick), New Object() {Nothing, Nothing})
                 Return
             End If
             If Not cboSpeakingVoice.Items.Count > 0 Then
@@ -329,7 +329,7 @@ Partial Public Class MainForm
                 _autoSpeak = False
                 _audioDialogShown = False
                 dresult = ResultDialog.Rename
-                IsSentenceStart = True
+                IsBatchConversion = True
                 StartProcessing(-1)
                 ' Returning here keeps the stop-and-restart code below for the running case only.
                 Return
@@ -338,19 +338,19 @@ Partial Public Class MainForm
             RestoreMinimizedWindow()
             If ShowMessageBox(Strings2.Message107(), Strings2.Message182(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = DialogResult.No Then Return
             StopConversion(False)
-            ' Restarts through the same handler after stopping, exactly as ToggleSpeaking does.
-            SpeakAndRenameFile(Nothing, Nothing)
+            ' Restarts through the same handler after stopping, exactly as SpeakSelectedFilesClick does.
+            ConvertSelectedFilesClick(Nothing, Nothing)
         Catch ex As Exception
             ShowErrorReporter(ex, Me.Name)
         End Try
     End Sub
 
-    Private Sub SaveDocumentClick(ByVal sender As Object, ByVal e As EventArgs) Handles tstrpbPronunciation.Click
+    Private Sub PronunciationToolClick(ByVal sender As Object, ByVal e As EventArgs) Handles tstrpbPronunciation.Click
         ' A click on the pronunciation toolbar button runs ShowPronunciationDialog.
         ShowPronunciationDialog()
     End Sub
 
-    Private Sub OpenSettingsClick(ByVal sender As Object, ByVal e As EventArgs) Handles tstrpbHelp.Click
+    Private Sub HelpToolClick(ByVal sender As Object, ByVal e As EventArgs) Handles tstrpbHelp.Click
         ' A click on the help toolbar button runs OpenHelpLink.
         OpenHelpLink()
     End Sub
@@ -363,7 +363,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Has no Handles clause here. When invoked, it calls CloseDocument(False).
     ''' </summary>
-    Private Sub SetEditorEnabled(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub CloseDocumentClick(ByVal sender As Object, ByVal e As EventArgs)
         CloseDocument(False)
     End Sub
 
@@ -600,8 +600,8 @@ Partial Public Class MainForm
     ''' Despite its name, this handles the editor's Changed event, so it runs after every text
     ''' change.
     ''' </summary>
-    Private Sub HandleFormLoad(sender As Object, e As EventArgs) Handles txControlEditor.Changed
-        AddandRemoveDoubleClickJustAfterCursor()
+    Private Sub HandleEditorChanged(sender As Object, e As EventArgs) Handles txControlEditor.Changed
+        RefreshAfterEditorChange()
         AdjustMp3FilenameToTitle()
 
         ' The close menu state is only updated when the opened-file list is empty. It is enabled
@@ -626,22 +626,22 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub HandleImageInserted(sender As Object, e As TXTextControl.ImageEventArgs) Handles txControlEditor.ImageDeleted
+    Private Sub HandleImageDeleted(sender As Object, e As TXTextControl.ImageEventArgs) Handles txControlEditor.ImageDeleted
 
         ' The image deleted, clicked, sized and created events all run the same cursor adjustment.
-        AddandRemoveDoubleClickJustAfterCursor()
+        RefreshAfterEditorChange()
 
     End Sub
 
-    Private Sub HandleImageSelected(ByVal sender As Object, ByVal e As TXTextControl.ImageEventArgs) Handles txControlEditor.ImageClicked
+    Private Sub HandleImageClicked(ByVal sender As Object, ByVal e As TXTextControl.ImageEventArgs) Handles txControlEditor.ImageClicked
 
-        AddandRemoveDoubleClickJustAfterCursor()
+        RefreshAfterEditorChange()
 
     End Sub
 
     Private Sub HandleImageChanged(ByVal sender As Object, ByVal e As TXTextControl.ImageEventArgs) Handles txControlEditor.ImageSized, txControlEditor.ImageCreated
 
-        AddandRemoveDoubleClickJustAfterCursor()
+        RefreshAfterEditorChange()
 
     End Sub
 

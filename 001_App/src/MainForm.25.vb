@@ -14,7 +14,7 @@ Partial Public Class MainForm
     ''' GetChantObject.
     ''' </summary>
     Dim _pitchDialog As Dialogs.InsertPitchDialog
-    Dim _isExiting As Boolean
+    Dim _trayMenuIdle As Boolean
     ''' <summary>
     ''' Set to True only around a handler's recursive call after StopConversion, so the second pass
     ''' takes the convert branch even if start is still True. It is reset to False as soon as that
@@ -24,19 +24,19 @@ Partial Public Class MainForm
 
 #Region "Menu Strip"
 #Region "Edit Menu Items"
-    Private Sub OnPreset2Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInsertPause2Sec.Click, cmnuInsertPause2Sec.Click
+    Private Sub OnInsertPause2SecClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInsertPause2Sec.Click, cmnuInsertPause2Sec.Click
         InsertPause(2)
     End Sub
-    Private Sub OnPreset3Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInsertPause3Sec.Click, cmnuInsertPause3Sec.Click
+    Private Sub OnInsertPause3SecClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInsertPause3Sec.Click, cmnuInsertPause3Sec.Click
         InsertPause(3)
     End Sub
-    Private Sub OnPreset4Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInsertPause4Sec.Click, cmnuInsertPause4Sec.Click
+    Private Sub OnInsertPause4SecClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInsertPause4Sec.Click, cmnuInsertPause4Sec.Click
         InsertPause(4)
     End Sub
-    Private Sub OnPreset5Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInsertPause5Sec.Click, cmnuInsertPause5Sec.Click
+    Private Sub OnInsertPause5SecClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInsertPause5Sec.Click, cmnuInsertPause5Sec.Click
         InsertPause(5)
     End Sub
-    Private Sub OnResetClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInsertPauseUserDSec.Click, cmnuInsertPauseUsrDfnSec.Click
+    Private Sub OnInsertUserPauseClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuInsertPauseUserDSec.Click, cmnuInsertPauseUsrDfnSec.Click
         InsertUserDefinedPause()
     End Sub
     Private Sub OnInsertPitchClick(sender As Object, e As System.EventArgs) Handles mnuInsertPitch.Click
@@ -61,16 +61,16 @@ Partial Public Class MainForm
             If Not CBool(txControlEditor.Selection.Length) = False Then txControlEditor.Item(DefaultValue) = PitchValue
         End If
     End Sub
-    Private Sub OnSpeakToggleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSpell.Click
+    Private Sub OnSpellClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSpell.Click
         If _isLoaded = False Then Exit Sub
         If start = False Then
             '@ Return the focus if lost
             If txControlEditor.Focused = False Then txControlEditor.Focus()
-            ' The tag depends on the Chant engine version. Version 4 goes through ScanFields.
+            ' The tag depends on the Chant engine version. Version 4 goes through SpellOutSelection.
             ' Version 7 or higher uses a spell tag. Every other version, such as 5 or 6, uses the
             ' phoneme alphabet "simbol" tag.
             If GetChantObject.GetNumberProperty(Chant.Shared.ChantNumberProperty.EngineInUse) = 4 Then
-                ScanFields()
+                SpellOutSelection()
             Else
                 If GetChantObject.GetNumberProperty(Chant.Shared.ChantNumberProperty.EngineInUse) >= 7 Then
                     ' With a selection, the tag is applied to the selected text through Item.
@@ -97,13 +97,13 @@ Partial Public Class MainForm
             ' After stopping, the handler calls itself. If start is now False, the tag is
             ' inserted. If it is still True, the cancel prompt appears again.
             StopConversion(False)
-            OnSpeakToggleClick(Nothing, Nothing)
+            OnSpellClick(Nothing, Nothing)
         End If
     End Sub
 #End Region
 
 #Region "Tools Menu Items"
-    Private Sub OnPlayPrimaryClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuConvertToMp3.Click
+    Private Sub OnConvertToMp3Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuConvertToMp3.Click
         '@If no voice is installed , 
         If cboSpeakingVoice.Items.Count = 0 Then
             ShowNoVoicesWarning()
@@ -124,11 +124,11 @@ Partial Public Class MainForm
             ' _bypassConfirm forces the re-entered call into ConvertDocument even if start has not
             ' yet dropped, and it is cleared when the call returns.
             _bypassConfirm = True
-            OnPlayPrimaryClick(Nothing, Nothing)
+            OnConvertToMp3Click(Nothing, Nothing)
             _bypassConfirm = False
         End If
     End Sub
-    Private Sub OnPlaySecondaryClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuConvertToWav.Click
+    Private Sub OnConvertToWavClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuConvertToWav.Click
         '@If no voice is installed , 
         If cboSpeakingVoice.Items.Count = 0 Then
             ShowNoVoicesWarning()
@@ -144,16 +144,16 @@ Partial Public Class MainForm
             If ShowMessageBox(App.Resources2.Strings2.Message107(), App.Resources2.Strings2.Message182(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.No Then Exit Sub
             StopConversion(False)
             _bypassConfirm = True
-            OnPlaySecondaryClick(Nothing, Nothing)
+            OnConvertToWavClick(Nothing, Nothing)
             _bypassConfirm = False
         End If
     End Sub
-    Private Sub OnStartSpeakingClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuConvertAllToMp3.Click
+    Private Sub OnConvertAllToMp3Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuConvertAllToMp3.Click
         ' The handler can be reached from a non-UI thread (for example through a hot key). It then
         ' marshals itself onto the form's thread with Nothing arguments, and all later work runs
         ' on the UI thread.
         If InvokeRequired = True Then
-            Invoke(New ClickHandler(AddressOf OnStartSpeakingClick), Nothing, Nothing)
+            Invoke(New ClickHandler(AddressOf OnConvertAllToMp3Click), Nothing, Nothing)
         Else
             '@If no voice is installed , 
             If cboSpeakingVoice.Items.Count = 0 Then
@@ -175,7 +175,7 @@ Partial Public Class MainForm
                 If ShowMessageBox(App.Resources2.Strings2.Message107(), App.Resources2.Strings2.Message182(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.No Then Exit Sub
                 StopConversion(False)
                 _bypassConfirm = True
-                OnStartSpeakingClick(Nothing, Nothing)
+                OnConvertAllToMp3Click(Nothing, Nothing)
                 _bypassConfirm = False
             Else
                 ' The speaking timer is switched off only when idle, before ExpirePlayFunction is
@@ -206,14 +206,14 @@ Partial Public Class MainForm
                 _audioDialogShown = False
                 dresult = ResultDialog.Rename
 
-                IsSentenceStart = True
+                IsBatchConversion = True
                 StartProcessing(0)
             End If
         End If
     End Sub
-    Private Sub OnStartSpeakingAltClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuConvertAllToWav.Click
+    Private Sub OnConvertAllToWavClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuConvertAllToWav.Click
         If InvokeRequired = True Then
-            Invoke(New ClickHandler(AddressOf OnStartSpeakingAltClick), Nothing, Nothing)
+            Invoke(New ClickHandler(AddressOf OnConvertAllToWavClick), Nothing, Nothing)
         Else
             '@If no voice is installed , 
             If cboSpeakingVoice.Items.Count = 0 Then
@@ -234,7 +234,7 @@ Partial Public Class MainForm
                 If ShowMessageBox(App.Resources2.Strings2.Message107(), App.Resources2.Strings2.Message182(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.No Then Exit Sub
                 StopConversion(False)
                 _bypassConfirm = True
-                OnStartSpeakingAltClick(Nothing, Nothing)
+                OnConvertAllToWavClick(Nothing, Nothing)
                 _bypassConfirm = False
             Else
                 If start = False Then GetSpeakingTimer().Enabled = False
@@ -255,7 +255,7 @@ Partial Public Class MainForm
                 _autoSpeak = False
                 CheckAllOpenedFiles()
                 dresult = ResultDialog.Rename
-                IsSentenceStart = True
+                IsBatchConversion = True
                 StartProcessing(1)
             End If
         End If
@@ -263,11 +263,11 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Repaints the form, then applies the voice settings through SetTheVoiceSettings.
     ''' </summary>
-    Private Sub OnVoiceSettingsChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuVoice.Click
+    Private Sub OnVoiceMenuClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuVoice.Click
         Me.Refresh()
         SetTheVoiceSettings()
     End Sub
-    Private Sub OnEditorSettingsChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPronunciation.Click
+    Private Sub OnPronunciationMenuClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPronunciation.Click
         Me.Refresh()
         ShowPronunciationDialog() 'pronounce(phoneme) dialog
     End Sub
@@ -278,7 +278,7 @@ Partial Public Class MainForm
     ''' The settings toolbar button and the Settings menu both call ChangeApplicationSettings with
     ''' -1.
     ''' </summary>
-    Private Sub OnSettingsStepDownClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tstrpbSetting.Click
+    Private Sub OnSettingsToolClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tstrpbSetting.Click
         ChangeApplicationSettings(-1)
     End Sub
 #End Region
@@ -290,13 +290,13 @@ Partial Public Class MainForm
     ''' <summary>
     ''' The Save menu item runs HandleStartStop and nothing else.
     ''' </summary>
-    Private Sub OnSettingsDialogClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSave.Click
+    Private Sub OnSaveMenuClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSave.Click
         HandleStartStop()
     End Sub
 #End Region
 
 #Region "Save As"
-    Private Sub OnNewProjectClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSaveAs.Click
+    Private Sub OnSaveAsMenuClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSaveAs.Click
         '@ Check if that event is allowed on that selected control
         If _isLoaded = False Then Exit Sub
         ' When idle, Save As runs and the document view is refreshed. When busy, the session is
@@ -310,7 +310,7 @@ Partial Public Class MainForm
             RestoreMinimizedWindow()
             If ShowMessageBox(App.Resources2.Strings2.Message107(), App.Resources2.Strings2.Message182(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.No Then Exit Sub
             StopConversion(False)
-            OnNewProjectClick(Nothing, Nothing)
+            OnSaveAsMenuClick(Nothing, Nothing)
         End If
     End Sub
 #End Region
@@ -320,14 +320,14 @@ Partial Public Class MainForm
     ''' The menu Close calls CloseDocument(False) without the _isLoaded guard that the toolbar Close
     ''' button applies.
     ''' </summary>
-    Private Sub OnDisablePlaybackClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuClose.Click
+    Private Sub OnCloseMenuClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuClose.Click
         CloseDocument(False)
     End Sub
-    Private Sub OnEnablePlaybackChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tstrpbClose.Click
+    Private Sub OnCloseToolClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tstrpbClose.Click
         '@ Check if that event is allowed on that selected control
         If _isLoaded = True Then CloseDocument(False)
     End Sub
-    Private Sub OnResetDocumentClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCloseAll.Click
+    Private Sub OnCloseAllMenuClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCloseAll.Click
         ' Closing all is allowed only when idle. The speaking timer is stopped first, and
         ' ExpirePlayFunction returning 2 ends the click there.
         If start = False Then
@@ -350,7 +350,7 @@ Partial Public Class MainForm
             ' dropped.
             If ShowMessageBox(App.Resources2.Strings2.Message107(), App.Resources2.Strings2.Message182(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
                 StopConversion(False)
-                OnResetDocumentClick(Nothing, Nothing)
+                OnCloseAllMenuClick(Nothing, Nothing)
             End If
         End If
     End Sub
@@ -358,20 +358,20 @@ Partial Public Class MainForm
 
 #End Region
 
-    Private Sub OnRefreshAndShrinkClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettings.Click
+    Private Sub OnSettingsMenuClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettings.Click
         Me.Refresh()
         ChangeApplicationSettings(-1)
     End Sub
 
 #End Region
-    Private Sub OnExitCleanup(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
-        ' Works as a re-entrancy guard. While ExitCode runs, _isExiting is False, so any nested
+    Private Sub OnTrayExitClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
+        ' Works as a re-entrancy guard. While ExitCode runs, _trayMenuIdle is False, so any nested
         ' Exit click does nothing. The flag is set back to True once ExitCode returns.
-        If _isExiting = True Then
-            _isExiting = False
+        If _trayMenuIdle = True Then
+            _trayMenuIdle = False
             RestoreMinimizedWindow()
             ExitCode(False, True)
-            _isExiting = True
+            _trayMenuIdle = True
         End If
     End Sub
 
@@ -395,7 +395,7 @@ Partial Public Class MainForm
             If restoreNormal = True Then Me.WindowState = FormWindowState.Normal
         End If
     End Sub
-    Private Sub OnTrayMenuOpening(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NotifyIconMain.MouseClick
+    Private Sub OnTrayIconClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NotifyIconMain.MouseClick
         ' Tray menu item 2 is enabled only while the window is minimized and hidden. Otherwise it
         ' is disabled, so the restore choice is offered only when there is something to restore.
         If Me.WindowState = FormWindowState.Minimized And Me.Visible = False Then
@@ -404,7 +404,7 @@ Partial Public Class MainForm
             cmnuSystemTray.Items(2).Enabled = False
         End If
     End Sub
-    Private Sub OnTrayIconMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NotifyIconMain.MouseDoubleClick
+    Private Sub OnTrayIconDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NotifyIconMain.MouseDoubleClick
         ' Double-clicking the tray icon restores the window only when it is hidden and minimized.
         ' Otherwise the click has no effect.
         If Me.WindowState = FormWindowState.Minimized And Me.Visible = False Then
@@ -418,7 +418,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' The Help menu item only calls OpenHelpLink.
     ''' </summary>
-    Private Sub OnStatusRefreshTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuHelpTS.Click
+    Private Sub OnHelpMenuClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuHelpTS.Click
         OpenHelpLink()
     End Sub
 #End Region
@@ -485,7 +485,7 @@ Partial Public Class MainForm
 
 
 #Region "Close An Opened Item in ListView"
-    Private Sub OnAutoRefreshTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuClose.Click
+    Private Sub OnListCloseClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuClose.Click
         Try
             ' Every list-item command shares this guard. The list must be non-empty, the selected
             ' item's second column must match lblTitle (the item shown in the editor), no session
@@ -513,9 +513,9 @@ Partial Public Class MainForm
     ''' Close All from the list's context menu reuses the menu's close-all logic, with errors sent
     ''' to ShowErrorReporter.
     ''' </summary>
-    Private Sub OnNewDocumentSafeClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuCloseAll.Click
+    Private Sub OnListCloseAllClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuCloseAll.Click
         Try
-            OnResetDocumentClick(Nothing, Nothing)
+            OnCloseAllMenuClick(Nothing, Nothing)
         Catch ex As Exception
             ShowErrorReporter(ex, Me.Name)
         End Try
@@ -523,7 +523,7 @@ Partial Public Class MainForm
 #End Region
 
 #Region "Speak An opened file in ListView"
-    Private Sub OnPlaybackPollTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuSpeak.Click
+    Private Sub OnListSpeakClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuSpeak.Click
         Try
             If lvwOpenedFileList.Items.Count = 0 Then Exit Sub
             If lblTitle.Text.Equals(lvwOpenedFileList.SelectedItems(0).SubItems(1).Text) = True Then
@@ -540,7 +540,7 @@ Partial Public Class MainForm
 #End Region
 
 #Region "Convert To Audio"
-    Private Sub OnPreviewTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuConvertToAudio.Click
+    Private Sub OnListConvertToAudioClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuConvertToAudio.Click
         Try
             If lvwOpenedFileList.Items.Count = 0 Then Exit Sub
             If lblTitle.Text.Equals(lvwOpenedFileList.SelectedItems(0).SubItems(1).Text) = True Then

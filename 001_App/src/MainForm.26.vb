@@ -8,7 +8,7 @@ Partial Public Class MainForm
     ''' When True, OnTimerTick forces its counter to 10000 on every tick, so the timer action runs
     ''' again on each tick for as long as this stays set, not just once.
     ''' </summary>
-    Private _stopRequested As Boolean
+    Private _showQuickStartNow As Boolean
     ''' <summary>
     ''' One tooltip instance shared by every hover handler below; each handler attaches its text to
     ''' a status strip, because ToolTip.SetToolTip takes a Control and ToolStrip items are not
@@ -225,7 +225,7 @@ Partial Public Class MainForm
     End Sub
 #End Region
 #Region "Main Menu"
-    Private Sub OnRefreshRequested(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTutorial.Click
+    Private Sub OnTutorialClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTutorial.Click
         ShowTutorial()
     End Sub
     Private Sub OnPricingClick(ByVal b As Object, ByVal c As System.EventArgs) Handles mnuPurchase.Click
@@ -259,19 +259,19 @@ Partial Public Class MainForm
             Call StopConversion(False)
         End If
     End Sub
-    Private Sub OnRefreshTick2(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
+    Private Sub OnAboutMenuClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
         Call aboutTextSpeaker()
     End Sub
     ''' <summary>
     ''' The flag is held False while the about box is open and set back to True afterwards, so any
     ''' code that reads it during the dialog sees False.
     ''' </summary>
-    Private Sub OnActivatedRefresh(ByVal sender As Object, ByVal e As System.EventArgs) Handles AboutTextSpeakerToolStripMenuItem.Click
-        If _isExiting = True Then
-            _isExiting = False
+    Private Sub OnAboutTextSpeakerItemClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles AboutTextSpeakerToolStripMenuItem.Click
+        If _trayMenuIdle = True Then
+            _trayMenuIdle = False
             Me.Focus()
             Call aboutTextSpeaker()
-            _isExiting = True
+            _trayMenuIdle = True
         End If
     End Sub
     ''' <summary>
@@ -322,7 +322,7 @@ Partial Public Class MainForm
     ''' When idle, this starts reading through ShowQuickStartWhenVisible(True); during a conversion it offers
     ''' to stop instead.
     ''' </summary>
-    Private Sub OnStopClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuQuickStart.Click
+    Private Sub OnQuickStartClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuQuickStart.Click
         If start = False Then
             ShowQuickStartWhenVisible(True)
         Else
@@ -376,7 +376,7 @@ Partial Public Class MainForm
     ''' disabled; during a conversion, the session is flagged as interrupted. The form is repainted
     ''' in both cases.
     ''' </summary>
-    Private Sub OnPlayMenuOpened(ByVal sender As Object, ByVal e As System.EventArgs) Handles txControlEditor.Zoomed
+    Private Sub OnEditorZoomed(ByVal sender As Object, ByVal e As System.EventArgs) Handles txControlEditor.Zoomed
         If start = False Then
             GetSpeakMenuItem().Enabled = False
         Else
@@ -495,13 +495,13 @@ Partial Public Class MainForm
     ''' <summary>
     ''' The static counter keeps its value between ticks and gains 1000 per tick. It reaches 10000
     ''' on the tenth tick, so the action runs exactly once (11000 and later no longer match) unless
-    ''' _stopRequested forces it back to 10000.
+    ''' _showQuickStartNow forces it back to 10000.
     ''' </summary>
     Private Sub OnTimerTick(ByVal sender As Object, ByVal args As System.EventArgs) Handles tmrWaitSpell.Tick
         Try
             Static _elapsedMs As Integer = 0
             _elapsedMs += 1000
-            If _stopRequested = True Then
+            If _showQuickStartNow = True Then
                 _elapsedMs = 10000
             End If
             If _elapsedMs = 10000 Then
@@ -527,28 +527,28 @@ Partial Public Class MainForm
     ''' disabled; during a conversion, the click marks the speech session as interrupted by the
     ''' user.
     ''' </summary>
-    Private Sub OnStartItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuEdit.DropDownItemClicked
+    Private Sub OnEditMenuItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuEdit.DropDownItemClicked
         If start = False Then
             GetSpeakMenuItem().Enabled = False
         Else
             AppState.SpeechSession.UserInterrupted = True
         End If
     End Sub
-    Private Sub OnStopItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuTools.DropDownItemClicked
+    Private Sub OnToolsMenuItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuTools.DropDownItemClicked
         If start = False Then
             GetSpeakMenuItem().Enabled = False
         Else
             AppState.SpeechSession.UserInterrupted = True
         End If
     End Sub
-    Private Sub OnSkipItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuHelp.DropDownItemClicked
+    Private Sub OnHelpMenuItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuHelp.DropDownItemClicked
         If start = False Then
             GetSpeakMenuItem().Enabled = False
         Else
             AppState.SpeechSession.UserInterrupted = True
         End If
     End Sub
-    Private Sub OnReplayItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuFile.DropDownItemClicked
+    Private Sub OnFileMenuItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuFile.DropDownItemClicked
         If start = False Then
             GetSpeakMenuItem().Enabled = False
         Else
@@ -560,14 +560,14 @@ Partial Public Class MainForm
     ''' The context menus add the pause test: with start True and pause 1, the speak item is
     ''' disabled and the session is not flagged.
     ''' </summary>
-    Private Sub OnPauseItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles cmnuListView.ItemClicked
+    Private Sub OnListViewMenuItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles cmnuListView.ItemClicked
         If start = False Or pause = 1 Then
             GetSpeakMenuItem().Enabled = False
         Else
             AppState.SpeechSession.UserInterrupted = True
         End If
     End Sub
-    Private Sub OnPlayPauseItemClicked(ByVal sender As Object, ByVal e As ToolStripItemClickedEventArgs) Handles cmnuEditor.ItemClicked
+    Private Sub OnEditorMenuItemClicked(ByVal sender As Object, ByVal e As ToolStripItemClickedEventArgs) Handles cmnuEditor.ItemClicked
         If start = False Or pause = 1 Then
             GetSpeakMenuItem().Enabled = False
         Else
@@ -590,7 +590,7 @@ Partial Public Class MainForm
     ''' Runs each time the File menu opens. The one-file check comes after UpdateMenuState, so
     ''' with a single open file Close All ends up disabled whatever that call set.
     ''' </summary>
-    Private Sub OnOpenedFilesChanged(ByVal sender As Object, ByVal e As EventArgs) Handles mnuFile.DropDownOpened
+    Private Sub OnFileMenuOpened(ByVal sender As Object, ByVal e As EventArgs) Handles mnuFile.DropDownOpened
         RebuildRecentFilesMenu()
         UpdateMenuState()
         If (Me.lvwOpenedFileList.Items.Count = 1) And (Me.mnuCloseAll.Enabled = True) Then

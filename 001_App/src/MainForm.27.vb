@@ -14,10 +14,10 @@ Partial Public Class MainForm
 
 #Region "Private Variables"
     ''' <summary>
-    ''' True while speech is playing. The playback event handlers below set and clear it, and
-    ''' OnSpeechTimerTick reads it to decide when to hide the status bar.
+    ''' True while the mouse is over the status bar. The enter and leave handlers below set and clear it, and
+    ''' OnStatusBarHideTimerTick reads it to decide when to hide the status bar.
     ''' </summary>
-    Private _speechActive As Boolean
+    Private _mouseOverStatusBar As Boolean
 #End Region
 
 #Region "Public Variables"
@@ -59,7 +59,7 @@ Partial Public Class MainForm
         Public FileList As List(Of String)
     End Structure
 
-    Private Sub ListViewMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles ToolStripStatusFileOpen.MouseUp
+    Private Sub OnStatusFileOpenMouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles ToolStripStatusFileOpen.MouseUp
         Dim index As Integer
         ' The menu logic runs only while nothing is being read and pause is not 1.
         If Not (start Or pause = 1) Then
@@ -113,7 +113,7 @@ Partial Public Class MainForm
     ''' Refreshes the page status while the editor is scrolled, but only when reading is not in
     ''' progress.
     ''' </summary>
-    Private Sub OnFormActivatedStart(ByVal sender As Object, ByVal e As EventArgs) Handles txControlEditor.VScroll
+    Private Sub OnEditorVScroll(ByVal sender As Object, ByVal e As EventArgs) Handles txControlEditor.VScroll
         If Not start Then
             UpdatePageStatus(Nothing, Nothing)
         End If
@@ -123,7 +123,7 @@ Partial Public Class MainForm
     ''' Cancels the opening of the list-view context menu while reading is in progress, so the menu
     ''' cannot open then by any route.
     ''' </summary>
-    Private Sub OnFormClosing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles cmnuListView.Opening
+    Private Sub OnListViewMenuOpening(ByVal sender As Object, ByVal e As CancelEventArgs) Handles cmnuListView.Opening
         If start Then
             e.Cancel = True
         End If
@@ -169,67 +169,67 @@ Partial Public Class MainForm
         TopMost = False
     End Sub
 
-    Private Sub OnStatusBarMouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub OnEditorMouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
         ' The Y value is in the sender's client coordinates. The status bar is shown only below
-        ' that row and only when auto-speak is on.
-        If e.Y > 870 AndAlso _autoSpeakEnabled Then
+        ' that row and only in full screen.
+        If e.Y > 870 AndAlso _isFullScreen Then
             ShowStatusBar()
         End If
     End Sub
 
     ''' <summary>
-    ''' These handlers only switch _speechActive. Begun, resumed, restarted and continued set it to
-    ''' True; ended, paused, stopped and halted set it to False.
+    ''' These handlers only switch _mouseOverStatusBar: entering a part of the status bar sets it to
+    ''' True, leaving it sets it to False.
     ''' </summary>
-    Private Sub OnPlaybackBegun(ByVal sender As Object, ByVal e As EventArgs)
-        _speechActive = True
+    Private Sub OnStatusBarMouseEnter(ByVal sender As Object, ByVal e As EventArgs)
+        _mouseOverStatusBar = True
     End Sub
 
-    Private Sub OnPlaybackEnded(ByVal sender As Object, ByVal e As EventArgs)
-        _speechActive = False
+    Private Sub OnStatusBarMouseLeave(ByVal sender As Object, ByVal e As EventArgs)
+        _mouseOverStatusBar = False
     End Sub
 
-    Private Sub OnPlaybackResumed(ByVal sender As Object, ByVal e As EventArgs)
-        _speechActive = True
+    Private Sub OnPageNoMouseEnter(ByVal sender As Object, ByVal e As EventArgs)
+        _mouseOverStatusBar = True
     End Sub
 
-    Private Sub OnPlaybackPaused(ByVal sender As Object, ByVal e As EventArgs)
-        _speechActive = False
+    Private Sub OnPageNoMouseLeave(ByVal sender As Object, ByVal e As EventArgs)
+        _mouseOverStatusBar = False
     End Sub
 
-    Private Sub OnPlaybackStopped(ByVal sender As Object, ByVal e As EventArgs)
-        _speechActive = False
+    Private Sub OnProgressBarMouseLeave(ByVal sender As Object, ByVal e As EventArgs)
+        _mouseOverStatusBar = False
     End Sub
 
-    Private Sub OnPlaybackRestarted(ByVal sender As Object, ByVal e As EventArgs)
-        _speechActive = True
+    Private Sub OnProgressBarMouseEnter(ByVal sender As Object, ByVal e As EventArgs)
+        _mouseOverStatusBar = True
     End Sub
 
-    Private Sub OnPlaybackContinued(ByVal sender As Object, ByVal e As EventArgs)
-        _speechActive = True
+    Private Sub OnStatusProcessMouseEnter(ByVal sender As Object, ByVal e As EventArgs)
+        _mouseOverStatusBar = True
     End Sub
 
-    Private Sub OnPlaybackHalted(ByVal sender As Object, ByVal e As EventArgs)
-        _speechActive = False
+    Private Sub OnStatusProcessMouseLeave(ByVal sender As Object, ByVal e As EventArgs)
+        _mouseOverStatusBar = False
     End Sub
 
     ''' <summary>
-    ''' Polls the playback state. The timer keeps running while speech is active, and hides the
-    ''' status bar and stops itself at the first tick after speech stops.
+    ''' Polls the mouse over the status bar. The timer keeps running while the mouse is over it, and
+    ''' hides the status bar and stops itself at the first tick after the mouse has left it.
     ''' </summary>
-    Private Sub OnSpeechTimerTick(ByVal sender As Object, ByVal e As EventArgs) Handles PlaybackTimer.Tick
-        ' With auto-speak off, the timer stops without touching the status bar.
-        If Not _autoSpeakEnabled Then
+    Private Sub OnStatusBarHideTimerTick(ByVal sender As Object, ByVal e As EventArgs) Handles PlaybackTimer.Tick
+        ' Outside full screen, the timer stops without touching the status bar.
+        If Not _isFullScreen Then
             PlaybackTimer.Stop()
             Return
         End If
-        If Not _speechActive Then
+        If Not _mouseOverStatusBar Then
             HideStatusBar()
             PlaybackTimer.Stop()
         End If
     End Sub
 
-    Private Sub OnAutoSpeakTick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuFullScreen.Click
+    Private Sub OnFullScreenClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuFullScreen.Click
         ToggleFullScreen()
     End Sub
 
@@ -237,14 +237,14 @@ Partial Public Class MainForm
     ''' Acts as the start/stop switch for reading. It starts a reminder session when idle and asks
     ''' for confirmation before stopping when reading.
     ''' </summary>
-    Private Sub ToggleReading()
+    Private Sub ShowReminderDialog()
         If Not _isLoaded Then
             Return
         End If
         ' Calls from other threads are sent back to the UI thread through Invoke and run this same
         ' method there, because the code below works with controls.
         If Me.InvokeRequired Then
-            Me.Invoke(New FinishHandler(AddressOf ToggleReading))
+            Me.Invoke(New FinishHandler(AddressOf ShowReminderDialog))
         Else
             Try
                 ' With an empty voice list, the user is warned and offered downloads instead of
@@ -284,8 +284,8 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub OnToggleReadingClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuReminder.Click
-        ToggleReading()
+    Private Sub OnReminderClick(ByVal sender As Object, ByVal e As EventArgs) Handles mnuReminder.Click
+        ShowReminderDialog()
     End Sub
 
     Private Sub RefreshPlayback()
@@ -293,15 +293,15 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub ReloadVoiceList()
-        OnPauseClick(Nothing, Nothing)
+        OnBeginSpeakingClick(Nothing, Nothing)
     End Sub
 
     Private Sub ReloadFileList()
-        OnSettingsClick(Nothing, Nothing)
+        OnPauseToolClick(Nothing, Nothing)
     End Sub
 
     Private Sub RefreshMenuState()
-        OnStartClick(Nothing, Nothing)
+        OnStopToolClick(Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -517,7 +517,7 @@ Partial Public Class MainForm
         OpenVoiceDownloaderDialog()
     End Sub
 
-    Private Sub OnMainFormLoad(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnMainFormShown(ByVal sender As Object, ByVal e As EventArgs)
         Dim launchItem As ToolStripMenuItem = DSHelpMenu.HelpMenuHelper.GetLaunchMenuItem()
         ' RemoveAt(1) is called twice, which removes the second and third entries of the original
         ' list. The launch item must start with at least three entries, and mnuFile must have at
@@ -544,19 +544,19 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Both speak-option buttons run the pause handler.
     ''' </summary>
-    Private Sub OnRescanVoicesClick(ByVal sender As Object, ByVal e As EventArgs) Handles tstrpbSpeakOption.ButtonClick
-        OnPauseClick(Nothing, Nothing)
+    Private Sub OnSpeakOptionButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles tstrpbSpeakOption.ButtonClick
+        OnBeginSpeakingClick(Nothing, Nothing)
     End Sub
 
-    Private Sub OnReloadVoicesClick(ByVal sender As Object, ByVal e As EventArgs) Handles tstrpbSpeakCurrentFile.Click
-        OnPauseClick(Nothing, Nothing)
+    Private Sub OnSpeakCurrentFileClick(ByVal sender As Object, ByVal e As EventArgs) Handles tstrpbSpeakCurrentFile.Click
+        OnBeginSpeakingClick(Nothing, Nothing)
     End Sub
 
-    Private Sub OnRegisterClick(ByVal sender As Object, ByVal e As EventArgs) Handles tstrpbSpeakCurrentPosition.Click
+    Private Sub OnSpeakCurrentPositionClick(ByVal sender As Object, ByVal e As EventArgs) Handles tstrpbSpeakCurrentPosition.Click
         SpeakCurrentPosition()
     End Sub
 
-    Private Sub OnAboutClick(ByVal sender As Object, ByVal e As EventArgs) Handles tstrpbSpeakHighlightedText.Click
+    Private Sub OnSpeakHighlightedTextToolClick(ByVal sender As Object, ByVal e As EventArgs) Handles tstrpbSpeakHighlightedText.Click
         SpeakSelection()
     End Sub
 End Class

@@ -66,7 +66,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Engine notifications: a word moves the highlight and the progress, the start of synthesis
     ''' or audio puts the controls into the running state, the end of the process hands over to
-    ''' ProcessSpeechRequest, and an error goes through the error filter. Test playbacks of the
+    ''' OnSpeechProcessEnded, and an error goes through the error filter. Test playbacks of the
     ''' voice check only report their error through the last error, so their events are ignored.
     ''' </summary>
     Private Sub OnSpeechHasEvent(ByVal sender As Object, ByVal e As HasEventArgs) Handles synth.HasEvent
@@ -83,7 +83,7 @@ Partial Public Class MainForm
                         StartSpeaking()
                     End If
                 Case ChantCallback.ProcessActive
-                    ProcessSpeechRequest()
+                    OnSpeechProcessEnded()
                 Case ChantCallback.Error
                     If Not TryRemoveCallbackAndInvoke(GetSpeechEngine().GetLastErrorString(), GetSpeechEngine().GetLastErrorMessage(), GetSpeechEngine().GetLastError()) Then
                         VoiceErrorOccured()
@@ -291,7 +291,7 @@ Partial Public Class MainForm
         IsInvokedFromThread = True
         SpeakSelection()
         IsInvokedFromThread = False
-        Return speak AndAlso Not IsLicenseBlocked
+        Return speak AndAlso Not HasSyntaxError
     End Function
 
     ''' <summary>
@@ -350,8 +350,8 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Starts the start-up delay before Quick Start; True shows it at the next tick.
     ''' </summary>
-    Private Sub startPause(ByVal immediately As Boolean)
-        _stopRequested = immediately
+    Private Sub StartQuickStartDelay(ByVal immediately As Boolean)
+        _showQuickStartNow = immediately
         GetSpeakingTimer().Enabled = True
     End Sub
 
@@ -454,12 +454,12 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Decides whether the word at this position is highlighted as the engine reports it. Inside
     ''' a pronunciation that replaced a word, the original word (_tailStart, _tailLength) is
-    ''' highlighted instead; cursorPosition collects how much longer the pronunciations before the
+    ''' highlighted instead; pronunciationShift collects how much longer the pronunciations before the
     ''' position are, so later positions are moved back onto the editor text.
     ''' </summary>
     Private Function HighLigthWordAllowed(ByVal position As Integer) As Boolean
         _tailLength = 0
-        cursorPosition = 0
+        pronunciationShift = 0
         If skipPronunciation Is Nothing Then Return True
         For Each skip As SkipPositionHighlight In skipPronunciation
             If position >= skip.startPosition AndAlso position < skip.endPosition Then
@@ -467,7 +467,7 @@ Partial Public Class MainForm
                 _tailLength = skip.wordLength
                 Return False
             End If
-            If skip.endPosition <= position Then cursorPosition += skip.extraLength
+            If skip.endPosition <= position Then pronunciationShift += skip.extraLength
         Next
         Return True
     End Function
@@ -519,7 +519,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' The text as one markup document for the file writer.
     ''' </summary>
-    Private Function TestNewAudioEngine(ByVal text As String) As String
+    Private Function WrapInSpeakElement(ByVal text As String) As String
         Return "<speak>" & text & "</speak>"
     End Function
 
@@ -575,7 +575,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Reads the saved pronunciation table (DictionaryData) and loads the current voice's entries.
     ''' </summary>
-    Private Sub CheckPronunciationValue(ByVal value As String)
+    Private Sub LoadPronunciationTable(ByVal value As String)
         Dim table As List(Of PronunciationSettings) = TryCast(DeserializeFromBase64(value), List(Of PronunciationSettings))
         If table Is Nothing Then Return
         settings.pronunciationTableList = table

@@ -76,7 +76,7 @@ Partial Public Class MainForm
 
             ' Only one blank entry can exist because its item key is the looked-up text. If it is
             ' already listed, it is reselected and cleared instead of added again; any supplied
-            ' text is inserted and HandleFormLoad(Nothing, Nothing) runs.
+            ' text is inserted and HandleEditorChanged(Nothing, Nothing) runs.
             If lvwOpenedFileList.Items.ContainsKey(ResourceStrings.StringLookup.GetText(22474)) Then
                 Dim itemindex As Integer = lvwOpenedFileList.Items.IndexOfKey(ResourceStrings.StringLookup.GetText(22474))
                 lvwOpenedFileList.Items(itemindex).Selected = True
@@ -86,7 +86,7 @@ Partial Public Class MainForm
 
                     txControlEditor.Selection.Text = textSelectedInNewFile
 
-                    HandleFormLoad(Nothing, Nothing)
+                    HandleEditorChanged(Nothing, Nothing)
 
                 End If
 
@@ -203,7 +203,7 @@ Partial Public Class MainForm
             End If
 
 
-            OpenBinaryFiles(filePath)
+            CloseDocumentByPath(filePath)
 
             ' If loading left the list empty, a blank entry is added. True is needed to get past
             ' the start check.
@@ -231,7 +231,7 @@ Partial Public Class MainForm
 
 
     ''' <summary>
-    ''' Closes the current document by passing an empty path to OpenBinaryFiles, then makes sure at
+    ''' Closes the current document by passing an empty path to CloseDocumentByPath, then makes sure at
     ''' least one list entry remains.
     ''' </summary>
     Private Sub CloseDocument(Optional force As Boolean = False)
@@ -261,7 +261,7 @@ Partial Public Class MainForm
                 RemoveInactivePlaceholder()
             End If
 
-            OpenBinaryFiles("")
+            CloseDocumentByPath("")
 
             If lvwOpenedFileList.Items.Count <= 0 Then
                 OpenDocumentTab(True)
@@ -549,7 +549,7 @@ Partial Public Class MainForm
 
                 ' The handler is attached to the new dropdown, so every rebuild brings its own
                 ' subscription.
-                AddHandler audioFilesMenu.ItemClicked, AddressOf OnSecondaryItemClicked
+                AddHandler audioFilesMenu.ItemClicked, AddressOf OnAudioFileItemClicked
 
                 If audioFilesMenu.Items.Count > 0 Then
 

@@ -24,7 +24,7 @@ Partial Public Class MainForm
     ''' Source of the untitled entry: it has no file, so selecting it empties the editor quietly
     ''' instead of reporting a missing file.
     ''' </summary>
-    Private msgTextFileAppClosed As String = ResourceStrings.StringLookup.GetText(22474)
+    Private _untitledSourceName As String = ResourceStrings.StringLookup.GetText(22474)
 
 #End Region
 
@@ -85,7 +85,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' A file may be added only when it can be opened for reading.
     ''' </summary>
-    Private Function checkifsuccess(ByVal filename As String) As Boolean
+    Private Function CanOpenForReading(ByVal filename As String) As Boolean
         Try
             Using stream As FileStream = File.OpenRead(filename)
             End Using
@@ -100,7 +100,7 @@ Partial Public Class MainForm
     ''' header, otherwise it is recorded as a failed PDF. A file that cannot be read is recorded as
     ''' access denied. False skips the file.
     ''' </summary>
-    Private Function CheckHTML(ByVal filename As String, ByVal format As String) As Boolean
+    Private Function CheckFileContent(ByVal filename As String, ByVal format As String) As Boolean
         Try
             Dim head(4) As Byte
             Using stream As FileStream = File.OpenRead(filename)
@@ -236,7 +236,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' After a file handed over by a second launch has been added, shows its text in the editor.
     ''' </summary>
-    Private Sub ExtractTextFromPdf()
+    Private Sub OpenSelectedFileIfAny()
         If lvwOpenedFileList.SelectedItems.Count > 0 Then OpenSelectedFile()
     End Sub
 
@@ -253,7 +253,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Adds the attribute to a file's attributes.
     ''' </summary>
-    Private Sub setReadOnly(ByVal filePath As String, ByVal attribute As FileAttributes)
+    Private Sub AddFileAttribute(ByVal filePath As String, ByVal attribute As FileAttributes)
         If File.Exists(filePath) Then File.SetAttributes(filePath, File.GetAttributes(filePath) Or attribute)
     End Sub
 
@@ -314,7 +314,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' The type shown in the add dialog for an extension: ".pdf" gives "PDF".
     ''' </summary>
-    Private Function GetFileNameOnly(ByVal extension As String) As String
+    Private Function GetFileTypeLabel(ByVal extension As String) As String
         Return extension.TrimStart("."c).ToUpperInvariant()
     End Function
 
@@ -346,7 +346,7 @@ Partial Public Class MainForm
 #Region " Recent files and saved lists "
 
     ''' <summary>
-    ''' Puts a file at the top of Recent Files (whose items' text is the path OnInvokeItemClicked
+    ''' Puts a file at the top of Recent Files (whose items' text is the path OnRecentFileItemClicked
     ''' opens), without duplicates and keeping the ten latest.
     ''' </summary>
     Private Sub RegisterOpenedFile(ByVal filePath As String)
@@ -387,7 +387,7 @@ Partial Public Class MainForm
             If (textSpeakerLicensor Is Nothing OrElse Not textSpeakerLicensor.IsRegistered()) AndAlso lvwOpenedFileList.Items.Count >= 5 Then Exit For
             Dim item As New ListViewItem("")
             item.SubItems.Add(GetFormattedTitle(filePath))
-            item.SubItems.Add(GetFileNameOnly(Path.GetExtension(filePath)))
+            item.SubItems.Add(GetFileTypeLabel(Path.GetExtension(filePath)))
             item.SubItems.Add(FormatFileSize(New FileInfo(filePath).Length))
             item.SubItems.Add("")
             item.Tag = CreateDataStore(filePath, Nothing, False, True, Nothing, Nothing, Nothing)
@@ -466,9 +466,9 @@ Partial Public Class MainForm
     ''' After each change of the text: text typed just after a highlighted passage does not take
     ''' its back colour, and undo/redo follow the editor.
     ''' </summary>
-    Private Sub AddandRemoveDoubleClickJustAfterCursor()
+    Private Sub RefreshAfterEditorChange()
         Try
-            If txControlEditor.Selection.Length = 0 AndAlso Not RemoveOCRSelectionCanExec() Then txControlEditor.SelectionBackColor = txControlEditor.BackColor
+            If txControlEditor.Selection.Length = 0 AndAlso Not IsInHighlightedArea() Then txControlEditor.SelectionBackColor = txControlEditor.BackColor
             UpdateEditorState()
         Catch ex As Exception
 
@@ -494,7 +494,7 @@ Partial Public Class MainForm
     ''' True when the caret or selection lies in a highlighted passage (after an opening marker
     ''' that is not yet closed), so Remove Highlight Area can act.
     ''' </summary>
-    Private Function RemoveOCRSelectionCanExec() As Boolean
+    Private Function IsInHighlightedArea() As Boolean
         Dim text As String = txControlEditor.Text
         Dim before As String = text.Substring(0, Math.Min(txControlEditor.Selection.Start, text.Length))
         Return before.LastIndexOf(ResourceStrings.StringLookup.GetString(910)) > before.LastIndexOf(ResourceStrings.StringLookup.GetString(934)) OrElse
@@ -526,7 +526,7 @@ Partial Public Class MainForm
     ''' Spell-out for an engine of version 4, which has no spell tag: the selected letters are
     ''' written apart so each is spoken on its own.
     ''' </summary>
-    Private Sub ScanFields()
+    Private Sub SpellOutSelection()
         If txControlEditor.Selection.Length = 0 Then Return
         txControlEditor.Selection.Text = String.Join(" ", txControlEditor.Selection.Text.ToCharArray())
     End Sub
@@ -663,7 +663,7 @@ Partial Public Class MainForm
     ''' current document through the parameterless CloseDocument (untitled reset, removal, new
     ''' document when the list empties); a path removes that file's entry.
     ''' </summary>
-    Private Sub OpenBinaryFiles(ByVal filePath As String)
+    Private Sub CloseDocumentByPath(ByVal filePath As String)
         If filePath = "" Then
             CloseDocument()
             Return

@@ -33,7 +33,7 @@ Partial Public Class MainForm
         Else
             settings.outputFormat = "wav"
         End If
-        SpeakFromStart(Nothing, Nothing)
+        ConvertCurrentFileClick(Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -47,7 +47,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' True while a checked file remains from SegmentCount on.
     ''' </summary>
-    Private Function ProcessFormatList(ByVal state As Object) As Boolean
+    Private Function HasCheckedFileLeft(ByVal state As Object) As Boolean
         For index As Integer = SegmentCount To lvwOpenedFileList.Items.Count - 1
             If lvwOpenedFileList.Items(index).Checked Then Return True
         Next
@@ -58,7 +58,7 @@ Partial Public Class MainForm
     ''' A conversion batch needs a usable output folder; its progress timer is armed for the MP3
     ''' step and the end of each file is asked for from the engine. A spoken batch needs nothing.
     ''' </summary>
-    Private Function SetConvertedFormatList() As Boolean
+    Private Function PrepareBatchConversion() As Boolean
         If Not _audioConvertMode Then Return True
         If Not ValidateOutputSettings(Nothing) Then Return False
         GetSpeechEngine().RegisterCallback(Chant.Shared.ChantCallback.ProcessActive)
@@ -99,7 +99,7 @@ Partial Public Class MainForm
     ''' True when no earlier conversion is still writing its output: neither the WAV join thread
     ''' nor the MP3 encoder is at work.
     ''' </summary>
-    Private Function UpdatathreadOB(ByVal state As Object) As Boolean
+    Private Function NoOutputPending(ByVal state As Object) As Boolean
         Return Not _isJoining AndAlso IsNothing(_mp3Converter)
     End Function
 
@@ -109,7 +109,7 @@ Partial Public Class MainForm
     ''' armed for the MP3 step and the end of the conversion is asked for from the engine.
     ''' </summary>
     Private Function CanStartConversion(ByVal state As Object) As Boolean
-        If Not UpdatathreadOB(Nothing) Then Return False
+        If Not NoOutputPending(Nothing) Then Return False
         If Not start AndAlso cboSpeakingVoice.Items.Count = 0 Then
             ShowNoVoicesWarning()
             Return False
@@ -133,7 +133,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Refreshes the Play Audio menu from the converted files of the list.
     ''' </summary>
-    Private Sub MP3ToolClickSub()
+    Private Sub RefreshPlayAudioMenu()
         RebuildFileIndex()
         RebuildRecentFilesMenu()
     End Sub

@@ -39,7 +39,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Builds the window, then runs the start-up in the order the code needs: the licence check,
     ''' help menu, error reporter and speech engine first, then the settings file, the docked file
-    ''' list and the hotkeys. Load and Shown then run OnFormLoad and OnMainFormLoad.
+    ''' list and the hotkeys. Load and Shown then run OnFormLoad and OnMainFormShown.
     ''' </summary>
     Public Sub New()
         InitializeComponent()
@@ -47,7 +47,7 @@ Partial Public Class MainForm
         _appDataFolder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), Application.ProductName)
         _defaultXmlPath = Path.Combine(_appDataFolder, "Settings.xml")
         docPath = Application.StartupPath & Path.DirectorySeparatorChar
-        _isExiting = True
+        _trayMenuIdle = True
         _filePaths = New List(Of String)
         _fileIndexMap = New Hashtable
         _ignoredErrorCodes = New List(Of String)
@@ -75,7 +75,7 @@ Partial Public Class MainForm
         If Not String.IsNullOrEmpty(settings.uiLanguage) Then ApplyLanguage(settings.uiLanguage)
 
         AddHandler Load, AddressOf OnFormLoad
-        AddHandler Shown, AddressOf OnMainFormLoad
+        AddHandler Shown, AddressOf OnMainFormShown
         AddHandler Shown, AddressOf OnReminderLaunchShown
         AddHandler Application.ThreadException, AddressOf OnThreadException
         AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf OnUnhandledException
@@ -299,23 +299,23 @@ Partial Public Class MainForm
     ''' bottom of the editor. A second call returns to the window as it was.
     ''' </summary>
     Private Sub ToggleFullScreen()
-        If Not _autoSpeakEnabled Then
+        If Not _isFullScreen Then
             _stateBeforeFullScreen = WindowState
-            _autoSpeakEnabled = True
+            _isFullScreen = True
             WindowState = FormWindowState.Normal
             HideStatusBar()
             WindowState = FormWindowState.Maximized
             SetStatusBarHoverEvents(True)
         Else
-            _autoSpeakEnabled = False
+            _isFullScreen = False
             SetStatusBarHoverEvents(False)
             PlaybackTimer.Stop()
             ShowStatusBar()
             StopIdleTimer()
             WindowState = _stateBeforeFullScreen
         End If
-        mnuFullScreen.Checked = _autoSpeakEnabled
-        tstrpbFullScreen.Checked = _autoSpeakEnabled
+        mnuFullScreen.Checked = _isFullScreen
+        tstrpbFullScreen.Checked = _isFullScreen
     End Sub
 
     ''' <summary>

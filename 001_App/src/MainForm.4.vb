@@ -15,7 +15,7 @@ Partial Public Class MainForm
     Private ChunkStart As Integer
     Private _conversionReady As Boolean
     Private _queueIndex As Integer
-    Public cursorPosition As Integer
+    Public pronunciationShift As Integer
     Private _voiceDialog As VoiceDialog
     Private SourceFilePath As String
     ''' <summary>
@@ -157,15 +157,15 @@ Partial Public Class MainForm
 
         Try
             If HighLigthWordAllowed(position) Then
-                ' A position past cursorPosition is treated as counted from the cursor, so the
+                ' A position past pronunciationShift is treated as counted from the cursor, so the
                 ' cursor is subtracted. Example: position 300 with cursor 100 selects from 200.
                 ' Otherwise the position is used as is. _highlightStart and _highlightLength are
                 ' stored even when word highlighting is turned off.
-                If cursorPosition < position Then
-                    _highlightStart = position - cursorPosition
+                If pronunciationShift < position Then
+                    _highlightStart = position - pronunciationShift
                     _highlightLength = length
                     If settings.highlightWord Then
-                        txControlEditor.Select(position - cursorPosition, length)
+                        txControlEditor.Select(position - pronunciationShift, length)
                     End If
                 Else
                     _highlightStart = position
@@ -209,7 +209,7 @@ Partial Public Class MainForm
                     pbarProgress.Value = progress
                 End If
             ElseIf IsSpeakingSelection Then
-                progress = CInt((ttsEvent.Position + _currentPageIndex) / _totalLength * _progressScale)
+                progress = CInt((ttsEvent.Position + _selectionChunkOffset) / _totalLength * _progressScale)
                 If progress <= 100 AndAlso pbarProgress.Value < progress Then
                     pbarProgress.Value = progress
                 End If
@@ -330,7 +330,7 @@ Partial Public Class MainForm
                 mnuPause.Enabled = True
                 mnuStop.Enabled = True
                 RaiseEvent SpeakStartedEvt(True)
-                If Not HasPlaybackOffset AndAlso Not IsPlaybackStopped AndAlso Not ResumeFromStart Then
+                If Not HasPlaybackOffset AndAlso Not IsPlaybackStopped AndAlso Not IsNextSelectionChunk Then
                     Me.Refresh()
                     _progressScale = 100
                     lblCounter.Visible = True

@@ -20,7 +20,7 @@ Partial Public Class MainForm
     ''' AppendToList sets this to True each time it adds an entry, and nothing shown here sets it
     ''' back.
     ''' </summary>
-    Private _isCancelRequested As Boolean
+    Private _hasSummaryEntries As Boolean
 
 #End Region
 
@@ -79,17 +79,17 @@ Partial Public Class MainForm
                 Exit Sub
             End If
 
-            ' Remove Highlight Area needs SSML markup and RemoveOCRSelectionCanExec to agree. The
+            ' Remove Highlight Area needs SSML markup and IsInHighlightedArea to agree. The
             ' context-menu item always mirrors the main-menu item.
             If HasSsmlMarkup() Then
-                mnuRemoveHighlightArea.Enabled = RemoveOCRSelectionCanExec()
+                mnuRemoveHighlightArea.Enabled = IsInHighlightedArea()
                 cmnuRemoveHighlightArea.Enabled = mnuRemoveHighlightArea.Enabled
             Else
                 mnuRemoveHighlightArea.Enabled = False
                 cmnuRemoveHighlightArea.Enabled = False
             End If
 
-            mnuHighlightArea.Enabled = IsSelectionWrapped()
+            mnuHighlightArea.Enabled = CanHighlightSelection()
             cmnuHighlightArea.Enabled = mnuHighlightArea.Enabled
         Catch ex As Exception
 
@@ -383,10 +383,10 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub AppendToList(ByVal targetList As List(Of String), ByVal entry As String)
         ' A Nothing list is ignored. Otherwise the entry is added even if it is already present,
-        ' and _isCancelRequested is set.
+        ' and _hasSummaryEntries is set.
         If Not IsNothing(targetList) Then
             targetList.Add(entry)
-            _isCancelRequested = True
+            _hasSummaryEntries = True
         End If
     End Sub
 

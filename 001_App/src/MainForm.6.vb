@@ -10,11 +10,11 @@ Partial Public Class MainForm
     ''' ends, either after the loop or in FinishLoading.
     ''' </summary>
     Private _isFileAddOpen As Boolean
-    Private _outputDirectory As String
+    Private _pdfPassword As String
     ''' <summary>
     ''' The five result lists below are created empty at the start of every batch, so
     ''' ShowSummaryDialog only reports the current run. The code here appends missing paths to
-    ''' _invalidFiles and paths refused by checkifsuccess to _rejectedFiles.
+    ''' _invalidFiles and paths refused by CanOpenForReading to _rejectedFiles.
     ''' </summary>
     Private _accessDeniedFiles As List(Of String)
     Private _existingFiles As List(Of String)
@@ -53,7 +53,7 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Works through _addedFilePaths in order. For each path it checks existence, applies the
-    ''' unregistered limit, shows progress, filters with checkifsuccess and the per-extension
+    ''' unregistered limit, shows progress, filters with CanOpenForReading and the per-extension
     ''' checks, then builds a ListViewItem and hands it to AddOpenedFile. Every UI call goes through
     ''' Me.Invoke when InvokeRequired, so the method behaves the same on a worker thread or on the
     ''' UI thread. Cleanup, menu refresh and the optional summary run in the outer Finally.
@@ -75,11 +75,11 @@ Partial Public Class MainForm
             _failedPdfFiles = New List(Of String)
             _invalidFiles = New List(Of String)
             _rejectedFiles = New List(Of String)
-            _isCancelRequested = False
+            _hasSummaryEntries = False
             _batchFailed = False
             ' A single delegate is built once and reused for every extension check. Each call
             ' passes the path and the extension string being tested.
-            Dim contentCheck As New FileTypeMatcher(AddressOf CheckHTML)
+            Dim contentCheck As New FileTypeMatcher(AddressOf CheckFileContent)
             For initFile As Integer = 0 To _addedFilePaths.Count - 1
                 ' Leaving the loop here still runs the post-loop close, status reset and the outer
                 ' Finally.
@@ -165,7 +165,7 @@ Partial Public Class MainForm
                         ' and the batch total. For example, the third file of 7 gives "3", then
                         ' the string, then "7".
                         If _noWaitMode = False Then
-                            Dim fileType As String = GetFileNameOnly(GetFileExtension(_addedFilePaths.Item(initFile)))
+                            Dim fileType As String = GetFileTypeLabel(GetFileExtension(_addedFilePaths.Item(initFile)))
                             Dim filePath As String = _addedFilePaths.Item(initFile)
                             ' The size shown comes from FileInfo.Length formatted by
                             ' FormatFileSize. FileInfo.Length throws if the file has
@@ -204,10 +204,10 @@ Partial Public Class MainForm
 
                         Try
 
-                            ' checkifsuccess decides whether the file may be added. False records
+                            ' CanOpenForReading decides whether the file may be added. False records
                             ' the path as rejected and skips it. If the call throws, the exception
                             ' is swallowed and the file goes on to be added.
-                            Dim readCheck As New FileFilterPredicate(AddressOf checkifsuccess)
+                            Dim readCheck As New FileFilterPredicate(AddressOf CanOpenForReading)
 
                             If Me.InvokeRequired Then
 
@@ -239,7 +239,7 @@ Partial Public Class MainForm
                             displayTitle = GetPreviouslyFileOpened(_addedFilePaths.Item(initFile))
                             item.SubItems.Add(displayTitle)
                             ' The Tag carries the store built by CreateDataStore. One extension
-                            ' block below replaces it with a store that includes _outputDirectory.
+                            ' block below replaces it with a store that includes _pdfPassword.
                             item.Tag = CreateDataStore(_addedFilePaths.Item(initFile), Nothing, False, True, Nothing, Nothing, Nothing)
                             item.ToolTipText = _addedFilePaths.Item(initFile)
                             item.Name = _addedFilePaths.Item(initFile)
@@ -379,7 +379,7 @@ Partial Public Class MainForm
                         End Try
                         ' This block sits outside the Try, so an exception here reaches the outer
                         ' Catch and ends the whole batch through ShowErrorReporter. When start is
-                        ' False and _outputDirectory is set, the Tag is rebuilt to carry that
+                        ' False and _pdfPassword is set, the Tag is rebuilt to carry that
                         ' directory.
                         If GetFileExtension(_addedFilePaths.Item(initFile)).Equals(ResourceStrings.StringLookup.GetString(23860), StringComparison.CurrentCultureIgnoreCase) = True Then
                             If start = False Then
@@ -392,8 +392,8 @@ Partial Public Class MainForm
                                 If contentFits = False Then
                                     Continue For
                                 End If
-                                If Not IsNothing(_outputDirectory) Then
-                                    item.Tag = CreateDataStore(_addedFilePaths.Item(initFile), Nothing, False, True, Nothing, Nothing, _outputDirectory)
+                                If Not IsNothing(_pdfPassword) Then
+                                    item.Tag = CreateDataStore(_addedFilePaths.Item(initFile), Nothing, False, True, Nothing, Nothing, _pdfPassword)
                                 End If
                             End If
                             item.SubItems.Add(ResourceStrings.StringLookup.GetString(24570))
@@ -502,9 +502,9 @@ Partial Public Class MainForm
             Else
                 updateMenus.Invoke()
             End If
-            ' The summary only appears when a cancel was requested. filesReached tells it how many
+            ' The summary only appears when an entry was listed. filesReached tells it how many
             ' files were reached.
-            If _isCancelRequested = True Then
+            If _hasSummaryEntries = True Then
                 ShowSummaryDialog(filesReached)
             End If
             _isLoadComplete = True

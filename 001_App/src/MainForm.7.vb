@@ -16,7 +16,7 @@ Partial Public Class MainForm
     Private _hideAddDialog As Boolean
     Private _fileAddWorker As Thread
     Private _pendingFilePath As String
-    Private _pendingSaveFlag As String
+    Private _pendingIsFromPdf As String
     Private _isFocusCheckEnabled As Boolean = True
 
     Private Sub UpdateFileContentsOnUi()
@@ -188,7 +188,7 @@ Partial Public Class MainForm
                             _pendingFilePath = filename
                             ' The Boolean is kept as its string form and turned back with CBool
                             ' when the pending open is replayed.
-                            _pendingSaveFlag = CStr(isFromPdf)
+                            _pendingIsFromPdf = CStr(isFromPdf)
                             prfReader.StopSpeak()
                             Exit Sub
 
@@ -229,7 +229,7 @@ Partial Public Class MainForm
                     End If
 
                     filename = _pendingFilePath
-                    isFromPdf = CBool(_pendingSaveFlag)
+                    isFromPdf = CBool(_pendingIsFromPdf)
                 End If
 
                 IsFileSource = True
@@ -242,9 +242,9 @@ Partial Public Class MainForm
                 IsFileSource = False
                 _isLoadComplete = False
 
-                ' A cancelled load ends here unless the batch also failed, in which case
+                ' A load that listed summary entries ends here unless the batch also failed, in which case
                 ' processing continues to the feature check.
-                If (_isCancelRequested And Not _batchFailed) Then
+                If (_hasSummaryEntries And Not _batchFailed) Then
                     Exit Sub
                 ElseIf (Not CanUseFeature()) Then
                     Exit Sub
@@ -253,7 +253,7 @@ Partial Public Class MainForm
 
                     If (isFromPdf) Then
 
-                        ExtractTextFromPdf()
+                        OpenSelectedFileIfAny()
                     Else
 
                         ConvertText()
@@ -387,13 +387,13 @@ Partial Public Class MainForm
                 Dim passwordDialog As New UserPassword(pdfPath)
                 If passwordDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     converter.UserPassword = passwordDialog.GetPassword
-                    _outputDirectory = converter.UserPassword
+                    _pdfPassword = converter.UserPassword
                 End If
                 Me.Invoke(opacitySetter, 1)
             ElseIf isProtected And Not IsNothing(password) Then
                 converter.UserPassword = password
             Else
-                _outputDirectory = Nothing
+                _pdfPassword = Nothing
             End If
             ' Pumping messages here lets the dialog repaint before the conversion call, which may
             ' take a while.

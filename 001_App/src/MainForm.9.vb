@@ -20,7 +20,7 @@ Partial Public Class MainForm
     ''' Read only after DispatchSpeech and AddPronunciation have run. When True, SpeakToFile shows a
     ''' status message and stops before the engine is started.
     ''' </summary>
-    Private IsLicenseBlocked As Boolean
+    Private HasSyntaxError As Boolean
 
     Public audioFormat As Integer
 
@@ -31,12 +31,12 @@ Partial Public Class MainForm
     ''' One-shot flag. The retry methods clear it and reload the voice, the pronunciation list and
     ''' the slider values from the current controls.
     ''' </summary>
-    Private bConvertFileOpenDialog As Boolean
+    Private bReloadVoiceDefaults As Boolean
     ''' <summary>
     ''' Set to True by CleanupAndReconvert. While True, SpeakToFile reads its text from
     ''' BuildFormattedText instead of the editor, and nothing here sets it back.
     ''' </summary>
-    Private _batchAborted As Boolean
+    Private _useFormattedText As Boolean
     Private iTempPlayedSoFar As Integer
     Private FileCounter As Integer
 
@@ -83,7 +83,7 @@ Partial Public Class MainForm
 
             If audioDialog.ShowDialog(Me) = DialogResult.OK Then
 
-                IsSentenceStart = False
+                IsBatchConversion = False
 
                 ' Create the hidden folder for the intermediate files
                 OutputFolder = Path.Combine(settings.destDir, ResourceStrings.StringLookup.GetString(25318))
@@ -103,10 +103,10 @@ Partial Public Class MainForm
                     ' The text has not been saved to a file
                     If audioDialog.cbxFormat.SelectedIndex = 0 Then
 
-                        ' When ConfirmOverwrite returns True, the user picks another name. An
+                        ' When IsOverwriteDeclined returns True, the user picks another name. An
                         ' empty answer from PromptRenamedFilename cancels the conversion without
                         ' any further change.
-                        If ConfirmOverwrite(settings.destDir.TrimEnd("\"c) & ResourceStrings.StringLookup.GetString(25330)) Then
+                        If IsOverwriteDeclined(settings.destDir.TrimEnd("\"c) & ResourceStrings.StringLookup.GetString(25330)) Then
 
                             Dim renamedFile As String = PromptRenamedFilename(settings.destDir.TrimEnd("\"c) & ResourceStrings.StringLookup.GetString(25330))
                             If renamedFile.Equals(String.Empty) Then
@@ -146,7 +146,7 @@ Partial Public Class MainForm
 
                     Else
 
-                        If ConfirmOverwrite(settings.destDir.TrimEnd("\"c) & ResourceStrings.StringLookup.GetString(25360)) Then
+                        If IsOverwriteDeclined(settings.destDir.TrimEnd("\"c) & ResourceStrings.StringLookup.GetString(25360)) Then
 
                             Dim renamedFile As String = PromptRenamedFilename(settings.destDir.TrimEnd("\"c) & ResourceStrings.StringLookup.GetString(25360))
                             If renamedFile.Equals(String.Empty) Then
@@ -200,7 +200,7 @@ Partial Public Class MainForm
                             ' the format text from the dialog.
                             Dim titleEnd As Integer = lblTitle.Text.LastIndexOf(ResourceStrings.StringLookup.GetString(358))
                             If titleEnd = -1 Then titleEnd = lblTitle.Text.Length
-                            If ConfirmOverwrite(settings.destDir.TrimEnd("\"c) & ResourceStrings.StringLookup.GetString(10218) & lblTitle.Text.Substring(0, titleEnd) & ResourceStrings.StringLookup.GetString(358) & audioDialog.cbxFormat.SelectedItem.ToString()) Then
+                            If IsOverwriteDeclined(settings.destDir.TrimEnd("\"c) & ResourceStrings.StringLookup.GetString(10218) & lblTitle.Text.Substring(0, titleEnd) & ResourceStrings.StringLookup.GetString(358) & audioDialog.cbxFormat.SelectedItem.ToString()) Then
 
                                 Dim renamedFile As String = PromptRenamedFilename(settings.destDir.TrimEnd("\"c) & ResourceStrings.StringLookup.GetString(10218) & lblTitle.Text.Substring(0, titleEnd) & ResourceStrings.StringLookup.GetString(358) & audioDialog.cbxFormat.SelectedItem.ToString())
                                 If renamedFile.Equals(String.Empty) Then
@@ -326,7 +326,7 @@ Partial Public Class MainForm
             speak = False
             stopped = False
             IsSpeakingSelection = False
-            ResumeFromStart = False
+            IsNextSelectionChunk = False
 
             ' Register the callback
             GetEngine().RegisterCallback(ChantCallback.Starting)
@@ -344,7 +344,7 @@ Partial Public Class MainForm
 
             ' After CleanupAndReconvert, the text is rebuilt by BuildFormattedText rather than
             ' read from the editor.
-            If _batchAborted Then
+            If _useFormattedText Then
                 strText = BuildFormattedText()
             Else
                 strText = txControlEditor.Text
@@ -403,14 +403,14 @@ Partial Public Class MainForm
                 End If
             End If
 
-            ' DispatchSpeech gets the text before pronunciation and markup processing. The license
+            ' DispatchSpeech gets the text before pronunciation and markup processing. The syntax
             ' flag is examined only after these two calls.
             DispatchSpeech(strText)
 
             ' Add the pronunciation editor 
             strText = AddPronunciation(strText)
 
-            If IsLicenseBlocked Then
+            If HasSyntaxError Then
                 ShowStatusText(Strings2.Message178())
                 Exit Sub
             End If
@@ -445,7 +445,7 @@ Partial Public Class MainForm
 
                 ' The chunked path speaks OriginalText, that is, the editor or formatted text. The
                 ' processed strText only supplies the length used for _totalLength.
-                If _batchAborted Then
+                If _useFormattedText Then
                     OriginalText = BuildFormattedText()
                 Else
                     OriginalText = txControlEditor.Text
@@ -519,9 +519,9 @@ Partial Public Class MainForm
 
             Me.Cursor = Cursors.WaitCursor
 
-            ' TestNewAudioEngine transforms the text in every mode except 4.
+            ' WrapInSpeakElement transforms the text in every mode except 4.
             If GetEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) <> 4 Then
-                strText = TestNewAudioEngine(strText)
+                strText = WrapInSpeakElement(strText)
             End If
 
             ' Preparation is marked finished before the engine starts, so code reacting to engine
@@ -574,9 +574,9 @@ Partial Public Class MainForm
         Dim nIndex As Integer
         Dim lvwDataStore As DataStore
 
-        ' Progress is shown only in audio-convert mode or when IsSentenceStart is set. Otherwise
+        ' Progress is shown only in audio-convert mode or when IsBatchConversion is set. Otherwise
         ' the list is left untouched and False is returned.
-        If _audioConvertMode Or IsSentenceStart Then
+        If _audioConvertMode Or IsBatchConversion Then
 
             ' Iterate throughout the open file list
             For nIndex = 0 To lvwOpenedFileList.Items.Count - 1
@@ -650,9 +650,9 @@ Partial Public Class MainForm
                 ' DefaultProperties returns pitch at index 0 and speed at index 1, and index 2 is
                 ' handed to RestoreSpeechSliders. The volume is read back from the track bar
                 ' afterwards.
-                If bConvertFileOpenDialog Then
+                If bReloadVoiceDefaults Then
 
-                    bConvertFileOpenDialog = False
+                    bReloadVoiceDefaults = False
 
                     Try
 
@@ -688,8 +688,8 @@ Partial Public Class MainForm
             ' This runs after the Finally block, so even a failed cleanup leads to a new
             ' conversion. The text now comes from BuildFormattedText, and the engine writes again
             ' to the same SourceFilePath.
-            _batchAborted = True
-            ResumeFromStart = False
+            _useFormattedText = True
+            IsNextSelectionChunk = False
             SpeakToFile(SourceFilePath)
 
         End If
@@ -728,9 +728,9 @@ Partial Public Class MainForm
                 Catch ex As Exception
                 End Try
 
-                If bConvertFileOpenDialog Then
+                If bReloadVoiceDefaults Then
 
-                    bConvertFileOpenDialog = False
+                    bReloadVoiceDefaults = False
 
                     Try
 
@@ -763,7 +763,7 @@ Partial Public Class MainForm
 
             End Try
 
-            ' Unlike CleanupAndReconvert, this leaves _batchAborted and ResumeFromStart unchanged,
+            ' Unlike CleanupAndReconvert, this leaves _useFormattedText and IsNextSelectionChunk unchanged,
             ' so the text source stays as in the previous run.
             SpeakToFile(SourceFilePath)
 

@@ -8,12 +8,12 @@ Partial Public Class MainForm
 #Region " General Variables"
 
     ''' <summary>
-    ''' Path of the document in use; FindAndSelectPage passes it to SetFileStatus when recording a
+    ''' Path of the document in use; ReportFailedVoice passes it to SetFileStatus when recording a
     ''' voice's test result.
     ''' </summary>
     Private _currentFilePath As String
     ''' <summary>
-    ''' Set to True by FindAndSelectPage just before it restarts reading with StartProcessing(-1).
+    ''' Set to True by ReportFailedVoice just before it restarts reading with StartProcessing(-1).
     ''' </summary>
     Private _audioConvertMode As Boolean
     ''' <summary>
@@ -33,15 +33,15 @@ Partial Public Class MainForm
     ''' </summary>
     Private PlaybackIndex As Integer
     ''' <summary>
-    ''' Carries a voice name from StartVoiceTestThread to InvokeFindAndSelectPage, because the
+    ''' Carries a voice name from StartFailedVoiceReport to InvokeReportFailedVoice, because the
     ''' worker thread is started without an argument.
     ''' </summary>
     Private CurrentHeading As String
     ''' <summary>
-    ''' When True and SetFileStatus succeeds, FindAndSelectPage starts reading again instead of only
+    ''' When True and SetFileStatus succeeds, ReportFailedVoice starts reading again instead of only
     ''' restoring the voice settings.
     ''' </summary>
-    Private IsSentenceStart As Boolean
+    Private IsBatchConversion As Boolean
     ''' <summary>
     ''' Counter shared by the timer helpers; each of them sets it back to zero before starting or
     ''' stopping a timer.
@@ -82,7 +82,7 @@ Partial Public Class MainForm
     Public errorVoice As String
     ''' <summary>
     ''' Voices that have already failed. RunVoiceTests shows the corrupt dialog for these, or hands
-    ''' them to StartVoiceTestThread, instead of playing them again.
+    ''' them to StartFailedVoiceReport, instead of playing them again.
     ''' </summary>
     Public errorVoiceList As List(Of String)
     ''' <summary>
@@ -114,7 +114,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' When True, ShowStatusBar shows the status bar but leaves the window border unchanged.
     ''' </summary>
-    Private _autoSpeakEnabled As Boolean
+    Private _isFullScreen As Boolean
     ''' <summary>
     ''' InitializeVoices compares this to one specific code to choose between the issues-link prompt
     ''' and the corrupt-voice dialog.
@@ -300,11 +300,11 @@ Partial Public Class MainForm
 
         End If
 
-        ' The sizable border comes back only when auto speak is off. With auto speak on, the
+        ' The sizable border comes back only outside full screen. In full screen, the
         ' window keeps whatever border it has.
         If Me.FormBorderStyle <> Windows.Forms.FormBorderStyle.Sizable Then
 
-            If _autoSpeakEnabled = False Then
+            If _isFullScreen = False Then
 
                 Me.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
 
@@ -334,28 +334,28 @@ Partial Public Class MainForm
 
         If value = True Then
 
-            AddHandler txControlEditor.MouseMove, AddressOf OnStatusBarMouseUp
-            AddHandler statsbarMain.MouseEnter, AddressOf OnPlaybackBegun
-            AddHandler statsbarMain.MouseLeave, AddressOf OnPlaybackEnded
-            AddHandler lblPageNo.MouseEnter, AddressOf OnPlaybackResumed
-            AddHandler lblPageNo.MouseLeave, AddressOf OnPlaybackPaused
-            AddHandler pbarProgress.MouseLeave, AddressOf OnPlaybackStopped
-            AddHandler pbarProgress.MouseEnter, AddressOf OnPlaybackRestarted
-            AddHandler ToolStripStatusProcess.MouseEnter, AddressOf OnPlaybackContinued
-            AddHandler ToolStripStatusProcess.MouseLeave, AddressOf OnPlaybackHalted
+            AddHandler txControlEditor.MouseMove, AddressOf OnEditorMouseMove
+            AddHandler statsbarMain.MouseEnter, AddressOf OnStatusBarMouseEnter
+            AddHandler statsbarMain.MouseLeave, AddressOf OnStatusBarMouseLeave
+            AddHandler lblPageNo.MouseEnter, AddressOf OnPageNoMouseEnter
+            AddHandler lblPageNo.MouseLeave, AddressOf OnPageNoMouseLeave
+            AddHandler pbarProgress.MouseLeave, AddressOf OnProgressBarMouseLeave
+            AddHandler pbarProgress.MouseEnter, AddressOf OnProgressBarMouseEnter
+            AddHandler ToolStripStatusProcess.MouseEnter, AddressOf OnStatusProcessMouseEnter
+            AddHandler ToolStripStatusProcess.MouseLeave, AddressOf OnStatusProcessMouseLeave
 
 
         Else
 
-            RemoveHandler txControlEditor.MouseMove, AddressOf OnStatusBarMouseUp
-            RemoveHandler statsbarMain.MouseEnter, AddressOf OnPlaybackBegun
-            RemoveHandler statsbarMain.MouseLeave, AddressOf OnPlaybackEnded
-            RemoveHandler lblPageNo.MouseEnter, AddressOf OnPlaybackResumed
-            RemoveHandler lblPageNo.MouseLeave, AddressOf OnPlaybackPaused
-            RemoveHandler pbarProgress.MouseLeave, AddressOf OnPlaybackStopped
-            RemoveHandler pbarProgress.MouseEnter, AddressOf OnPlaybackRestarted
-            RemoveHandler ToolStripStatusProcess.MouseEnter, AddressOf OnPlaybackContinued
-            RemoveHandler ToolStripStatusProcess.MouseLeave, AddressOf OnPlaybackHalted
+            RemoveHandler txControlEditor.MouseMove, AddressOf OnEditorMouseMove
+            RemoveHandler statsbarMain.MouseEnter, AddressOf OnStatusBarMouseEnter
+            RemoveHandler statsbarMain.MouseLeave, AddressOf OnStatusBarMouseLeave
+            RemoveHandler lblPageNo.MouseEnter, AddressOf OnPageNoMouseEnter
+            RemoveHandler lblPageNo.MouseLeave, AddressOf OnPageNoMouseLeave
+            RemoveHandler pbarProgress.MouseLeave, AddressOf OnProgressBarMouseLeave
+            RemoveHandler pbarProgress.MouseEnter, AddressOf OnProgressBarMouseEnter
+            RemoveHandler ToolStripStatusProcess.MouseEnter, AddressOf OnStatusProcessMouseEnter
+            RemoveHandler ToolStripStatusProcess.MouseLeave, AddressOf OnStatusProcessMouseLeave
 
 
         End If
@@ -498,12 +498,12 @@ Partial Public Class MainForm
         stopped = False
     End Sub
     ''' <summary>
-    ''' Runs on the UI thread through InvokeFindAndSelectPage. It first tries to select the text
+    ''' Runs on the UI thread through InvokeReportFailedVoice. It first tries to select the text
     ''' built from the voice name in the editor, then records the result with SetFileStatus. If
     ''' recording fails, the user is asked whether to open the issues link. Any exception ends the
     ''' call silently.
     ''' </summary>
-    Private Sub FindAndSelectPage(ByVal voiceName As String)
+    Private Sub ReportFailedVoice(ByVal voiceName As String)
         Try
             ' The selection is attempted only when the engine's number property 12 reads 7.
             If ChantSpeechKit.GetNumberProperty(Chant.Shared.ChantNumberProperty.EngineInUse) = 7 Then
@@ -521,7 +521,7 @@ Partial Public Class MainForm
                 If ConfirmVoiceChange(FindFullVoiceName(voiceName)) = Windows.Forms.DialogResult.Yes Then
                     OpenLink(Strings2.IssuesLink())
                 End If
-            ElseIf IsSentenceStart Then
+            ElseIf IsBatchConversion Then
                 ' A sentence start is in progress, so the settings are restored and reading
                 ' restarts at once. Returning here skips the second restore below.
                 Me.Invoke(New ApplyVoiceSettingsDelegate(AddressOf ApplyVoiceSettings))
@@ -557,20 +557,20 @@ Partial Public Class MainForm
         Return voiceName
     End Function
     ''' <summary>
-    ''' Runs on the worker thread that StartVoiceTestThread starts. Invoke makes that thread wait
-    ''' until FindAndSelectPage has finished on the UI thread.
+    ''' Runs on the worker thread that StartFailedVoiceReport starts. Invoke makes that thread wait
+    ''' until ReportFailedVoice has finished on the UI thread.
     ''' </summary>
-    Private Sub InvokeFindAndSelectPage()
+    Private Sub InvokeReportFailedVoice()
 
-        Me.Invoke(New DialogInvokeDelegate(AddressOf FindAndSelectPage), CurrentHeading)
+        Me.Invoke(New DialogInvokeDelegate(AddressOf ReportFailedVoice), CurrentHeading)
 
     End Sub
-    Private Sub StartVoiceTestThread(ByVal voiceName As String)
+    Private Sub StartFailedVoiceReport(ByVal voiceName As String)
 
-        ' Must be set before Start, because the thread reads it in InvokeFindAndSelectPage.
+        ' Must be set before Start, because the thread reads it in InvokeReportFailedVoice.
         CurrentHeading = voiceName
 
-        Dim VoiceTestThread As Thread = New Thread(AddressOf InvokeFindAndSelectPage)
+        Dim VoiceTestThread As Thread = New Thread(AddressOf InvokeReportFailedVoice)
         VoiceTestThread.SetApartmentState(ApartmentState.STA)
         VoiceTestThread.Name = StringLookup.GetString(22250)
         VoiceTestThread.IsBackground = True
@@ -645,13 +645,13 @@ Partial Public Class MainForm
                 End If
 
                 ' A previously failed voice that is still in the test list goes to
-                ' StartVoiceTestThread before any new test. Only the first such voice is handled
+                ' StartFailedVoiceReport before any new test. Only the first such voice is handled
                 ' per call.
                 If Not IsNothing(errorVoiceList) Then
                     For failedIndex As Integer = 0 To errorVoiceList.Count - 1
 
                         If _voicesToTest.Contains(errorVoiceList(failedIndex)) Then
-                            StartVoiceTestThread(errorVoiceList(failedIndex))
+                            StartFailedVoiceReport(errorVoiceList(failedIndex))
                             Exit Sub
                         End If
                     Next
@@ -704,7 +704,7 @@ Partial Public Class MainForm
                         ' returning.
                         If Not playbackError.Equals("") Then
                             errorVoiceList.Add(errorVoice)
-                            StartVoiceTestThread(errorVoice)
+                            StartFailedVoiceReport(errorVoice)
                             ApplyVoiceSettings()
                             Exit Sub
 

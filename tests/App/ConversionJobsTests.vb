@@ -29,7 +29,7 @@ Public Class ConversionJobsTests
                              ' The window is shown without its start-up (which reads the
                              ' test runner's command line), so that the dialogs find it.
                              RemoveHandler _form.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), _form, "OnFormLoad"), EventHandler)
-                             RemoveHandler _form.Shown, CType([Delegate].CreateDelegate(GetType(EventHandler), _form, "OnMainFormLoad"), EventHandler)
+                             RemoveHandler _form.Shown, CType([Delegate].CreateDelegate(GetType(EventHandler), _form, "OnMainFormShown"), EventHandler)
                              RemoveHandler _form.Shown, CType([Delegate].CreateDelegate(GetType(EventHandler), _form, "OnReminderLaunchShown"), EventHandler)
                              _form.Show()
                              ready.Set()
@@ -162,13 +162,13 @@ Public Class ConversionJobsTests
     ''' </summary>
     <Fact>
     Public Sub ConvertToWavWritesTheSpokenText()
-        Run("OnPlaySecondaryClick", Nothing, EventArgs.Empty)
+        Run("OnConvertToWavClick", Nothing, EventArgs.Empty)
         WaitFor(Output(25360))
         Dim first As Long() = WaveSizes(Output(25360))
         Assert.Equal(first(2), first(0))
         Assert.Equal(first(2), first(1))
         Type(String.Join(" ", Enumerable.Repeat(Short_, 4)))
-        Run("OnPlaySecondaryClick", Nothing, EventArgs.Empty)
+        Run("OnConvertToWavClick", Nothing, EventArgs.Empty)
         Thread.Sleep(500)
         WaitFor(Output(25360))
         Dim second As Long() = WaveSizes(Output(25360))
@@ -182,7 +182,7 @@ Public Class ConversionJobsTests
     ''' </summary>
     <Fact>
     Public Sub ConvertToMp3WritesAnMp3ThatLameDecodes()
-        Run("OnPlayPrimaryClick", Nothing, EventArgs.Empty)
+        Run("OnConvertToMp3Click", Nothing, EventArgs.Empty)
         WaitFor(Output(25330))
         Assert.True(WaveSizes(Decoded(Output(25330)))(2) > 20000)
     End Sub
@@ -224,7 +224,7 @@ Public Class ConversionJobsTests
     ''' </summary>
     <Fact>
     Public Sub ConvertToMp3MixesTheBackgroundMusicUnderTheSpeech()
-        Run("OnPlayPrimaryClick", Nothing, EventArgs.Empty)
+        Run("OnConvertToMp3Click", Nothing, EventArgs.Empty)
         WaitFor(Output(25330))
         Dim plain As String = Decoded(Output(25330))
         Dim plainLength As Long = WaveSizes(plain)(2)
@@ -235,7 +235,7 @@ Public Class ConversionJobsTests
                                            _form.settings.shouldBackMusic = True
                                            _form.settings.backMusicPath = music
                                        End Sub))
-        Run("OnPlayPrimaryClick", Nothing, EventArgs.Empty)
+        Run("OnConvertToMp3Click", Nothing, EventArgs.Empty)
         Thread.Sleep(500)
         WaitFor(Output(25330))
         Dim mixed As String = Decoded(Output(25330))
@@ -250,11 +250,11 @@ Public Class ConversionJobsTests
     <Fact>
     Public Sub UnregisteredConversionStopsAfter200Words()
         Type(String.Join(" ", Enumerable.Repeat("word", 300)))
-        Run("OnPlaySecondaryClick", Nothing, EventArgs.Empty)
+        Run("OnConvertToWavClick", Nothing, EventArgs.Empty)
         WaitFor(Output(25360))
         Dim first As Long = WaveSizes(Output(25360))(2)
         Type(String.Join(" ", Enumerable.Repeat("word", 600)))
-        Run("OnPlaySecondaryClick", Nothing, EventArgs.Empty)
+        Run("OnConvertToWavClick", Nothing, EventArgs.Empty)
         Thread.Sleep(500)
         WaitFor(Output(25360))
         Assert.Equal(first, WaveSizes(Output(25360))(2))
@@ -269,7 +269,7 @@ Public Class ConversionJobsTests
         File.WriteAllText(Output(25360), "")
         _overwrite = DialogResult.No
         _renameTo = "speech.wav"
-        Run("OnPlaySecondaryClick", Nothing, EventArgs.Empty)
+        Run("OnConvertToWavClick", Nothing, EventArgs.Empty)
         Dim wave As String = Path.Combine(_folder, "speech.wav")
         WaitFor(wave)
         Assert.True(WaveSizes(wave)(1) > 20000)
@@ -288,7 +288,7 @@ Public Class ConversionJobsTests
     <Fact>
     Public Sub ToolbarConvertThenPlayOpensTheConvertedFile()
         _form.Invoke(New MethodInvoker(Sub() _form.settings.outputFormat = "wav"))
-        Run("OnStopClick3", Nothing, EventArgs.Empty)
+        Run("OnConvertToAudioToolClick", Nothing, EventArgs.Empty)
         WaitFor(Output(25360))
         Dim list As ListView = CType(_form.Controls.Find("lvwOpenedFileList", True)(0), ListView)
         Assert.Equal(Path.GetFileName(Output(25360)), CStr(_form.Invoke(Function() list.Items(0).SubItems(4).Text)))
@@ -312,11 +312,11 @@ Public Class ConversionJobsTests
                                            list.Items(file).Selected = True
                                        End Sub))
         Thread.Sleep(500)
-        Run("OnStopClick3", Nothing, EventArgs.Empty)
+        Run("OnConvertToAudioToolClick", Nothing, EventArgs.Empty)
         WaitFor(Path.Combine(_folder, "out") & ResourceStrings.StringLookup.GetString(10218) & "plain.txt" & ResourceStrings.StringLookup.GetString(358) & "wav")
         _overwrite = DialogResult.No
         _renameTo = Nothing
-        Run("OnStopClick3", Nothing, EventArgs.Empty)
+        Run("OnConvertToAudioToolClick", Nothing, EventArgs.Empty)
         Assert.Contains("RenameFile", _seen)
         Assert.True(CBool(_form.Invoke(Function() CType(Designed("tstrpbConvertToAudio"), ToolStripItem).Enabled)))
     End Sub
@@ -368,7 +368,7 @@ Public Class ConversionJobsTests
     <Fact>
     Public Sub ConvertAllOpenFilesToWavWritesEachFile()
         Dim files As String() = OpenTexts(Short_, String.Join(" ", Enumerable.Repeat(Short_, 4)))
-        Run("OnStartSpeakingAltClick", Nothing, EventArgs.Empty)
+        Run("OnConvertAllToWavClick", Nothing, EventArgs.Empty)
         WaitFor(BatchOutput(files(1), "wav"))
         Dim first As Long() = WaveSizes(BatchOutput(files(0), "wav"))
         Dim second As Long() = WaveSizes(BatchOutput(files(1), "wav"))
@@ -392,7 +392,7 @@ Public Class ConversionJobsTests
                                                item.Checked = item.Name = files(1)
                                            Next
                                        End Sub))
-        Run("SpeakAndRenameFile", Nothing, EventArgs.Empty)
+        Run("ConvertSelectedFilesClick", Nothing, EventArgs.Empty)
         WaitFor(BatchOutput(files(1), ResourceStrings.StringLookup.GetString(9958)))
         Assert.False(File.Exists(BatchOutput(files(0), ResourceStrings.StringLookup.GetString(9958))))
     End Sub
@@ -416,7 +416,7 @@ Public Class ConversionJobsTests
                                            Next
                                        End Sub))
         Try
-            Run("SpeakAndRenameFile", Nothing, EventArgs.Empty)
+            Run("ConvertSelectedFilesClick", Nothing, EventArgs.Empty)
             WaitFor(renamed)
             Assert.True(WaveSizes(renamed)(1) > 20000)
             Assert.Equal(0L, New FileInfo(target).Length)
@@ -441,7 +441,7 @@ Public Class ConversionJobsTests
             If File.Exists(Output(25360)) Then File.Delete(Output(25360))
             Dim asked As Boolean
             _form.Invoke(New MethodInvoker(Sub()
-                                               GetType(MainForm).GetMethod("OnPlaySecondaryClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_form, {Nothing, EventArgs.Empty})
+                                               GetType(MainForm).GetMethod("OnConvertToWavClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_form, {Nothing, EventArgs.Empty})
                                                Dim answer As New System.Windows.Forms.Timer With {.Interval = 1, .Enabled = True}
                                                AddHandler answer.Tick, Sub()
                                                                            Dim prompt As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "StopConversionProcess" AndAlso f.Visible)
@@ -464,7 +464,7 @@ Public Class ConversionJobsTests
         Assert.True(stoppedWhileConverting)
         Assert.False(File.Exists(Output(25360)))
         Type(Short_)
-        Run("OnPlaySecondaryClick", Nothing, EventArgs.Empty)
+        Run("OnConvertToWavClick", Nothing, EventArgs.Empty)
         WaitFor(Output(25360))
     End Sub
 
@@ -476,9 +476,9 @@ Public Class ConversionJobsTests
     <Fact>
     Public Sub ConvertedNewDocumentPlaysFromTheList()
         Type("")
-        Run("OnResetDocumentClick", Nothing, EventArgs.Empty)
+        Run("OnCloseAllMenuClick", Nothing, EventArgs.Empty)
         Type(Short_)
-        Run("OnPlaySecondaryClick", Nothing, EventArgs.Empty)
+        Run("OnConvertToWavClick", Nothing, EventArgs.Empty)
         WaitFor(Output(25360))
         Dim list As ListView = CType(_form.Controls.Find("lvwOpenedFileList", True)(0), ListView)
         _form.Invoke(New MethodInvoker(Sub() list.Items(CInt(Field("_currentFileIndex"))).Selected = True))
@@ -492,13 +492,13 @@ Public Class ConversionJobsTests
     ''' </summary>
     <Fact>
     Public Sub PlayAudioMenuOpensTheConvertedFile()
-        Run("OnPlaySecondaryClick", Nothing, EventArgs.Empty)
+        Run("OnConvertToWavClick", Nothing, EventArgs.Empty)
         WaitFor(Output(25360))
-        Run("OnOpenedFilesChanged", Nothing, EventArgs.Empty)
+        Run("OnFileMenuOpened", Nothing, EventArgs.Empty)
         Dim menu As ToolStripMenuItem = CType(Designed("mnuPlayAudio"), ToolStripMenuItem)
         Dim entry As ToolStripItem = CType(_form.Invoke(Function() menu.DropDown.Items.Cast(Of ToolStripItem)().FirstOrDefault(Function(i) i.Text = Output(25360))), ToolStripItem)
         Assert.NotNull(entry)
-        Run("OnSecondaryItemClicked", menu.DropDown, New ToolStripItemClickedEventArgs(entry))
+        Run("OnAudioFileItemClicked", menu.DropDown, New ToolStripItemClickedEventArgs(entry))
         Dim deadline As Date = Date.Now.AddSeconds(10)
         Do
             Thread.Sleep(100)
@@ -517,7 +517,7 @@ Public Class ConversionJobsTests
         Dim bar As ToolStripProgressBar = CType(Designed("pbarProgress"), ToolStripProgressBar)
         Dim counter As ToolStripItem = CType(Designed("lblCounter"), ToolStripItem)
         Dim seen As New List(Of String)
-        _form.BeginInvoke(New MethodInvoker(Sub() GetType(MainForm).GetMethod("OnPlayPrimaryClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_form, {Nothing, EventArgs.Empty})))
+        _form.BeginInvoke(New MethodInvoker(Sub() GetType(MainForm).GetMethod("OnConvertToMp3Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_form, {Nothing, EventArgs.Empty})))
         Dim deadline As Date = Date.Now.AddSeconds(30)
         Do
             Thread.Sleep(20)

@@ -151,10 +151,10 @@ Public Class DocumentJobsTests
         Dim second As String = Write("two.txt", "Two")
         Open(form, first, second)
         SelectEntry(form, second)
-        CallOn(form, "OnDisablePlaybackClick", Nothing, EventArgs.Empty)
+        CallOn(form, "OnCloseMenuClick", Nothing, EventArgs.Empty)
         Assert.False(FileList(form).Items.ContainsKey(second))
         Assert.True(FileList(form).Items.ContainsKey(first))
-        CallOn(form, "OnResetDocumentClick", Nothing, EventArgs.Empty)
+        CallOn(form, "OnCloseAllMenuClick", Nothing, EventArgs.Empty)
         Assert.False(FileList(form).Items.ContainsKey(first))
     End Sub
 
@@ -245,7 +245,7 @@ Public Class DocumentJobsTests
         Dim form As MainForm = NewForm()
         Dim file As String = Write("recent.txt", "Recent")
         Open(form, file)
-        CallOn(form, "OnResetDocumentClick", Nothing, EventArgs.Empty)
+        CallOn(form, "OnCloseAllMenuClick", Nothing, EventArgs.Empty)
         Dim recent As ToolStripMenuItem = CType(Member(form, "mnuRecentFiles"), ToolStripMenuItem)
         Assert.Equal(file, recent.DropDownItems(0).Text)
         WithAnswers(Sub()
@@ -488,7 +488,7 @@ Public Class DocumentJobsTests
     ''' </summary>
     Private Function ShownFormWithText(ByVal content As String) As MainForm
         Dim form As New MainForm()
-        For Each handler As String() In {New String() {"Load", "OnFormLoad"}, New String() {"Shown", "OnMainFormLoad"}, New String() {"Shown", "OnReminderLaunchShown"}}
+        For Each handler As String() In {New String() {"Load", "OnFormLoad"}, New String() {"Shown", "OnMainFormShown"}, New String() {"Shown", "OnReminderLaunchShown"}}
             GetType(Form).GetEvent(handler(0)).RemoveEventHandler(form, [Delegate].CreateDelegate(GetType(EventHandler), form, handler(1)))
         Next
         form.Show()

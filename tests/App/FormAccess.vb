@@ -35,7 +35,7 @@ Friend Module FormAccess
     ''' </summary>
     Function ShownForm(ByVal text As String) As MainForm
         Dim form As New MainForm()
-        For Each handler As String() In {New String() {"Load", "OnFormLoad"}, New String() {"Shown", "OnMainFormLoad"}, New String() {"Shown", "OnReminderLaunchShown"}}
+        For Each handler As String() In {New String() {"Load", "OnFormLoad"}, New String() {"Shown", "OnMainFormShown"}, New String() {"Shown", "OnReminderLaunchShown"}}
             GetType(Form).GetEvent(handler(0)).RemoveEventHandler(form, [Delegate].CreateDelegate(GetType(EventHandler), form, handler(1)))
         Next
         form.Show()

@@ -123,7 +123,7 @@ Public Class SpeechJobsTests
     Public Sub SpeakSelectedTextSpeaksTheSelection()
         Dim form As MainForm = NewForm(Words)
         Editor(form).Select(4, 9)
-        WithAnswers(Sub() CallOn(form, "RefreshToolbarState", Nothing, EventArgs.Empty), DialogResult.Retry)
+        WithAnswers(Sub() CallOn(form, "SpeakSelectedTextClick", Nothing, EventArgs.Empty), DialogResult.Retry)
         Assert.Equal("two three", Spoken(form))
         CallOn(form, "StopConversion", False)
     End Sub
@@ -158,7 +158,7 @@ Public Class SpeechJobsTests
         Dim form As MainForm = NewForm(Words)
         WithAnswers(Sub() Click(form, "mnuSpeakCurrentFile"), DialogResult.Retry)
         Assert.True(PumpUntil(Function() Member(form, "_lastSpeakEvent") IsNot Nothing))
-        CallOn(form, "UpdateSpeechControls", Nothing, EventArgs.Empty)
+        CallOn(form, "PauseMenuClick", Nothing, EventArgs.Empty)
         Assert.Equal(1, CInt(Member(form, "pause")))
         Thread.Sleep(100)
         Application.DoEvents()
@@ -166,7 +166,7 @@ Public Class SpeechJobsTests
         Thread.Sleep(800)
         Application.DoEvents()
         Assert.Equal(held, Editor(form).Selection.Start)
-        CallOn(form, "UpdateSpeechControls", Nothing, EventArgs.Empty)
+        CallOn(form, "PauseMenuClick", Nothing, EventArgs.Empty)
         Assert.Equal(0, CInt(Member(form, "pause")))
         Assert.True(PumpUntil(Function() Editor(form).Selection.Start > held))
         CallOn(form, "StopConversion", False)
@@ -293,7 +293,7 @@ Public Class SpeechJobsTests
         Dim form As MainForm = NewForm("")
         GetType(MainForm).GetField("_hasMissingVoices", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(form, CallOn(form, "AddNotPresentVoiceOfIvonaToList"))
         Dim offered As Integer = 0
-        WithAnswers(Sub() CallOn(form, "OnMainFormLoad", form, EventArgs.Empty), DialogResult.Retry,
+        WithAnswers(Sub() CallOn(form, "OnMainFormShown", form, EventArgs.Empty), DialogResult.Retry,
                     Sub(window)
                         offered = CType(window.Controls.Find("clbVoices", True)(0), CheckedListBox).Items.Count
                         window.DialogResult = DialogResult.Cancel
@@ -326,7 +326,7 @@ Public Class SpeechJobsTests
                                                       Editor(form).Text = text
                                                       WithAnswers(Sub() Click(form, "mnuSpeakCurrentFile"), DialogResult.Retry)
                                                       CallOn(form, "StopConversion", False)
-                                                      Return CBool(Member(form, "IsLicenseBlocked"))
+                                                      Return CBool(Member(form, "HasSyntaxError"))
                                                   End Function
         Assert.False(blocked("[voice " & voice & "]One two"))
         Assert.False(blocked("One two [t"))
@@ -334,7 +334,7 @@ Public Class SpeechJobsTests
         Assert.True(blocked("One two [a]"))
         Editor(form).Text = ResourceStrings.StringLookup.GetString(20658) & ResourceStrings.StringLookup.GetString(13444) & " One two"
         Editor(form).Select(Editor(form).Text.Length - 7, 7)
-        WithAnswers(Sub() CallOn(form, "RefreshToolbarState", Nothing, EventArgs.Empty), DialogResult.Retry)
+        WithAnswers(Sub() CallOn(form, "SpeakSelectedTextClick", Nothing, EventArgs.Empty), DialogResult.Retry)
         Assert.Equal("One two", Spoken(form))
         CallOn(form, "StopConversion", False)
     End Sub

@@ -60,7 +60,7 @@ Public Class ToolsJobsTests
         Answering(Sub(dialog)
                       choose(CType(dialog, SettingsDialog))
                       Click(dialog, "btnOK")
-                  End Sub, Sub() [Call](form, "OnRefreshAndShrinkClick"))
+                  End Sub, Sub() [Call](form, "OnSettingsMenuClick"))
         Assert.True(PumpUntil(Function() form.Text <> "before"))
     End Sub
 
@@ -108,7 +108,7 @@ Public Class ToolsJobsTests
                           list.Items.Cast(Of ListViewItem)().Last().Selected = True
                           Click(dialog, "btnRemove")
                           dialog.Close()
-                      End Sub, Sub() [Call](form, "OnToggleReadingClick"))
+                      End Sub, Sub() [Call](form, "OnReminderClick"))
         End Using
         Assert.Equal(2, listed)
         Assert.DoesNotContain(TaskSchedulerWrapper.TaskScheduler.GetSchedules(), Function(s) s.FileName = document)
@@ -143,13 +143,13 @@ Public Class ToolsJobsTests
             Dim bar As Control = CType(Member(form, "statsbarMain"), Control)
             CType(Member(form, "ProgressTimer"), System.Windows.Forms.Timer).Interval = 50
             CType(Member(form, "PlaybackTimer"), System.Windows.Forms.Timer).Interval = 50
-            [Call](form, "OnAutoSpeakTick")
+            [Call](form, "OnFullScreenClick")
             Assert.False(bar.Visible)
             Assert.True(CType(Member(form, "mnuFullScreen"), ToolStripMenuItem).Checked)
-            [Call](form, "OnStatusBarMouseUp", Nothing, New MouseEventArgs(MouseButtons.None, 0, 10, 900, 0))
+            [Call](form, "OnEditorMouseMove", Nothing, New MouseEventArgs(MouseButtons.None, 0, 10, 900, 0))
             Assert.True(bar.Visible)
             Assert.True(PumpUntil(Function() Not bar.Visible))
-            [Call](form, "OnStopClick2")
+            [Call](form, "OnFullScreenToolClick")
             Assert.True(bar.Visible)
             Assert.False(CType(Member(form, "tstrpbFullScreen"), ToolStripButton).Checked)
         End Using
@@ -170,7 +170,7 @@ Public Class ToolsJobsTests
                           Else
                               Find(Of Button)(dialog).First(Function(b) CInt(b.Tag) = 3).PerformClick()
                           End If
-                      End Sub, Sub() [Call](form, "OnStopClick"))
+                      End Sub, Sub() [Call](form, "OnQuickStartClick"))
         End Using
         Assert.Equal({"Form", "SettingsDialog"}, opened)
     End Sub
@@ -186,7 +186,7 @@ Public Class ToolsJobsTests
                           Find(Of CheckBox)(dialog).First().Checked = False
                           dialog.Close()
                       End Sub, Sub()
-                                   [Call](form, "startPause", True)
+                                   [Call](form, "StartQuickStartDelay", True)
                                    PumpUntil(Function() Not form.settings.quickStart, 10)
                                End Sub)
             Assert.False(form.settings.quickStart)
@@ -224,8 +224,8 @@ Public Class ToolsJobsTests
                           boxes += 1
                           dialog.Close()
                       End Sub, Sub()
-                                   [Call](form, "OnRefreshTick2")
-                                   [Call](form, "OnActivatedRefresh")
+                                   [Call](form, "OnAboutMenuClick")
+                                   [Call](form, "OnAboutTextSpeakerItemClick")
                                End Sub)
         End Using
         Assert.Equal(2, boxes)
@@ -303,11 +303,11 @@ Public Class ToolsJobsTests
             ChangeSettings(form, Sub(dialog) Find(Of CheckBox)(dialog).First(Function(c) c.Name = "chkCloseMinimize").Checked = True)
             Assert.True(form.settings.onCloseMinimize)
             For Each restore As Action In {Sub()
-                                               [Call](form, "OnTrayMenuOpening", Nothing, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
+                                               [Call](form, "OnTrayIconClick", Nothing, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
                                                Assert.True(CType(Member(form, "OpenToolStripMenuItem"), ToolStripItem).Enabled)
                                                CType(Member(form, "OpenToolStripMenuItem"), ToolStripItem).PerformClick()
                                            End Sub,
-                                           Sub() [Call](form, "OnTrayIconMouseClick", Nothing, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))}
+                                           Sub() [Call](form, "OnTrayIconDoubleClick", Nothing, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))}
                 form.Close()
                 PumpUntil(Function() False, 1)
                 Assert.False(form.IsDisposed OrElse form.Visible)
@@ -340,7 +340,7 @@ Public Class ToolsJobsTests
     Public Sub TrayExitSavesAndCloses()
         Using form As MainForm = NewForm(True)
             form.settings.onCloseMinimize = True
-            [Call](form, "OnExitCleanup")
+            [Call](form, "OnTrayExitClick")
             Assert.True(form.IsDisposed OrElse Not form.Visible)
             Assert.True(File.Exists(CStr(GetType(MainForm).GetField("_defaultXmlPath", Flags).GetValue(form))))
         End Using

@@ -341,7 +341,7 @@ Partial Public Class MainForm
         End If
         ' The menu item is disabled before the modal ShowDialog, which blocks until the editor
         ' closes.
-        Me.GetPronunciationMenuItem().Enabled = False
+        Me.tmrWaitSpell.Enabled = False
         Me._pronunciationEditor.InitialWord = CStr(IIf(Me.txControlEditor.Selection.Length > 0, Me.txControlEditor.Selection.Text.Trim(), String.Empty))
         Me._pronunciationEditor.ShowDialog()
         Exit Sub

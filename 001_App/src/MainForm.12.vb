@@ -130,19 +130,19 @@ Partial Public Class MainForm
                         Return
                     End If
                     ' The reader control is disabled before the modal dialog opens.
-                    Me.DReader().Enabled = False
+                    Me.tmrWaitSpell.Enabled = False
                     If IsNothing(_voiceDialog) Then
                         ' Created once with the speech controller and reused for every later call,
                         ' so the dialog keeps its state between openings.
-                        _voiceDialog = New VoiceDialog(Me.SpeechController())
+                        _voiceDialog = New VoiceDialog(Me.GetSpeechEngine())
                     End If
                     If _voiceDialog.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                         ' On OK, the controller gets the voice, volume and rate held in settings,
                         ' not values read back from the dialog, and LoadVoiceSettings runs
                         ' afterwards.
-                        Me.SpeechController().SetStringProperty(ChantStringProperty.Voice, settings.voice)
-                        Me.SpeechController().SetNumberProperty(ChantNumberProperty.Volume, settings.volume)
-                        Me.SpeechController().SetNumberProperty(ChantNumberProperty.Speed, settings.speed)
+                        Me.GetSpeechEngine().SetStringProperty(ChantStringProperty.Voice, settings.voice)
+                        Me.GetSpeechEngine().SetNumberProperty(ChantNumberProperty.Volume, settings.volume)
+                        Me.GetSpeechEngine().SetNumberProperty(ChantNumberProperty.Speed, settings.speed)
                         Me.LoadVoiceSettings()
                     End If
                 Else
@@ -203,21 +203,21 @@ Partial Public Class MainForm
             If IsNothing(settings.defaultVoice) Then
                 ' Missing voice values come from the speech controller's current state, so the
                 ' result depends on which voice the controller has active at this moment.
-                settings.defaultVoice = Me.SpeechController().GetStringProperty(ChantStringProperty.Voice)
+                settings.defaultVoice = Me.GetSpeechEngine().GetStringProperty(ChantStringProperty.Voice)
             End If
             If IsNothing(settings.destDir) Then
                 settings.destDir = System.Environment.GetFolderPath(Environment.SpecialFolder.Personal)
             End If
             If IsNothing(settings.volume) Then
-                settings.volume = Me.SpeechController().GetNumberProperty(ChantNumberProperty.Volume)
+                settings.volume = Me.GetSpeechEngine().GetNumberProperty(ChantNumberProperty.Volume)
             End If
             If IsNothing(settings.speed) Then
-                settings.speed = Me.SpeechController().GetNumberProperty(ChantNumberProperty.Speed)
+                settings.speed = Me.GetSpeechEngine().GetNumberProperty(ChantNumberProperty.Speed)
             End If
             ' Example: a file with a volume but no voice keeps its volume, takes the controller's
             ' current voice, and only then reloads pronunciationEditorList for that voice.
             If IsNothing(settings.voice) Then
-                settings.voice = Me.SpeechController().GetStringProperty(ChantStringProperty.Voice)
+                settings.voice = Me.GetSpeechEngine().GetStringProperty(ChantStringProperty.Voice)
 
                 'pronunciation editor value
                 Me.pronunciationEditorList = Me.GetCurrentVoicePronunciationList()
@@ -360,20 +360,20 @@ Partial Public Class MainForm
             settings.quickStart = True
             settings.uiLanguage = ""
             'HotKey Setting
-            settings.donotShowDlgHotKey = AppState.SpeechSession.DefaultDoNotShowDlgHotKey
-            settings.donotShowDlgHotModifier = AppState.SpeechSession.DefaultDoNotShowDlgHotModifier
-            settings.pauseHotKey = AppState.SpeechSession.DefaultPauseHotKey
-            settings.pauseHotModifier = AppState.SpeechSession.DefaultPauseHotModifier
-            settings.stopHotKey = AppState.SpeechSession.DefaultStopHotKey
-            settings.stopHotModifier = AppState.SpeechSession.DefaultStopHotModifier
+            settings.donotShowDlgHotKey = AppState.SpeechSession.DefaultDialogKey
+            settings.donotShowDlgHotModifier = AppState.SpeechSession.DefaultDialogModifier
+            settings.pauseHotKey = AppState.SpeechSession.DefaultPauseKey
+            settings.pauseHotModifier = AppState.SpeechSession.DefaultPauseModifier
+            settings.stopHotKey = AppState.SpeechSession.DefaultStopKey
+            settings.stopHotModifier = AppState.SpeechSession.DefaultStopModifier
 
             settings.disableHotKeys = False
             ' This inner handler catches only NullReferenceException, for example when the
             ' controller or editor is not available yet; all the settings assigned above stay in
             ' place.
             Try
-                settings.defaultVoice = Me.SpeechController().GetStringProperty(ChantStringProperty.Voice)
-                settings.voice = Me.SpeechController().GetStringProperty(ChantStringProperty.Voice)
+                settings.defaultVoice = Me.GetSpeechEngine().GetStringProperty(ChantStringProperty.Voice)
+                settings.voice = Me.GetSpeechEngine().GetStringProperty(ChantStringProperty.Voice)
                 txControlEditor.Font = _appdefaultfont
                 txControlEditor.ForeColor = Color.Black
             Catch ex As NullReferenceException

@@ -226,7 +226,7 @@ Partial Public Class MainForm
                     If (proc.MainWindowTitle.Equals(fileName & Constants.windowMediapLayer)) Then
                         _addDialogWindow.Opacity = 0.01
                         RestoreMinimizedWindow()
-                        MsgBox(Constants.fileInUse1 & fileName & Constants.fileInUse2)
+                        MsgBox(Constants.fileInUsePrefix & fileName & Constants.fileInUseSuffix)
                         _addDialogWindow.Opacity = 1
                         Return True
                     End If
@@ -289,8 +289,8 @@ Partial Public Class MainForm
                 Return 0
             End If
         End If
-        If Not IsNothing(AppHost.Forms.SettingsDialog) Then
-            If AppHost.Forms.SettingsDialog.Visible Then
+        If Not IsNothing(My.Forms.SettingsDialog) Then
+            If My.Forms.SettingsDialog.Visible Then
                 Return 1
             End If
         End If

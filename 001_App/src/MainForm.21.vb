@@ -99,7 +99,7 @@ Partial Public Class MainForm
 
             ' Check the command line arguments
             ' If argument given, with text file to open
-            If Environment.GetCommandLineArgs.Length > 1 AndAlso Environment.GetCommandLineArgs(1).Equals(My.Resources.Strings.Stringobjvalue, StringComparison.InvariantCultureIgnoreCase) = False Then
+            If Environment.GetCommandLineArgs.Length > 1 AndAlso Environment.GetCommandLineArgs(1).Equals(TaskSchedulerWrapper.TaskScheduler.ReminderCommandLine, StringComparison.InvariantCultureIgnoreCase) = False Then
                 Me.IsFileSource = True
                 Me.CloseSplashScreen()
                 Me.StartFileLoad(Environment.GetCommandLineArgs(1))
@@ -321,13 +321,13 @@ Partial Public Class MainForm
             Return False
         End If
 
-        Me.SpeechEngine.UnregisterCallback(Chant.[Shared].ChantCallback.[Error])
+        Me.GetSpeechEngine().UnregisterCallback(Chant.[Shared].ChantCallback.[Error])
         ' count is one less than the number of resources. Index 0 is removed count+1 times, so the
         ' list empties from the front; for example 3 resources give count 2 and three removals.
-        Dim count As Integer = Me.SpeechEngine.GetResourceCount(Chant.[Shared].ChantSpeechResource.TTS_SESSION, 0) - 1
+        Dim count As Integer = Me.GetSpeechEngine().GetResourceCount(Chant.[Shared].ChantSpeechResource.TTS_SESSION, 0) - 1
         If count > -1 Then
             For resource As Integer = 0 To count
-                Me.SpeechEngine.RemoveResource(Chant.[Shared].ChantSpeechResource.TTS_SESSION, 0)
+                Me.GetSpeechEngine().RemoveResource(Chant.[Shared].ChantSpeechResource.TTS_SESSION, 0)
             Next
         End If
         If Me._resetVoiceOnError Then

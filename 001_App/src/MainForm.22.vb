@@ -534,7 +534,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub OnColumnClick(sender As Object, e As System.Windows.Forms.ColumnClickEventArgs) Handles lvwOpenedFileList.ColumnClick
         If start = False Then
-            GetCurrentToolButton().Enabled = False
+            tmrWaitSpell.Enabled = False
 
         End If
 

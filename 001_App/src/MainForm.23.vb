@@ -16,7 +16,7 @@ Partial Public Class MainForm
             ' Clipboard polling is switched off only when idle. While start is true the timer
             ' keeps its current state.
             If start = False Then
-                TimerCheckClipboard.Enabled = False
+                tmrWaitSpell.Enabled = False
             End If
             If lvwOpenedFileList.SelectedItems.Count = 0 Then Exit Sub
             ' The flag swallows exactly one call: the first call after it is set clears it and
@@ -351,7 +351,7 @@ Partial Public Class MainForm
         OnEnterSerialNumberClick(Nothing, Nothing)
     End Sub
     Private Sub OnExitClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExit.Click
-        TimerCheckClipboard.Enabled = False
+        tmrWaitSpell.Enabled = False
         ' Management tasks are checked only when idle. If they return False, the exit is
         ' cancelled. While speaking or pause = 1, the app exits directly.
         If start Or pause = 1 Then
@@ -369,7 +369,7 @@ Partial Public Class MainForm
         ' When idle, clipboard polling stops. While running, the session is told not to check for
         ' changes instead.
         If Not start Then
-            TimerCheckClipboard.Enabled = False
+            tmrWaitSpell.Enabled = False
         Else
             AppState.SpeechSession.DoNotCheckForChange = True
         End If

@@ -136,7 +136,7 @@ Partial Public Class MainForm
 
                     ' Example: for the name Intro, the marker is the first lookup string + "Intro"
                     ' + the second. GoToBookmark later searches for that exact concatenation.
-                    If GetFileFormatSettings().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7 Then
+                    If GetSpeechEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7 Then
 
                         ' When text is selected, the marker is written through the control's
                         ' default property with an empty key. Otherwise it is assigned to
@@ -196,7 +196,7 @@ Partial Public Class MainForm
             If bookmarkList.Count = 0 Then
                 ' With an empty list, a False result from HasBokmark ends the command silently.
                 ' Otherwise the user is offered to add a bookmark.
-                If HasBokmark(txControlEditor.Text, GetFileFormatSettings().GetNumberProperty(ChantNumberProperty.EngineInUse)) = False Then Return
+                If HasBokmark(txControlEditor.Text, GetSpeechEngine().GetNumberProperty(ChantNumberProperty.EngineInUse)) = False Then Return
                 If ShowMessageBox(Strings2.Message134(), Strings2.Message104(), MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1) = DialogResult.Yes Then
                     AddBookmark(Nothing, Nothing)
                 End If
@@ -213,7 +213,7 @@ Partial Public Class MainForm
                     'Bug 4727 - bookmark should contains <<My bookmark 2>> bookmark text if there is a bookmark with longer name existed in the same document. [START]
                     If String.IsNullOrEmpty(goto_bookmark) = False And CheckBookMarkAvailable(goto_bookmark) Then
 
-                        If GetFileFormatSettings().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7 Then
+                        If GetSpeechEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7 Then
                             ' The position is found in the text after ReplaceDoubleNewline and
                             ' passed straight to Select. Example: if "Hello " precedes the marker,
                             ' index 6 is selected for the marker's full length.
@@ -248,7 +248,7 @@ Partial Public Class MainForm
         If _isLoaded = False Then Return
 
         If Not start Then
-            GetPronunciationButton().Enabled = False
+            tmrWaitSpell.Enabled = False
         End If
         OpenFile()
     End Sub
@@ -616,7 +616,7 @@ Partial Public Class MainForm
 
         If Not start Then
             'bugID-4699: Editing a doc and switching to other doc Pronunciation dialog should display the appropriate doc content[Start]
-            GetPronunciationButton().Enabled = False
+            tmrWaitSpell.Enabled = False
             'bugID-4699: Editing a doc and switching to other doc Pronunciation dialog should display the appropriate doc content[End]
 
         Else
@@ -669,7 +669,7 @@ Partial Public Class MainForm
             ' through the control's default property.
             If txControlEditor.Selection.Length = 0 Then atCaret = True
 
-            If GetFileFormatSettings().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7 Then
+            If GetSpeechEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7 Then
                 pauseMarker = ResourceStrings.StringLookup.GetString(25390) + CStr(seconds * 1000) + ResourceStrings.StringLookup.GetString(25424)
             Else
                 pauseMarker = ResourceStrings.StringLookup.GetString(25434) + CStr(seconds * 1000) + ResourceStrings.StringLookup.GetString(10218)

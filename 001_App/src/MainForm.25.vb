@@ -11,7 +11,7 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' A new dialog is created on every Insert Pitch click, bound to the current Chant object from
-    ''' GetChantObject.
+    ''' GetSpeechEngine().
     ''' </summary>
     Dim _pitchDialog As Dialogs.InsertPitchDialog
     Dim _trayMenuIdle As Boolean
@@ -48,7 +48,7 @@ Partial Public Class MainForm
 
         '@ Return the focus if lost
         If txControlEditor.Focused = False Then txControlEditor.Focus()
-        _pitchDialog = New Dialogs.InsertPitchDialog(GetChantObject)
+        _pitchDialog = New Dialogs.InsertPitchDialog(GetSpeechEngine())
         ' Only when text is selected does the dialog's pitch value replace the settings default,
         ' through Item keyed by the default tag. For example, dialog value 5 with settings.pitch 0
         ' stores <pitch number="5"> under the key <pitch number="0">. With no selection, nothing
@@ -69,10 +69,10 @@ Partial Public Class MainForm
             ' The tag depends on the Chant engine version. Version 4 goes through SpellOutSelection.
             ' Version 7 or higher uses a spell tag. Every other version, such as 5 or 6, uses the
             ' phoneme alphabet "simbol" tag.
-            If GetChantObject.GetNumberProperty(Chant.Shared.ChantNumberProperty.EngineInUse) = 4 Then
+            If GetSpeechEngine().GetNumberProperty(Chant.Shared.ChantNumberProperty.EngineInUse) = 4 Then
                 SpellOutSelection()
             Else
-                If GetChantObject.GetNumberProperty(Chant.Shared.ChantNumberProperty.EngineInUse) >= 7 Then
+                If GetSpeechEngine().GetNumberProperty(Chant.Shared.ChantNumberProperty.EngineInUse) >= 7 Then
                     ' With a selection, the tag is applied to the selected text through Item.
                     ' Without one, the literal opening tag is typed at the caret, replacing the
                     ' empty selection.
@@ -181,7 +181,7 @@ Partial Public Class MainForm
                 ' The speaking timer is switched off only when idle, before ExpirePlayFunction is
                 ' checked. A return value of 2 means this click acted as a stop and nothing is
                 ' converted.
-                If start = False Then GetSpeakingTimer().Enabled = False
+                If start = False Then tmrWaitSpell.Enabled = False
                 _speakRequested = True 'check to cancel the conversion
                 '@ Clicking the second time the Play button is treated as stop
                 If ExpirePlayFunction() = 2 Then Exit Sub
@@ -237,7 +237,7 @@ Partial Public Class MainForm
                 OnConvertAllToWavClick(Nothing, Nothing)
                 _bypassConfirm = False
             Else
-                If start = False Then GetSpeakingTimer().Enabled = False
+                If start = False Then tmrWaitSpell.Enabled = False
                 _speakRequested = True 'check to cancel the conversion
                 '@ Clicking the second time the Play button is treated as stop
                 If ExpirePlayFunction() = 2 Then Exit Sub
@@ -332,7 +332,7 @@ Partial Public Class MainForm
         ' ExpirePlayFunction returning 2 ends the click there.
         If start = False Then
             '@ Clicking the second time the Play button is treated as stop
-            If start = False Then GetSpeakingTimer().Enabled = False
+            If start = False Then tmrWaitSpell.Enabled = False
             If ExpirePlayFunction() = 2 Then Exit Sub
             '@Close file
             txControlEditor.ClearUndo()

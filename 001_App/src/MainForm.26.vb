@@ -378,7 +378,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub OnEditorZoomed(ByVal sender As Object, ByVal e As System.EventArgs) Handles txControlEditor.Zoomed
         If start = False Then
-            GetSpeakMenuItem().Enabled = False
+            tmrWaitSpell.Enabled = False
         Else
             AppState.SpeechSession.UserInterrupted = True
         End If
@@ -397,7 +397,7 @@ Partial Public Class MainForm
             If _currentLink Is Nothing Then
                 Exit Sub
             End If
-            GetSpeakMenuItem().Enabled = False
+            tmrWaitSpell.Enabled = False
             Dim strLinkTarget As String
             ' Links whose target starts with either lookup prefix are opened as links; two exact
             ' targets are first swapped for resource strings, and any other matching target is
@@ -507,7 +507,7 @@ Partial Public Class MainForm
             If _elapsedMs = 10000 Then
                 ' The speak item is disabled whether or not the form is visible; the window is
                 ' restored and reading starts only when the form is visible.
-                GetSpeakMenuItem().Enabled = False
+                tmrWaitSpell.Enabled = False
                 If Me.Visible Then
                     Call RestoreMinimizedWindow()
                     Call ShowQuickStartWhenVisible(False)
@@ -529,28 +529,28 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub OnEditMenuItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuEdit.DropDownItemClicked
         If start = False Then
-            GetSpeakMenuItem().Enabled = False
+            tmrWaitSpell.Enabled = False
         Else
             AppState.SpeechSession.UserInterrupted = True
         End If
     End Sub
     Private Sub OnToolsMenuItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuTools.DropDownItemClicked
         If start = False Then
-            GetSpeakMenuItem().Enabled = False
+            tmrWaitSpell.Enabled = False
         Else
             AppState.SpeechSession.UserInterrupted = True
         End If
     End Sub
     Private Sub OnHelpMenuItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuHelp.DropDownItemClicked
         If start = False Then
-            GetSpeakMenuItem().Enabled = False
+            tmrWaitSpell.Enabled = False
         Else
             AppState.SpeechSession.UserInterrupted = True
         End If
     End Sub
     Private Sub OnFileMenuItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuFile.DropDownItemClicked
         If start = False Then
-            GetSpeakMenuItem().Enabled = False
+            tmrWaitSpell.Enabled = False
         Else
             AppState.SpeechSession.UserInterrupted = True
 
@@ -562,14 +562,14 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub OnListViewMenuItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles cmnuListView.ItemClicked
         If start = False Or pause = 1 Then
-            GetSpeakMenuItem().Enabled = False
+            tmrWaitSpell.Enabled = False
         Else
             AppState.SpeechSession.UserInterrupted = True
         End If
     End Sub
     Private Sub OnEditorMenuItemClicked(ByVal sender As Object, ByVal e As ToolStripItemClickedEventArgs) Handles cmnuEditor.ItemClicked
         If start = False Or pause = 1 Then
-            GetSpeakMenuItem().Enabled = False
+            tmrWaitSpell.Enabled = False
         Else
             AppState.SpeechSession.UserInterrupted = True
         End If

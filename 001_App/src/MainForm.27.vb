@@ -263,7 +263,7 @@ Partial Public Class MainForm
                     End If
                     ' The reminder timer is turned off before the ReminderSettings dialog opens
                     ' modally.
-                    ReminderTimer.Enabled = False
+                    tmrWaitSpell.Enabled = False
                     Dim reminder As New ReminderSettings(ReminderOptions)
                     reminder.ShowDialog(Me)
                     reminder.Dispose()

@@ -12,7 +12,7 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' The speech engine, created by InitializeSpeech. Its notifications reach OnSpeechHasEvent.
-    ''' Every other engine name of the form returns this object.
+    ''' GetSpeechEngine returns it.
     ''' </summary>
     Private WithEvents synth As Chant.SpeechKit.NChantTTS
 
@@ -21,37 +21,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private msgLogSearchPause As String = "Speech stopped for search"
 
-    Private ReadOnly Property ChantSpeechKit As NChantTTS
-        Get
-            Return synth
-        End Get
-    End Property
-
-    Private ReadOnly Property GetChantObject As NChantTTS
-        Get
-            Return synth
-        End Get
-    End Property
-
-    Private ReadOnly Property SpeechEngine As NChantTTS
-        Get
-            Return synth
-        End Get
-    End Property
-
     Private Function GetSpeechEngine() As NChantTTS
-        Return synth
-    End Function
-
-    Private Function GetEngine() As NChantTTS
-        Return synth
-    End Function
-
-    Private Function GetFileFormatSettings() As NChantTTS
-        Return synth
-    End Function
-
-    Private Function SpeechController() As NChantTTS
         Return synth
     End Function
 
@@ -352,7 +322,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub StartQuickStartDelay(ByVal immediately As Boolean)
         _showQuickStartNow = immediately
-        GetSpeakingTimer().Enabled = True
+        tmrWaitSpell.Enabled = True
     End Sub
 
     ''' <summary>
@@ -528,7 +498,7 @@ Partial Public Class MainForm
     ''' last space, so no phrase handed to the engine is longer.
     ''' </summary>
     Private Function ConvertToChunks(ByVal text As String) As String
-        Dim limit As Integer = GetEngine().GetNumberProperty(ChantNumberProperty.MaxPhraseLength)
+        Dim limit As Integer = GetSpeechEngine().GetNumberProperty(ChantNumberProperty.MaxPhraseLength)
         If limit <= 0 Then Return text
         Dim result As New System.Text.StringBuilder(text)
         Dim phraseStart As Integer = 0
@@ -638,18 +608,6 @@ Partial Public Class MainForm
         OpenPronunciationEditor()
     End Sub
 
-    ''' <summary>
-    ''' The start-up delay timer before Quick Start, stopped when a document is opened or edited
-    ''' and before the editor's dialog opens.
-    ''' </summary>
-    Private Function GetPronunciationButton() As Object
-        Return tmrWaitSpell
-    End Function
-
-    Private Function GetPronunciationMenuItem() As Object
-        Return tmrWaitSpell
-    End Function
-
 #End Region
 
 #Region "Editor"
@@ -703,17 +661,6 @@ Partial Public Class MainForm
         txControlEditor.HideSelection = False
         txControlEditor.Focus()
     End Sub
-
-    ''' <summary>
-    ''' The start-up delay timer before Quick Start; any user action while idle stops it.
-    ''' </summary>
-    Private Function GetSpeakMenuItem() As Object
-        Return tmrWaitSpell
-    End Function
-
-    Private Function GetSpeakingTimer() As Object
-        Return tmrWaitSpell
-    End Function
 
 #End Region
 

@@ -188,7 +188,7 @@ Partial Public Class MainForm
 
             ' The button is disabled before the state check, so it is off even when the method
             ' returns early.
-            bStartupsr.Enabled = False
+            tmrWaitSpell.Enabled = False
 
             If GetReaderPlayingOrPausedOrStopped() <> 1 Then Exit Sub
 
@@ -246,7 +246,7 @@ Partial Public Class MainForm
         ' force = True closes in every case.
         If Not (start Or pause = 1) Or force Then
 
-            bStartupsr.Enabled = False
+            tmrWaitSpell.Enabled = False
 
             readerState = GetReaderPlayingOrPausedOrStopped()
 
@@ -638,7 +638,7 @@ Partial Public Class MainForm
 
             'Adds the panel to the DotNetMagic DockingManager
 
-            _dockContent = MyDockingManager.Contents.Add(_listPanel, App.Resources2.Strings2.Message147(), Nothing, 0)
+            _dockContent = dockManager.Contents.Add(_listPanel, App.Resources2.Strings2.Message147(), Nothing, 0)
             _dockContent.Docked = True
 
             ' Showing or hiding the docked list panel calls UpdateStatusBarVisibility.
@@ -648,10 +648,10 @@ Partial Public Class MainForm
             _dockContent.CloseButton = True
             _dockContent.HideButton = False
 
-            _statusWindow = MyDockingManager.AddContentWithState(_dockContent, State.DockBottom)
+            _statusWindow = dockManager.AddContentWithState(_dockContent, State.DockBottom)
 
-            MyDockingManager.OuterControl = statsbarMain ' With this the Statusbar won't be covered by the Docking Manager
-            MyDockingManager.OuterControl = buttonBar
+            dockManager.OuterControl = statsbarMain ' With this the Statusbar won't be covered by the Docking Manager
+            dockManager.OuterControl = buttonBar
 
             PanelBack.BringToFront()
             ' In Windows Forms, controls furthest back in the z-order dock first. Sending the

@@ -542,7 +542,7 @@ Partial Public Class MainForm
     Private Sub Refresh_BookmarkdocumentAndAddList(ByVal allText As String)
         If bookmarkList Is Nothing Then bookmarkList = New List(Of String)
         bookmarkList.Clear()
-        Dim isSsml As Boolean = GetFileFormatSettings().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7
+        Dim isSsml As Boolean = GetSpeechEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7
         Dim prefix As String = ResourceStrings.StringLookup.GetString(If(isSsml, 30986, 31024))
         Dim suffix As String = ResourceStrings.StringLookup.GetString(If(isSsml, 25424, 25954))
         Dim position As Integer = allText.IndexOf(prefix)

@@ -7,7 +7,7 @@ Partial Public Class MainForm
 #Region "Start-up"
 
     ''' <summary>
-    ''' The one docking manager of the form; MyDockingManager returns it.
+    ''' The one docking manager of the form.
     ''' </summary>
     Private dockManager As Crownwood.Magic.Docking.DockingManager
     ''' <summary>
@@ -124,56 +124,6 @@ Partial Public Class MainForm
 
 #End Region
 
-#Region "Start-up delay timer"
-
-    ''' <summary>
-    ''' The start-up delay timer before Quick Start (tmrWaitSpell). Every user action while idle
-    ''' stops it, so Quick Start does not open over the user's work or a modal dialog.
-    ''' </summary>
-    Private ReadOnly Property bStartupsr As Timer
-        Get
-            Return tmrWaitSpell
-        End Get
-    End Property
-
-    Private ReadOnly Property TimerCheckClipboard As Timer
-        Get
-            Return bStartupsr
-        End Get
-    End Property
-
-    Private ReadOnly Property tmrOpenedFileReminder As Timer
-        Get
-            Return bStartupsr
-        End Get
-    End Property
-
-    Private ReadOnly Property ReminderTimer As Timer
-        Get
-            Return bStartupsr
-        End Get
-    End Property
-
-    Private Function DReader() As Object
-        Return bStartupsr
-    End Function
-
-    Private Function GetCurrentToolButton() As Object
-        Return bStartupsr
-    End Function
-
-#End Region
-
-#Region "Docking"
-
-    Private ReadOnly Property MyDockingManager As Crownwood.Magic.Docking.DockingManager
-        Get
-            Return dockManager
-        End Get
-    End Property
-
-#End Region
-
 #Region "Settings and reminders"
 
     ''' <summary>
@@ -229,7 +179,7 @@ Partial Public Class MainForm
                 End If
                 Return
             End If
-            bStartupsr.Enabled = False
+            tmrWaitSpell.Enabled = False
             Dim dialog As New SettingsDialog
             If dialog.ShowDialog(Me) = DialogResult.OK Then
                 ApplyLanguageAsync(dialog.LanguageSelected)

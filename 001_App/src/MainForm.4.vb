@@ -347,16 +347,16 @@ Partial Public Class MainForm
                 tstrpbStop.Enabled = True
                 RaiseEvent SpeakStartedEvt(True)
                 ' A single output uses convertToFileName. With several outputs, the first is shown
-                ' in column 4 and the full list is stored as OutputFileList.
+                ' in column 4 and the full list is stored with Split.
                 If _outputFiles Is Nothing OrElse _outputFiles.Count = 0 Then
                     lvwOpenedFileList.Items(_currentFileIndex).SubItems(4).Text = Path.GetFileName(convertToFileName)
                     UpdateListItem(_currentFileIndex)
-                    UpdateListItemData(ConvertStatus.OutputFile, "", convertToFileName, False, False, Nothing, Nothing)
+                    UpdateListItemData(ConvertStatus.Converted, "", convertToFileName, False, False, Nothing, Nothing)
                 Else
                     lvwOpenedFileList.Items(_currentFileIndex).SubItems(4).Text = Path.GetFileName(_outputFiles(0))
                     UpdateListItem(_currentFileIndex)
-                    UpdateListItemData(ConvertStatus.OutputFile, "", _outputFiles(0), False, False, Nothing, Nothing)
-                    UpdateListItemData(ConvertStatus.OutputFileList, "", "", False, False, Nothing, _outputFiles)
+                    UpdateListItemData(ConvertStatus.Converted, "", _outputFiles(0), False, False, Nothing, Nothing)
+                    UpdateListItemData(ConvertStatus.Split, "", "", False, False, Nothing, _outputFiles)
                 End If
                 mnuPause.Enabled = False
                 mnuStop.Enabled = True
@@ -710,7 +710,7 @@ Partial Public Class MainForm
             If store.SourceFile.Equals(_currentFilePath, StringComparison.CurrentCultureIgnoreCase) And lvwOpenedFileList.Items(index).SubItems(1).Text.Equals(lblTitle.Text, StringComparison.CurrentCultureIgnoreCase) Then
                 lvwOpenedFileList.Items(index).SubItems(4).Text = ""
                 UpdateListItem(index)
-                UpdateListItemData(ConvertStatus.OutputFile, "", "", False, False, Nothing, Nothing)
+                UpdateListItemData(ConvertStatus.Converted, "", "", False, False, Nothing, Nothing)
                 Exit For
             End If
         Next

@@ -156,7 +156,7 @@ Partial Public Class MainForm
         If isLoadReminder Then
             LoadReminder(filename)
         Else
-            tmrOpenedFileReminder.Enabled = False
+            tmrWaitSpell.Enabled = False
 
 
             Me.BringToFront()

@@ -79,7 +79,7 @@ Partial Public Class MainForm
             ' A new dialog is built around the current engine each time. Its cbxFormat index 0
             ' selects the route through the hidden OutputFolder; every other index writes straight
             ' to the target file.
-            audioDialog = New AudioDialog(GetEngine())
+            audioDialog = New AudioDialog(GetSpeechEngine())
 
             If audioDialog.ShowDialog(Me) = DialogResult.OK Then
 
@@ -329,7 +329,7 @@ Partial Public Class MainForm
             IsNextSelectionChunk = False
 
             ' Register the callback
-            GetEngine().RegisterCallback(ChantCallback.Starting)
+            GetSpeechEngine().RegisterCallback(ChantCallback.Starting)
 
             IsResumed = False
 
@@ -355,9 +355,9 @@ Partial Public Class MainForm
             TextUpToSelection = strText
 
             ' Get settings for speak
-            GetEngine().SetStringProperty(ChantStringProperty.Voice, settings.voice)
-            GetEngine().SetNumberProperty(ChantNumberProperty.Volume, settings.volume)
-            GetEngine().SetNumberProperty(ChantNumberProperty.Speed, settings.speed)
+            GetSpeechEngine().SetStringProperty(ChantStringProperty.Voice, settings.voice)
+            GetSpeechEngine().SetNumberProperty(ChantNumberProperty.Volume, settings.volume)
+            GetSpeechEngine().SetNumberProperty(ChantNumberProperty.Speed, settings.speed)
 
             strText = Get200Words(strText)
 
@@ -418,7 +418,7 @@ Partial Public Class MainForm
             IsPlaybackStopped = False
 
             ' Parse the SSML tags and remove the special tags
-            strText = InputModifiedText(strText, GetEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7)
+            strText = InputModifiedText(strText, GetSpeechEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7)
             strText = RemoveZeroSilence(strText)
             strText = RemoveSmartQuotes(strText)
 
@@ -432,7 +432,7 @@ Partial Public Class MainForm
             End If
             TempAudioPath = String.Empty
             WaveFileJoiner.Engine.GlobalDataLength = 0
-            GetEngine().RegisterCallback(ChantCallback.[Error])
+            GetSpeechEngine().RegisterCallback(ChantCallback.[Error])
 
             ' If the user is registered and the text is longer than
             ' 10000 characters, then speak the text in chunks
@@ -476,20 +476,20 @@ Partial Public Class MainForm
             ' In mode 7 the pitch is written into the text as a rate element. With pitch 5 the
             ' text becomes <rate speed="5">…</rate>. Other modes set the engine's Pitch property
             ' instead.
-            If GetEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7 Then
+            If GetSpeechEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7 Then
 
                 strText = "<rate speed=""" + settings.pitch.ToString + """>" + strText + "</rate>"
 
             Else
 
                 ' If we are reading an xml string, then don't set the pitch
-                GetEngine().SetNumberProperty(ChantNumberProperty.Pitch, settings.pitch)
+                GetSpeechEngine().SetNumberProperty(ChantNumberProperty.Pitch, settings.pitch)
 
             End If
 
             ' One second of silence is appended so the file does not end abruptly. Mode 7 uses a
             ' silence element; other modes use a break element closed by resource string 10218.
-            If GetEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7 Then
+            If GetSpeechEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) = 7 Then
                 strText = strText + "<silence msec=""" & 1000 & """/>"
             Else
                 strText = strText + "<break time=""" & 1000 & ResourceStrings.StringLookup.GetString(10218)
@@ -520,7 +520,7 @@ Partial Public Class MainForm
             Me.Cursor = Cursors.WaitCursor
 
             ' WrapInSpeakElement transforms the text in every mode except 4.
-            If GetEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) <> 4 Then
+            If GetSpeechEngine().GetNumberProperty(ChantNumberProperty.EngineInUse) <> 4 Then
                 strText = WrapInSpeakElement(strText)
             End If
 
@@ -531,18 +531,18 @@ Partial Public Class MainForm
 
             ' Finally we can call the StartPlayback method
             ' supplying value for the phrase cache.
-            GetEngine().SetNumberProperty(ChantNumberProperty.MaxPhraseLength, 200)
+            GetSpeechEngine().SetNumberProperty(ChantNumberProperty.MaxPhraseLength, 200)
             ' The phrase length limit is set before ConvertToChunks so that both use the same
             ' limit of 200.
             strText = ConvertToChunks(strText)
 
             ' The call is asynchronous and returns at once. fileName receives the audio in
             ' audioFormat, and completion is reported later through the registered callbacks.
-            GetEngine().StartPlayback(strText, ChantPlaybackObject.String, fileName, ChantPlaybackResult.SessionOnly, audioFormat, ChantPlaybackStyle.Asynchronous)
+            GetSpeechEngine().StartPlayback(strText, ChantPlaybackObject.String, fileName, ChantPlaybackResult.SessionOnly, audioFormat, ChantPlaybackStyle.Asynchronous)
 
             ' Any non-empty engine error message triggers the voice-error handling and a reload of
             ' the voice list. The output file is left as the engine wrote it.
-            If Not GetEngine().GetLastErrorMessage().Equals("") Then
+            If Not GetSpeechEngine().GetLastErrorMessage().Equals("") Then
 
                 Me.Cursor = Cursors.Default
 

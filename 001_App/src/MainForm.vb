@@ -383,19 +383,19 @@ Partial Public Class MainForm
 
             ' Example: with 3 installed voices, the count minus 1 is 2, so calls with steps 0, 1
             ' and 2 each set up a voice. The call with step 3 falls through to the error check.
-            If _isInitializing AndAlso _initStep <= ChantSpeechKit.GetResourceCount(Chant.Shared.ChantSpeechResource.TTS_VOICE, 0) - 1 Then
-                engine = ChantSpeechKit.GetChantTTSEngine(_initStep)
+            If _isInitializing AndAlso _initStep <= GetSpeechEngine().GetResourceCount(Chant.Shared.ChantSpeechResource.TTS_VOICE, 0) - 1 Then
+                engine = GetSpeechEngine().GetChantTTSEngine(_initStep)
 
                 'Set Voice Properties
-                ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.Voice, engine.Engine)
+                GetSpeechEngine().SetStringProperty(Chant.Shared.ChantStringProperty.Voice, engine.Engine)
                 settings.voice = engine.Engine
                 pronunciationEditorList = GetCurrentVoicePronunciationList()
 
                 'Define current Pitch of selected voice
                 Dim DefaultSettings(3 - 1) As Integer
-                DefaultSettings(0) = ChantSpeechKit.GetNumberProperty(Chant.Shared.ChantNumberProperty.Pitch)
-                DefaultSettings(1) = ChantSpeechKit.GetNumberProperty(Chant.Shared.ChantNumberProperty.Speed)
-                DefaultSettings(2) = ChantSpeechKit.GetNumberProperty(Chant.Shared.ChantNumberProperty.EngineInUse)
+                DefaultSettings(0) = GetSpeechEngine().GetNumberProperty(Chant.Shared.ChantNumberProperty.Pitch)
+                DefaultSettings(1) = GetSpeechEngine().GetNumberProperty(Chant.Shared.ChantNumberProperty.Speed)
+                DefaultSettings(2) = GetSpeechEngine().GetNumberProperty(Chant.Shared.ChantNumberProperty.EngineInUse)
 
                 settings.pitch = DefaultSettings(0)
                 settings.speed = DefaultSettings(1)
@@ -506,7 +506,7 @@ Partial Public Class MainForm
     Private Sub ReportFailedVoice(ByVal voiceName As String)
         Try
             ' The selection is attempted only when the engine's number property 12 reads 7.
-            If ChantSpeechKit.GetNumberProperty(Chant.Shared.ChantNumberProperty.EngineInUse) = 7 Then
+            If GetSpeechEngine().GetNumberProperty(Chant.Shared.ChantNumberProperty.EngineInUse) = 7 Then
                 Try
                     Dim position As Integer = txControlEditor.Find(StringLookup.GetString(20658) + voiceName + StringLookup.GetString(13444), 0, TXTextControl.FindOptions.MatchCase Or TXTextControl.FindOptions.WholeWord)
                     ' The length comes from the same concatenation used in the search, so the
@@ -584,9 +584,9 @@ Partial Public Class MainForm
     Private Sub ApplyVoiceSettings()
         Try
             'Set everything back to normal
-            ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.Voice, settings.voice)
-            ChantSpeechKit.SetNumberProperty(Chant.Shared.ChantNumberProperty.Volume, settings.volume)
-            ChantSpeechKit.SetNumberProperty(Chant.Shared.ChantNumberProperty.Speed, settings.speed)
+            GetSpeechEngine().SetStringProperty(Chant.Shared.ChantStringProperty.Voice, settings.voice)
+            GetSpeechEngine().SetNumberProperty(Chant.Shared.ChantNumberProperty.Volume, settings.volume)
+            GetSpeechEngine().SetNumberProperty(Chant.Shared.ChantNumberProperty.Speed, settings.speed)
         Catch ex As Exception
 
         End Try
@@ -618,7 +618,7 @@ Partial Public Class MainForm
                         'Set Voice Properties
                         testStart = False
                         processInitiated = ProcessInit.Test
-                        ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.Voice, settings.voice)
+                        GetSpeechEngine().SetStringProperty(Chant.Shared.ChantStringProperty.Voice, settings.voice)
                         errorVoice = settings.voice
                         PlaybackIndex += 1
 
@@ -628,8 +628,8 @@ Partial Public Class MainForm
 
                         ' The engine's last error message is read right after playback starts. Any
                         ' non-empty message marks the voice as failed.
-                        ChantSpeechKit.StartPlayback(selectedVoiceTestText)
-                        errorMessage = ChantSpeechKit.GetLastErrorMessage
+                        GetSpeechEngine().StartPlayback(selectedVoiceTestText)
+                        errorMessage = GetSpeechEngine().GetLastErrorMessage
                         If Not errorMessage.Equals("") Then
 
 
@@ -682,10 +682,10 @@ Partial Public Class MainForm
                             End If
                         Next
                         If fullVoiceName = "" Then
-                            ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.Voice, _voicesToTest(PlaybackIndex))
+                            GetSpeechEngine().SetStringProperty(Chant.Shared.ChantStringProperty.Voice, _voicesToTest(PlaybackIndex))
                             errorVoice = testedVoice
                         Else
-                            ChantSpeechKit.SetStringProperty(Chant.Shared.ChantStringProperty.Voice, fullVoiceName)
+                            GetSpeechEngine().SetStringProperty(Chant.Shared.ChantStringProperty.Voice, fullVoiceName)
                             errorVoice = testedVoice
                         End If
                         ' The index moves forward before playback, so a failing voice is not
@@ -697,8 +697,8 @@ Partial Public Class MainForm
 
                         testText = StringLookup.GetString(22300)
 
-                        ChantSpeechKit.StartPlayback(testText)
-                        playbackError = ChantSpeechKit.GetLastErrorMessage
+                        GetSpeechEngine().StartPlayback(testText)
+                        playbackError = GetSpeechEngine().GetLastErrorMessage
                         ' A failure is recorded in errorVoiceList, handed to the
                         ' selection-and-status thread, and the saved settings are restored before
                         ' returning.

@@ -48,7 +48,7 @@ Public NotInheritable Class Constants
     ''' </summary>
     Public Const processName As String = "wmplayer"
     Public Const windowMediapLayer As String = " - Windows Media Player"
-    Public Const fileInUse1 As String = "The file "
-    Public Const fileInUse2 As String = " is open in Windows Media Player. Close it and try again."
+    Public Const fileInUsePrefix As String = "The file "
+    Public Const fileInUseSuffix As String = " is open in Windows Media Player. Close it and try again."
 
 End Class

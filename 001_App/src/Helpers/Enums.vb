@@ -8,8 +8,6 @@ Public Enum ConvertStatus
     Audio
     mP3
     Flatview
-    OutputFile = Converted
-    OutputFileList = Split
 End Enum
 
 ''' <summary>

@@ -29,15 +29,6 @@ Namespace AppState
         Public Shared ReadOnly AlternateDialogModifier As Settings.Settings.ModifierKeys = Settings.Settings.ModifierKeys.Alt
         Public Shared ReadOnly AlternatePauseModifier As Settings.Settings.ModifierKeys = AlternateDialogModifier
         Public Shared ReadOnly AlternateStopModifier As Settings.Settings.ModifierKeys = AlternateDialogModifier
-        ''' <summary>
-        ''' The same defaults as restored by "restore default settings".
-        ''' </summary>
-        Public Shared ReadOnly DefaultDoNotShowDlgHotKey As Keys = DefaultDialogKey
-        Public Shared ReadOnly DefaultDoNotShowDlgHotModifier As Settings.Settings.ModifierKeys = DefaultDialogModifier
-        Public Shared ReadOnly DefaultPauseHotKey As Keys = DefaultPauseKey
-        Public Shared ReadOnly DefaultPauseHotModifier As Settings.Settings.ModifierKeys = DefaultPauseModifier
-        Public Shared ReadOnly DefaultStopHotKey As Keys = DefaultStopKey
-        Public Shared ReadOnly DefaultStopHotModifier As Settings.Settings.ModifierKeys = DefaultStopModifier
 #End Region
 
         ''' <summary>

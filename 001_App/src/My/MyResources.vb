@@ -205,15 +205,6 @@ Namespace My.Resources
             End Get
         End Property
 
-        ''' <summary>
-        ''' The switch a reminder launch passes first instead of a file.
-        ''' </summary>
-        Friend Shared ReadOnly Property Stringobjvalue() As String
-            Get
-                Return TaskSchedulerWrapper.TaskScheduler.ReminderCommandLine
-            End Get
-        End Property
-
     End Class
 
 End Namespace

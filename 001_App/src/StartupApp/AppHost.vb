@@ -1,6 +1,6 @@
 ''' <summary>
-''' The program's host objects, in the role the My namespace's MyProject plays: the single-instance
-''' application that runs the program and the default instances of its forms.
+''' The program's host object, in the role the My namespace's MyProject plays: the single-instance
+''' application that runs the program (the default form instances come from My.Forms).
 ''' </summary>
 Friend NotInheritable Class AppHost
 
@@ -15,15 +15,6 @@ Friend NotInheritable Class AppHost
                 _application = New StartupApp.SingleInstanceApplication()
             End If
             Return _application
-        End Get
-    End Property
-
-    ''' <summary>
-    ''' The default form instances (MainForm, SettingsDialog, ...).
-    ''' </summary>
-    Friend Shared ReadOnly Property Forms() As My.MyProject.MyForms
-        Get
-            Return My.MyProject.Forms
         End Get
     End Property
 

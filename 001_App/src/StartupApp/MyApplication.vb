@@ -22,7 +22,7 @@ Namespace StartupApp
 
         <System.Diagnostics.DebuggerStepThrough()>
         Protected Overrides Sub OnCreateMainForm()
-            Me.MainForm = AppHost.Forms.MainForm
+            Me.MainForm = My.Forms.MainForm
         End Sub
 
 

@@ -288,19 +288,19 @@ Partial Public Class MainForm
         ShowReminderDialog()
     End Sub
 
-    Private Sub RefreshPlayback()
+    Private Sub RunToggleFullScreen()
         ToggleFullScreen()
     End Sub
 
-    Private Sub ReloadVoiceList()
+    Private Sub RunBeginSpeakingClick()
         OnBeginSpeakingClick(Nothing, Nothing)
     End Sub
 
-    Private Sub ReloadFileList()
+    Private Sub RunPauseToolClick()
         OnPauseToolClick(Nothing, Nothing)
     End Sub
 
-    Private Sub RefreshMenuState()
+    Private Sub RunStopToolClick()
         OnStopToolClick(Nothing, Nothing)
     End Sub
 

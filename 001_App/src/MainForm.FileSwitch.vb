@@ -339,14 +339,14 @@ Partial Public Class MainForm
 
         End Try
     End Sub
-    Private Sub OnHelpLinkClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tstrpbUpgrade.Click
+    Private Sub OnHelpLinkClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles tstrpbUpgrade.Click
         Try
             OpenLink(Strings2.Message227())
         Catch ex As Exception
 
         End Try
     End Sub
-    Private Sub OnCloseClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tstrpbActivate.Click
+    Private Sub OnCloseClick(ByVal b As System.Object, ByVal c As System.EventArgs) Handles tstrpbActivate.Click
         ' Forwards to OnEnterSerialNumberClick with no sender or arguments.
         OnEnterSerialNumberClick(Nothing, Nothing)
     End Sub

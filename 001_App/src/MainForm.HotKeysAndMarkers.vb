@@ -395,7 +395,7 @@ Partial Public Class MainForm
 
         Dim joinedText As String = ""
         Dim foundTextAfter As String = ""
-        Dim limitedText As String = ""
+        Dim text As String = ""
         Dim foundTextBefore As String = ""
         ' Runs first so the text read below holds no blank passages and no start markers without
         ' an end marker.
@@ -403,34 +403,34 @@ Partial Public Class MainForm
         Dim startPos As Integer
         Dim replaceStart As Integer
 
-        ' Chunk Index values are offsets into this text, counted by replaceStart as remainingText
-        ' is consumed.
-        Dim remainingText As String = ReplaceDoubleNewline(txControlEditor.Text)
+        ' Chunk Index values are offsets into this text, counted by replaceStart as tmpText is
+        ' consumed.
+        Dim tmpText As String = ReplaceDoubleNewline(txControlEditor.Text)
         Dim itm As New PageEntry()
         ' The list and the heading are reset, so each call rebuilds SpeechChunks from scratch.
         SpeechChunks = New List(Of PageEntry)
         CurrentHeading = String.Empty
 
-        While remainingText.Contains(ResourceStrings.StringLookup.GetString(910))
-            ' startPos is relative to remainingText, which is cut from the front as passages are
+        While tmpText.Contains(ResourceStrings.StringLookup.GetString(910))
+            ' startPos is relative to tmpText, which is cut from the front as passages are
             ' consumed; replaceStart adds up each cut to keep absolute offsets.
-            startPos = remainingText.IndexOf(ResourceStrings.StringLookup.GetString(910), StringComparison.InvariantCultureIgnoreCase)
+            startPos = tmpText.IndexOf(ResourceStrings.StringLookup.GetString(910), StringComparison.InvariantCultureIgnoreCase)
 
             'start marker found
-            Dim voiceName As String = ExtractVoiceName(remainingText.Substring(0, startPos))
+            Dim lineText As String = ExtractVoiceName(tmpText.Substring(0, startPos))
             ' The text before the start marker is scanned with ExtractVoiceName, and a non-empty
             ' result becomes the heading stored as Path on the following chunks.
-            If Not String.IsNullOrEmpty(voiceName) Then
-                CurrentHeading = voiceName
+            If Not String.IsNullOrEmpty(lineText) Then
+                CurrentHeading = lineText
             End If
-            remainingText = remainingText.Substring(startPos + ResourceStrings.StringLookup.GetString(910).Length)
+            tmpText = tmpText.Substring(startPos + ResourceStrings.StringLookup.GetString(910).Length)
             ' replaceStart now points at the first character of the passage. Example: with the
             ' start marker at 2 and its length S, the passage begins at 2 + S.
             replaceStart += startPos + ResourceStrings.StringLookup.GetString(910).Length
             'search end marker
-            If remainingText.Contains(ResourceStrings.StringLookup.GetString(934)) Then
+            If tmpText.Contains(ResourceStrings.StringLookup.GetString(934)) Then
 
-                startPos = remainingText.IndexOf(ResourceStrings.StringLookup.GetString(934), StringComparison.InvariantCultureIgnoreCase)
+                startPos = tmpText.IndexOf(ResourceStrings.StringLookup.GetString(934), StringComparison.InvariantCultureIgnoreCase)
 
                 ' When unregistered, passages are accumulated in foundTextAfter and cut with
                 ' Get200Words; once the result is shorter than the accumulated text, the limit has
@@ -438,38 +438,38 @@ Partial Public Class MainForm
                 If Not textSpeakerLicensor.IsRegistered() Then
 
                     'append text 
-                    foundTextAfter &= remainingText.Substring(0, startPos)
+                    foundTextAfter &= tmpText.Substring(0, startPos)
 
                     'get last matching 200 words
-                    limitedText = Get200Words(foundTextAfter)
+                    text = Get200Words(foundTextAfter)
 
-                    ' Blank limited text adds no chunk, and the loop goes on with remainingText
-                    ' advanced only past the start marker.
-                    If limitedText.Trim.Length = 0 Then
+                    ' Blank limited text adds no chunk, and the loop goes on with tmpText advanced
+                    ' only past the start marker.
+                    If text.Trim.Length = 0 Then
                         Continue While
                     End If
 
                     ' Equal lengths mean the limit is not reached yet, so the passage is taken
                     ' whole by the code further down.
-                    If foundTextAfter.Length <> limitedText.Length Then
-                        If limitedText.Length < foundTextAfter.Length AndAlso foundTextAfter.Contains(limitedText) Then
+                    If foundTextAfter.Length <> text.Length Then
+                        If text.Length < foundTextAfter.Length AndAlso foundTextAfter.Contains(text) Then
                             ' foundTextBefore holds the length accumulated before this passage.
                             ' Example: earlier passages 120 characters, limited text 150, this
                             ' passage 80, so the chunk takes the first 150 - 120 = 30 characters.
-                            If foundTextBefore.Length < limitedText.Length Then
-                                itm.Name = remainingText.Substring(0, limitedText.Length - foundTextBefore.Length)
+                            If foundTextBefore.Length < text.Length Then
+                                itm.Name = tmpText.Substring(0, text.Length - foundTextBefore.Length)
                                 joinedText = joinedText & ResourceStrings.StringLookup.GetString(470) & itm.Name
-                                remainingText = remainingText.Substring(ResourceStrings.StringLookup.GetString(934).Length + (limitedText.Length - foundTextBefore.Length))
+                                tmpText = tmpText.Substring(ResourceStrings.StringLookup.GetString(934).Length + (text.Length - foundTextBefore.Length))
                                 itm.Index = replaceStart
-                                itm.Size = limitedText.Length - foundTextBefore.Length
+                                itm.Size = text.Length - foundTextBefore.Length
 
                                 itm.Path = CurrentHeading
 
                                 SpeechChunks.Add(itm)
 
-                                voiceName = ExtractVoiceName(itm.Name)
-                                If Not String.IsNullOrEmpty(voiceName) Then
-                                    CurrentHeading = voiceName
+                                lineText = ExtractVoiceName(itm.Name)
+                                If Not String.IsNullOrEmpty(lineText) Then
+                                    CurrentHeading = lineText
                                 End If
 
                                 replaceStart += startPos + ResourceStrings.StringLookup.GetString(934).Length
@@ -479,19 +479,19 @@ Partial Public Class MainForm
                             Else
                                 ' Otherwise the chunk size is the accumulated length minus the
                                 ' limited length.
-                                itm.Name = remainingText.Substring(0, foundTextAfter.Length - limitedText.Length)
+                                itm.Name = tmpText.Substring(0, foundTextAfter.Length - text.Length)
                                 joinedText = joinedText & ResourceStrings.StringLookup.GetString(470) & itm.Name
-                                remainingText = remainingText.Substring(ResourceStrings.StringLookup.GetString(934).Length + startPos)
+                                tmpText = tmpText.Substring(ResourceStrings.StringLookup.GetString(934).Length + startPos)
                                 itm.Index = replaceStart
-                                itm.Size = foundTextAfter.Length - limitedText.Length
+                                itm.Size = foundTextAfter.Length - text.Length
 
                                 itm.Path = CurrentHeading
 
                                 SpeechChunks.Add(itm)
 
-                                voiceName = ExtractVoiceName(itm.Name)
-                                If Not String.IsNullOrEmpty(voiceName) Then
-                                    CurrentHeading = voiceName
+                                lineText = ExtractVoiceName(itm.Name)
+                                If Not String.IsNullOrEmpty(lineText) Then
+                                    CurrentHeading = lineText
                                 End If
 
                                 replaceStart += startPos + ResourceStrings.StringLookup.GetString(934).Length
@@ -505,10 +505,10 @@ Partial Public Class MainForm
                 ' Remembers the accumulated length before the next passage; when registered, both
                 ' stay empty.
                 foundTextBefore = foundTextAfter
-                itm.Name = remainingText.Substring(0, startPos)
+                itm.Name = tmpText.Substring(0, startPos)
 
-                ' A blank passage adds no chunk, and remainingText still begins with it and its
-                ' end marker.
+                ' A blank passage adds no chunk, and tmpText still begins with it and its end
+                ' marker.
                 If itm.Name.Trim.Length = 0 Then
                     Continue While
                 End If
@@ -517,19 +517,19 @@ Partial Public Class MainForm
 
                 ' Cuts the passage and its end marker off the front so the next iteration starts
                 ' behind them.
-                remainingText = remainingText.Substring(ResourceStrings.StringLookup.GetString(934).Length + startPos)
+                tmpText = tmpText.Substring(ResourceStrings.StringLookup.GetString(934).Length + startPos)
 
                 itm.Index = replaceStart
                 ' Size is the passage length in characters, which is the end marker's position in
-                ' remainingText.
+                ' tmpText.
                 itm.Size = startPos
                 itm.Path = CurrentHeading
                 SpeechChunks.Add(itm)
 
                 ' A heading found inside the passage applies to the chunks that follow.
-                voiceName = ExtractVoiceName(itm.Name)
-                If Not String.IsNullOrEmpty(voiceName) Then
-                    CurrentHeading = voiceName
+                lineText = ExtractVoiceName(itm.Name)
+                If Not String.IsNullOrEmpty(lineText) Then
+                    CurrentHeading = lineText
                 End If
 
                 ' Continuing the example, a 5-character passage with end marker length E moves
@@ -541,15 +541,15 @@ Partial Public Class MainForm
 
         ' Locals are cleared before returning, while SpeechChunks and CurrentHeading keep the
         ' result.
-        remainingText = String.Empty
-        remainingText = Nothing
+        tmpText = String.Empty
+        tmpText = Nothing
 
         joinedText = String.Empty
         joinedText = Nothing
         foundTextBefore = String.Empty
         foundTextBefore = Nothing
-        limitedText = String.Empty
-        limitedText = Nothing
+        text = String.Empty
+        text = Nothing
         foundTextAfter = String.Empty
         foundTextAfter = Nothing
     End Sub

@@ -272,10 +272,18 @@ Namespace TXTextControl
             End Set
         End Property
 
-        ''' <summary>The font at the selection; a mixed selection gives Nothing, and then the editor's font.</summary>
+        ''' <summary>
+        ''' The font at the selection; a mixed selection gives Nothing, and then the editor's font. So
+        ''' does a caret on the empty last line of a loaded RTF file, whose font Mono's RichTextBox
+        ''' can't read (it throws).
+        ''' </summary>
         Private Function CurrentFont() As Font
-            If _box.SelectionFont Is Nothing Then Return _box.Font
-            Return _box.SelectionFont
+            Dim font As Font = Nothing
+            Try
+                font = _box.SelectionFont
+            Catch ex As NullReferenceException
+            End Try
+            Return If(font, _box.Font)
         End Function
 
         Private Sub SetStyle(ByVal style As FontStyle, ByVal apply As Boolean)

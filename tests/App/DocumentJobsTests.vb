@@ -221,19 +221,26 @@ Public Class DocumentJobsTests
     End Sub
 
     ''' <summary>
-    ''' File > Save As writes each format it offers; the saved file is listed and reopens with
-    ''' its text.
+    ''' File > Save As writes each format it offers, of a text whose last line ends with a line
+    ''' break; the saved file is listed with its format and size, the editor keeps the text, and
+    ''' the file reopens with it.
     ''' </summary>
     <Fact>
     Public Sub SaveAsWritesEachOfferedFormat()
         For Each extension As String In {".txc", ".rtf", ".pdf", ".dsm", ".dsmd"}
-            Dim form As MainForm = FormWithText("Saved text")
+            Dim form As MainForm = FormWithText("Saved text line one." & vbLf & "Second line." & vbLf)
+            Dim shown As String = Editor(form).Text
+            ' The editor's box gets its window, as on a shown form, so that its caret moves
+            ' raise SelectionChanged.
+            Dim boxHandle As IntPtr = Editor(form).Controls(0).Handle
             Dim target As String = Path.Combine(_folder, "saved" & extension)
             WithDialog(Sub() Click(form, "mnuSaveAs"), Sub(window) AnswerFileDialog(CType(Member(form, "OpenFileDialog1"), FileDialog), target))
             Assert.True(File.Exists(target), extension)
+            Assert.Equal(shown.TrimEnd(ControlChars.Lf), Editor(form).Text.TrimEnd(ControlChars.Lf))
+            Assert.Equal(5, FileList(form).Items(target).SubItems.Count)
             SelectEntry(form, Path.Combine(_folder, "doc.txt"))
             SelectEntry(form, target)
-            Assert.Contains("Saved text", Editor(form).Text)
+            Assert.Contains("Second line.", Editor(form).Text)
         Next
     End Sub
 
